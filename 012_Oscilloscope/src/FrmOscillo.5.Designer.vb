@@ -1,0 +1,5 @@
+Partial Class FrmOscillo
+    Inherits System.Windows.Forms.Form
+
+
+End Class

@@ -1,0 +1,4 @@
+Partial Class FrmOscillo
+    Inherits System.Windows.Forms.Form
+
+End Class
