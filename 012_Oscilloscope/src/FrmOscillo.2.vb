@@ -97,7 +97,7 @@ Partial Public Class FrmOscillo
             Chart1.Series("Channel_6").Color = System.Drawing.Color.MediumTurquoise
 
             If GlobalVariable.Channel(5).SignalName <> "" Then
-                Txt_SignalOnCH6.ForeColor = System.Drawing.Color.Maroon
+                Txt_SignalOnCH6.ForeColor = System.Drawing.Color.MediumTurquoise
             Else
                 Txt_SignalOnCH6.ForeColor = System.Drawing.Color.Gray
             End If
@@ -404,6 +404,305 @@ Partial Public Class FrmOscillo
         End Try
 
     End Function
+
+    'Lecture d'une trace *.sco (V2) : une ligne "Tag: valeur" par donnée, les lignes commençant par ";" sont des commentaires.
+    'En-tête : TimeBase (une des valeurs de TimeBase), TrigDelay, TrigLevel. Puis pour chaque voie : "Channel: n" (1 à 8),
+    'DeviceName, DeviceNodeID, DeviceSerialNumber, DeviceChannelNumber, SignalIndex et SignalSubIndex (hexa), SignalName,
+    'SignalUnit, SignalType, SignalLength, SignalRange, MinimumSamplingTime, SamplingFactor, Signe, UnitFactor, Offset,
+    'Mask, Color (ARGB), NumberOfSamples, puis une ligne "SampleValue: v" par échantillon.
+    Private Function ExtractDataFromFile(ByVal FilePath As String) As Boolean
+        Dim CH As Integer = -1
+        Dim Compteur As Integer
+        Dim Pos As Integer, Tag As String, Valeur As String, Nombre As Double
+
+        Try
+            For Each DataRecord As String In File.ReadAllLines(FilePath)
+                Pos = InStr(DataRecord, ": ")
+                If Left(DataRecord, 1) = ";" Or Pos = 0 Then Continue For
+                Tag = Trim(Left(DataRecord, Pos - 1))
+                Valeur = Mid(DataRecord, Pos + 2)
+                Nombre = Val(Replace(Valeur, ",", "."))
+
+                Select Case Tag
+                    Case "TimeBase"
+                        'Une base de temps non numérique ou hors liste refuse le fichier
+                        Dim Indice As Integer = Array.IndexOf(TimeBase, Double.Parse(Valeur, Globalization.CultureInfo.InvariantCulture))
+                        If Indice < 0 Then Return False
+                        NoEvent = True
+                        Cbo_TimeBase.SelectedIndex = Indice
+                        NoEvent = False
+                    Case "TrigDelay"
+                        Txt_TriggerPosition.Text = Nombre
+                    Case "TrigLevel"
+                        Txt_TriggerLevel.Text = Nombre
+                    Case "Channel"
+                        CH = CInt(Valeur) - 1
+                        If CH < 0 Or CH > 7 Then Return False
+                        Channel(CH).Selected = True
+                        Channel(CH).Points = Nothing
+                        Compteur = -1
+                    Case Else
+                        If CH < 0 Then Continue For
+                        With Channel(CH)
+                            Select Case Tag
+                                Case "DeviceName" : .DeviceName = Valeur
+                                Case "DeviceNodeID" : .DeviceNodeID = Nombre
+                                Case "DeviceSerialNumber" : .DeviceSerialNumber = Nombre
+                                Case "DeviceChannelNumber" : .DeviceChannelNumber = Nombre
+                                Case "SignalIndex" : .SignalIndex = CInt("&H" & Valeur)
+                                Case "SignalSubIndex" : .SignalSubIndex = CInt("&H" & Valeur)
+                                Case "SignalName" : .SignalName = Valeur
+                                Case "SignalUnit" : .SignalUnit = Valeur
+                                Case "SignalType" : .SignalType = Valeur
+                                Case "SignalLength" : .SignalLength = Nombre
+                                Case "SignalRange" : TabTxtRangeCH(CH).Text = Valeur
+                                Case "MinimumSamplingTime" : .MinimumSamplingTime = Nombre
+                                Case "SamplingFactor" : .SamplingFactor = Nombre
+                                Case "Signe" : .DisplayParameters.Signe = Nombre
+                                Case "UnitFactor" : .DisplayParameters.UnitFactor = Nombre
+                                Case "Offset" : .DisplayParameters.Offset = Nombre
+                                Case "Mask" : .DisplayParameters.Mask = Valeur
+                                Case "Color" : .DisplayParameters.Color = Color.FromArgb(CInt(Nombre))
+                                Case "NumberOfSamples" : .PointsNbr = Nombre
+                                Case "SampleValue"
+                                    Compteur = Compteur + 1
+                                    ReDim Preserve Channel(CH).Points(Compteur)
+                                    Channel(CH).Points(Compteur) = Nombre
+                            End Select
+                        End With
+                End Select
+            Next
+
+            For CH = 0 To 7
+                If Channel(CH).Selected Then
+                    TabTxtSignalOnCH(CH).Text = Channel(CH).SignalName & " on " & Channel(CH).DeviceName
+                    TabTxtSignalOnCH(CH).ForeColor = Channel(CH).DisplayParameters.Color
+                    TabBtnCHColor(CH).BackColor = Channel(CH).DisplayParameters.Color
+                    Chart1.Series("Channel_" & (CH + 1)).Color = Channel(CH).DisplayParameters.Color
+                    TabLblUnitCH(CH).Text = Channel(CH).SignalUnit & "/div"
+                End If
+            Next
+            UpdateTriggerSources()
+            Return True
+
+        Catch ex As Exception
+            MessageToLogFile("Erreur dans la procédure ExtractDataFromFile du module FrmOscillo")
+            Return False
+        End Try
+
+    End Function
+
+    'Fichier des configurations mémorisées (blocs ConfigStruct, le plus récent en tête)
+    Private Function ConfigurationFileName() As String
+        Return AllUsersDataPath + "\DriveStudio\Oscilloscope\V2\OscilloScan.cfg"
+    End Function
+
+    'Configuration affichée -> CurrentConfiguration
+    Private Sub MemoriserConfigurationCourante()
+        CurrentConfiguration = Nothing
+        ReDim CurrentConfiguration.Channel(7)
+        For I As Integer = 0 To 7
+            With CurrentConfiguration.Channel(I)
+                .DeviceNodeID = Channel(I).DeviceNodeID
+                .DeviceName = Channel(I).DeviceName
+                .DeviceSerialNumber = Channel(I).DeviceSerialNumber
+                .DeviceChannelNumber = Channel(I).DeviceChannelNumber
+                .SignalIndex = Channel(I).SignalIndex
+                .SignalSubIndex = Channel(I).SignalSubIndex
+                .SignalName = Channel(I).SignalName
+                .SignalLength = Channel(I).SignalLength
+                .SignalRange = TabTxtRangeCH(I).Text
+                .SignalType = Channel(I).SignalType
+                .SignalUnit = Channel(I).SignalUnit
+            End With
+        Next
+        CurrentConfiguration.TriggerSourceIndex = Cbo_TriggerSource.SelectedIndex
+        CurrentConfiguration.TriggerLevel = Val(Replace(Txt_TriggerLevel.Text, ",", "."))
+        CurrentConfiguration.TriggerDelay = Val(Replace(Txt_TriggerPosition.Text, ",", "."))
+        CurrentConfiguration.TriggerTypeIndex = Cbo_TriggerType.SelectedIndex
+        CurrentConfiguration.TriggerMask = ""
+        For I As Integer = 15 To 0 Step -1
+            CurrentConfiguration.TriggerMask &= Left(TabLblTriggerBitMask(I).Text & "0", 1)
+        Next
+        CurrentConfiguration.TimeBaseIndex = Cbo_TimeBase.SelectedIndex
+    End Sub
+
+    'Drives d'une configuration : "noeud/numéro de série" des voies utilisées
+    Private Function DevicesKey(ByVal Config As ConfigStruct) As String
+        Dim Cles As New List(Of String)
+        For Each Voie As ChannelConfigStruct In Config.Channel
+            If Voie.SignalName <> "" AndAlso Not Cles.Contains(Voie.DeviceNodeID & "/" & Voie.DeviceSerialNumber) Then
+                Cles.Add(Voie.DeviceNodeID & "/" & Voie.DeviceSerialNumber)
+            End If
+        Next
+        Cles.Sort()
+        Return String.Join(";", Cles)
+    End Function
+
+    Private Sub ReadConfigurationFile()
+        Dim Pos As Integer, Voie As Integer, Champs() As String
+        ReDim FileConfigurationContent(-1)
+        If Not File.Exists(ConfigurationFileName()) Then Exit Sub
+
+        For Each Ligne As String In File.ReadAllLines(ConfigurationFileName())
+            Pos = InStr(Ligne, "=")
+            If Ligne = "[Configuration]" Then
+                If UBound(FileConfigurationContent) + 1 >= MaxConfigBlocs Then Exit For
+                ReDim Preserve FileConfigurationContent(UBound(FileConfigurationContent) + 1)
+                ReDim FileConfigurationContent(UBound(FileConfigurationContent)).Channel(7)
+                Voie = 0
+            ElseIf Pos > 0 And UBound(FileConfigurationContent) >= 0 Then
+                With FileConfigurationContent(UBound(FileConfigurationContent))
+                    Select Case Left(Ligne, Pos - 1)
+                        Case "TriggerSourceIndex" : .TriggerSourceIndex = Val(Mid(Ligne, Pos + 1))
+                        Case "TriggerLevel" : .TriggerLevel = Val(Mid(Ligne, Pos + 1))
+                        Case "TriggerDelay" : .TriggerDelay = Val(Mid(Ligne, Pos + 1))
+                        Case "TriggerTypeIndex" : .TriggerTypeIndex = Val(Mid(Ligne, Pos + 1))
+                        Case "TriggerMask" : .TriggerMask = Mid(Ligne, Pos + 1)
+                        Case "TimeBaseIndex" : .TimeBaseIndex = Val(Mid(Ligne, Pos + 1))
+                        Case "Channel"
+                            Champs = Split(Mid(Ligne, Pos + 1), vbTab)
+                            If Voie <= 7 And UBound(Champs) >= 10 Then
+                                With .Channel(Voie)
+                                    .DeviceNodeID = Val(Champs(0))
+                                    .DeviceName = Champs(1)
+                                    .DeviceSerialNumber = Val(Champs(2))
+                                    .DeviceChannelNumber = Val(Champs(3))
+                                    .SignalIndex = Val(Champs(4))
+                                    .SignalSubIndex = Val(Champs(5))
+                                    .SignalName = Champs(6)
+                                    .SignalLength = Val(Champs(7))
+                                    .SignalRange = Champs(8)
+                                    .SignalType = Champs(9)
+                                    .SignalUnit = Champs(10)
+                                End With
+                            End If
+                            Voie += 1
+                    End Select
+                End With
+            End If
+        Next
+    End Sub
+
+    'La configuration affichée remplace dans le fichier le bloc des mêmes drives et passe en tête
+    Public Sub SaveCurrentConfiguration()
+        Dim Texte As New System.Text.StringBuilder
+        Dim Inv As Globalization.CultureInfo = Globalization.CultureInfo.InvariantCulture
+
+        Try
+            MemoriserConfigurationCourante()
+            GlobalVariable.SaveCurrentConfiguration = CurrentConfiguration
+            ReadConfigurationFile()
+
+            Dim Blocs As New List(Of ConfigStruct) From {CurrentConfiguration}
+            For Each Bloc As ConfigStruct In FileConfigurationContent
+                If DevicesKey(Bloc) <> DevicesKey(CurrentConfiguration) And Blocs.Count < MaxConfigBlocs Then Blocs.Add(Bloc)
+            Next
+            FileConfigurationContent = Blocs.ToArray
+
+            For Each Bloc As ConfigStruct In FileConfigurationContent
+                Texte.AppendLine("[Configuration]")
+                Texte.AppendLine("TriggerSourceIndex=" & Bloc.TriggerSourceIndex)
+                Texte.AppendLine("TriggerLevel=" & Bloc.TriggerLevel.ToString(Inv))
+                Texte.AppendLine("TriggerDelay=" & Bloc.TriggerDelay.ToString(Inv))
+                Texte.AppendLine("TriggerTypeIndex=" & Bloc.TriggerTypeIndex)
+                Texte.AppendLine("TriggerMask=" & Bloc.TriggerMask)
+                Texte.AppendLine("TimeBaseIndex=" & Bloc.TimeBaseIndex)
+                For Each Voie As ChannelConfigStruct In Bloc.Channel
+                    Texte.AppendLine("Channel=" & String.Join(vbTab, New String() {Voie.DeviceNodeID, Voie.DeviceName, Voie.DeviceSerialNumber, Voie.DeviceChannelNumber, Voie.SignalIndex, Voie.SignalSubIndex, Voie.SignalName, Voie.SignalLength, Voie.SignalRange, Voie.SignalType, Voie.SignalUnit}))
+                Next
+            Next
+
+            Directory.CreateDirectory(AllUsersDataPath + "\DriveStudio\Oscilloscope\V2")
+            File.WriteAllText(ConfigurationFileName(), Texte.ToString)
+
+        Catch ex As Exception
+            MessageToLogFile("Erreur dans la procédure SaveCurrentConfiguration du module FrmOscillo")
+        End Try
+    End Sub
+
+    'Premier bloc du fichier dont tous les drives sont connectés, appliqué à l'interface
+    Public Sub LoadMemorizedConfiguration()
+        Dim Trouve As Boolean
+
+        Try
+            ReadConfigurationFile()
+            For B As Integer = 0 To UBound(FileConfigurationContent)
+                ConfigurationInTest = FileConfigurationContent(B)
+                Trouve = DevicesKey(ConfigurationInTest) <> ""
+                For Each Voie As ChannelConfigStruct In ConfigurationInTest.Channel
+                    If Voie.SignalName <> "" AndAlso Array.FindIndex(DeviceList, Function(D) D.NodeID = Voie.DeviceNodeID And D.SerialNumber = Voie.DeviceSerialNumber) < 0 Then Trouve = False
+                Next
+                If Trouve Then
+                    AppliquerConfiguration(ConfigurationInTest)
+                    Exit For
+                End If
+            Next
+        Catch ex As Exception
+            MessageToLogFile("Erreur dans la procédure LoadMemorizedConfiguration du module FrmOscillo")
+        End Try
+    End Sub
+
+    Private Sub AppliquerConfiguration(ByVal Config As ConfigStruct)
+        Dim Indice As Integer
+
+        CurrentConfiguration = Config
+        ClearInterface()
+        For I As Integer = 0 To 7
+            With Config.Channel(I)
+                If .SignalName <> "" Then
+                    Channel(I).DeviceNodeID = .DeviceNodeID
+                    Channel(I).DeviceName = .DeviceName
+                    Channel(I).DeviceSerialNumber = .DeviceSerialNumber
+                    Channel(I).DeviceChannelNumber = .DeviceChannelNumber
+                    Channel(I).SignalIndex = .SignalIndex
+                    Channel(I).SignalSubIndex = .SignalSubIndex
+                    Channel(I).SignalName = .SignalName
+                    Channel(I).SignalLength = .SignalLength
+                    Channel(I).SignalType = .SignalType
+                    Channel(I).SignalUnit = .SignalUnit
+                    Channel(I).Selected = True
+                    Dim Noeud As Integer = .DeviceNodeID
+                    Indice = Array.FindIndex(DeviceList, Function(D) D.NodeID = Noeud)
+                    If Indice >= 0 Then
+                        Channel(I).MinimumSamplingTime = DeviceList(Indice).MinimumSamplingTime
+                        Channel(I).BufferLen = DeviceList(Indice).BufferLen
+                    End If
+                    TabTxtSignalOnCH(I).Text = .SignalName & " on " & .DeviceName
+                    TabTxtSignalOnCH(I).ForeColor = Channel(I).DisplayParameters.Color
+                    TabLblUnitCH(I).Text = .SignalUnit & "/div"
+                End If
+                If .SignalRange <> "" Then TabTxtRangeCH(I).Text = .SignalRange
+            End With
+        Next
+
+        NoEvent = True
+        If Config.TimeBaseIndex >= 0 And Config.TimeBaseIndex < Cbo_TimeBase.Items.Count Then Cbo_TimeBase.SelectedIndex = Config.TimeBaseIndex
+        If Config.TriggerTypeIndex >= 0 And Config.TriggerTypeIndex < Cbo_TriggerType.Items.Count Then Cbo_TriggerType.SelectedIndex = Config.TriggerTypeIndex
+        NoEvent = False
+        Txt_TriggerLevel.Text = Config.TriggerLevel
+        Txt_TriggerPosition.Text = Config.TriggerDelay
+        If Len(Config.TriggerMask) = 16 Then
+            For I As Integer = 0 To 15
+                TabLblTriggerBitMask(I).Text = Mid(Config.TriggerMask, 16 - I, 1)
+            Next
+        End If
+
+        UpdateTriggerSources()
+        If Config.TriggerSourceIndex >= 0 And Config.TriggerSourceIndex < Cbo_TriggerSource.Items.Count Then
+            NoEvent = True
+            Cbo_TriggerSource.SelectedIndex = Config.TriggerSourceIndex
+            NoEvent = False
+            'Tag "noeud;voie" de la source choisie
+            NodeIDAxeTrig = Val(Split(Cbo_TriggerSource.Tag(Config.TriggerSourceIndex), ";")(0))
+            PCChannelTrigNbr = Val(Split(Cbo_TriggerSource.Tag(Config.TriggerSourceIndex), ";")(1))
+            DriveChannelTrigNbr = Channel(PCChannelTrigNbr - 1).DeviceChannelNumber
+        End If
+
+        MAJ_FacteurEchelle()
+        MAJ_PositionLignesDeclenchement()
+        MAJ_PositionLabelsCurseurs()
+    End Sub
 
 #End Region
 

@@ -409,16 +409,240 @@ Partial Public Class FrmOscillo
         End Try
 
     End Sub
+    'Lecture d'un objet du drive par le serveur, décodé selon son type (Value garde sa valeur si la lecture échoue)
+    'Retour : 1 Ok, 2 serveur occupé, 3 erreur
+    Public Function ReadDriveParameter(ByVal NodeID As Short, ByVal Index As String, ByVal SubIndex As String, ByVal Type As DataTypes, ByRef Value As Object, Optional ByVal TimeOut As Short = 1) As Integer
+
+        Dim Donnees() As Byte = Nothing
+
+        Try
+            ReadDriveParameter = myService.Fct_ReadPort(MyClientNumber, NodeID, Index, SubIndex, Donnees, TimeOut)
+            If ReadDriveParameter <> 1 Then Exit Function
+            If Donnees Is Nothing Then ReDim Donnees(-1)
+
+            Select Case Type
+                Case DataTypes.VisibleString
+                    Value = System.Text.Encoding.ASCII.GetString(Donnees).TrimEnd(Chr(0))
+                    Exit Function
+                Case DataTypes.OctetString
+                    Value = Donnees
+                    Exit Function
+            End Select
+
+            'Les entiers arrivent en little-endian, complétés par des zéros jusqu'à 4 octets
+            If UBound(Donnees) < 3 Then ReDim Preserve Donnees(3)
+            Select Case Type
+                Case DataTypes.Integer8
+                    Value = CSByte(If(Donnees(0) > 127, CInt(Donnees(0)) - 256, CInt(Donnees(0))))
+                Case DataTypes.Integer16
+                    Value = BitConverter.ToInt16(Donnees, 0)
+                Case DataTypes.Integer32
+                    Value = BitConverter.ToInt32(Donnees, 0)
+                Case DataTypes.Unsigned8
+                    Value = Donnees(0)
+                Case DataTypes.Unsigned16
+                    Value = BitConverter.ToUInt16(Donnees, 0)
+                Case DataTypes.Unsigned32
+                    Value = BitConverter.ToUInt32(Donnees, 0)
+            End Select
+
+        Catch ex As Exception
+            MessageToLogFile("Erreur dans la procédure ReadDriveParameter du module FrmOscillo (" & Index & ":" & SubIndex & ")")
+            ReadDriveParameter = 3
+        End Try
+
+    End Function
+    'Ecriture d'un objet du drive par le serveur, codé selon son type
+    Public Function WriteDriveParameter(ByVal NodeID As Short, ByVal Index As String, ByVal SubIndex As String, ByVal Type As DataTypes, ByVal Value As Object, Optional ByVal TimeOut As Short = 1) As Integer
+
+        Dim Donnees() As Byte
+
+        Try
+            Select Case Type
+                Case DataTypes.Integer8
+                    Donnees = New Byte() {CByte(CInt(Value) And &HFF)}
+                Case DataTypes.Unsigned8
+                    Donnees = New Byte() {CByte(Value)}
+                Case DataTypes.Integer16
+                    Donnees = BitConverter.GetBytes(CShort(Value))
+                Case DataTypes.Unsigned16
+                    Donnees = BitConverter.GetBytes(CUShort(Value))
+                Case DataTypes.Integer32
+                    Donnees = BitConverter.GetBytes(CInt(Value))
+                Case DataTypes.Unsigned32
+                    Donnees = BitConverter.GetBytes(CUInt(Value))
+                Case DataTypes.VisibleString
+                    Donnees = System.Text.Encoding.ASCII.GetBytes(CStr(Value))
+                Case Else
+                    Donnees = Value
+            End Select
+
+            WriteDriveParameter = myService.Fct_WritePort(MyClientNumber, NodeID, Index, SubIndex, Donnees, TimeOut)
+
+        Catch ex As Exception
+            MessageToLogFile("Erreur dans la procédure WriteDriveParameter du module FrmOscillo (" & Index & ":" & SubIndex & ")")
+            WriteDriveParameter = 3
+        End Try
+
+    End Function
+    'Recherche des drives : noeuds du projet (ConnectedDevicesInProject) ou de My.Settings.NodeIDToCheck (noeud 1 si vide)
+    Public Sub ConnectToDevices()
+
+        Dim Noeuds As String
+        Dim V As Object
+        Dim Appareil As DeviceStruct
+
+        Try
+            ReDim DeviceList(-1)
+            AtLeastOneDriveConnected = False
+
+            If ProjectMode And ConnectedDevicesInProject <> "" Then
+                Noeuds = ConnectedDevicesInProject
+            Else
+                Noeuds = My.Settings.NodeIDToCheck
+            End If
+            If Trim(Noeuds) = "" Then Noeuds = "1"
+
+            For Each Element As String In Noeuds.Split(New Char() {";"c, ","c, " "c}, StringSplitOptions.RemoveEmptyEntries)
+                Appareil = Nothing
+                Appareil.NodeID = CShort(Val(Element))
+                'Seul un drive qui a un scope répond à 5801
+                V = 0UI
+                If ReadDriveParameter(Appareil.NodeID, ScopeInfosIndex, ScopeMinimumSamplingTimeSubIndex, DataTypes.Unsigned32, V, 1) = 1 Then
+                    Appareil.MinimumSamplingTime = V / 1000
+                    V = 0
+                    ReadDriveParameter(Appareil.NodeID, ScopeInfosIndex, ScopeBufferLenSubIndex, DataTypes.Unsigned16, V, 1)
+                    Appareil.BufferLen = V
+                    V = 0
+                    ReadDriveParameter(Appareil.NodeID, ScopeInfosIndex, ScopeMultiAxisSubIndex, DataTypes.Unsigned8, V, 1)
+                    Appareil.MultiAxisDevice = (V <> 0)
+                    V = "Node " & Appareil.NodeID
+                    ReadDriveParameter(Appareil.NodeID, "1008", "00", DataTypes.VisibleString, V, 1)
+                    Appareil.DeviceName = V
+                    V = 0UI
+                    ReadDriveParameter(Appareil.NodeID, "1018", "04", DataTypes.Unsigned32, V, 1)
+                    Appareil.SerialNumber = V
+
+                    ReDim Preserve DeviceList(UBound(DeviceList) + 1)
+                    DeviceList(UBound(DeviceList)) = Appareil
+                    MessageToLogFile("Drive trouvé : noeud " & Appareil.NodeID & " (" & Appareil.DeviceName & ")")
+                End If
+            Next
+
+            AtLeastOneDriveConnected = (UBound(DeviceList) >= 0)
+            If AtLeastOneDriveConnected Then
+                Toolstrip_ConnectionStatus.Text = "Connected: " & (UBound(DeviceList) + 1) & " device(s)"
+            Else
+                Toolstrip_ConnectionStatus.Text = "No device found"
+            End If
+
+        Catch ex As Exception
+            MessageToLogFile("Erreur dans la procédure ConnectToDevices du module FrmOscillo")
+        End Try
+
+    End Sub
+    Public Sub DisconnectFromDevices()
+
+        TimTrigger.Enabled = False
+        TimAffichage.Enabled = False
+        TriggeringAbort = TriggeringInProgress
+        BufferReadingAbort = BufferReadingInProgress
+
+        Try
+            If ConnectedOnServer Then
+                'retrait de ce client de la liste des clients du service
+                myService.Fct_RemoveClientReference(MyClientNumber)
+                myChannelFactory.Abort()
+            End If
+        Catch ex As Exception
+            MessageToLogFile("Erreur dans la procédure DisconnectFromDevices du module FrmOscillo")
+        End Try
+
+        ConnectedOnServer = False
+        AtLeastOneDriveConnected = False
+        ReDim DeviceList(-1)
+        Toolstrip_ConnectionStatus.Text = "Disconnected"
+
+    End Sub
+    'Lecture de la configuration du scope des drives : signaux des voies, trigger, base de temps
+    Public Sub ReadDevicesParameters()
+
+        Dim V As Object
+        Dim I As Integer = 0, N As Integer
+        Dim Mapping As UInteger
+
+        Try
+            For Each Appareil As DeviceStruct In DeviceList
+                For N = 1 To ScopeChannelsPerDrive
+                    V = 0UI
+                    If I <= 7 AndAlso ReadDriveParameter(Appareil.NodeID, ScopeMappingIndex, N.ToString("00"), DataTypes.Unsigned32, V, 1) = 1 AndAlso V <> 0 Then
+                        Mapping = V
+                        With Channel(I)
+                            .DeviceName = Appareil.DeviceName
+                            .DeviceNodeID = Appareil.NodeID
+                            .DeviceSerialNumber = Appareil.SerialNumber
+                            .DeviceChannelNumber = N
+                            .SignalIndex = Mapping >> 16
+                            .SignalSubIndex = (Mapping >> 8) And &HFF
+                            .SignalLength = Mapping And &HFF
+                            'Le mapping ne donne que la longueur : signal signé de cette taille
+                            .SignalType = If(.SignalLength = 8, "0x0002", If(.SignalLength = 16, "0x0003", "0x0004"))
+                            .SignalName = "0x" & Hex(.SignalIndex).PadLeft(4, "0"c) & "/" & Hex(.SignalSubIndex).PadLeft(2, "0"c)
+                            .MinimumSamplingTime = Appareil.MinimumSamplingTime
+                            .BufferLen = Appareil.BufferLen
+                            .Selected = True
+                            TabTxtSignalOnCH(I).Text = .SignalName & " on " & .DeviceName
+                            TabTxtSignalOnCH(I).ForeColor = .DisplayParameters.Color
+                        End With
+                        I += 1
+                    End If
+                Next
+            Next
+
+            'Source du trigger : voie du scope du drive de trigger (le premier drive par défaut)
+            If UBound(DeviceList) >= 0 Then
+                If Array.FindIndex(DeviceList, Function(D) D.NodeID = NodeIDAxeTrig) < 0 Then NodeIDAxeTrig = DeviceList(0).NodeID
+                V = CByte(1)
+                ReadDriveParameter(NodeIDAxeTrig, ScopeTriggerSourceIndex, ScopeTriggerSourceSubIndex, DataTypes.Unsigned8, V, 1)
+                DriveChannelTrigNbr = V
+                PCChannelTrigNbr = 1
+                For I = 0 To 7
+                    If Channel(I).Selected And Channel(I).DeviceNodeID = NodeIDAxeTrig And Channel(I).DeviceChannelNumber = DriveChannelTrigNbr Then
+                        PCChannelTrigNbr = I + 1
+                    End If
+                Next
+            End If
+
+            ReadDevicesTriggerConfiguration()
+            ReadDevicesTimeBaseConfiguration()
+            UpdateTriggerSources()
+            SelectTriggerSourceItem()
+
+        Catch ex As Exception
+            MessageToLogFile("Erreur dans la procédure ReadDevicesParameters du module FrmOscillo")
+        End Try
+
+    End Sub
+    'Sélectionne dans Cbo_TriggerSource l'élément de la voie PC de trigger (Tag "noeud;voie")
+    Private Sub SelectTriggerSourceItem()
+        For J As Integer = 0 To Cbo_TriggerSource.Items.Count - 1
+            If Split(Cbo_TriggerSource.Tag(J), ";")(1) = PCChannelTrigNbr.ToString Then
+                NoEvent = True
+                Cbo_TriggerSource.SelectedIndex = J
+                NoEvent = False
+            End If
+        Next
+    End Sub
     Private Sub RefreshCursorLabelBGColor()
 
         Lbl_TrigPosX.BackColor = Screen.BackColor
-        Lbl_TrigPosX.BackColor = Screen.BackColor
+        Lbl_TrigPosY.BackColor = Screen.BackColor
         Lbl_ChannelTrigValue.BackColor = Screen.BackColor
         Lbl_CursorT1.BackColor = Screen.BackColor
         Lbl_CursorT2.BackColor = Screen.BackColor
 
     End Sub
-    Private Sub Btn_FichierLog_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Btn_FichierLog_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Btn_FichierLog.Click
 
         Dim PrSample As New System.Diagnostics.Process
         ' If the log file is missing, nothing happens. Otherwise the shell opens it with the

@@ -12,6 +12,16 @@ Partial Public Class FrmOscillo
     ''' </summary>
     Public Delegate Sub SetMessageInfosCallback(ByVal text As String, ByVal Couleur As Color)
 
+    Public Sub MessageInfos(ByVal Text As String, ByVal Couleur As Color)
+        'BeginInvoke : un thread de service ne reste pas bloqué sur le thread de la fiche
+        If Me.InvokeRequired Then
+            Me.BeginInvoke(New SetMessageInfosCallback(AddressOf MessageInfos), New Object() {Text, Couleur})
+        Else
+            ToolStripStatusLabel1.ForeColor = Couleur
+            ToolStripStatusLabel1.Text = Text
+        End If
+    End Sub
+
 #End Region
 
 #Region "ProgressBar management"
@@ -20,6 +30,18 @@ Partial Public Class FrmOscillo
     ''' counts, not a count already done.
     ''' </summary>
     Public Delegate Sub SetProgressBarCallback(ByVal NbOctetsTotal As Integer, ByVal NbOctetsRestants As Integer)
+
+    Public Sub UpdateProgressBar(ByVal NbOctetsTotal As Integer, ByVal NbOctetsRestants As Integer)
+        If Me.InvokeRequired Then
+            Me.BeginInvoke(New SetProgressBarCallback(AddressOf UpdateProgressBar), New Object() {NbOctetsTotal, NbOctetsRestants})
+        ElseIf NbOctetsTotal <= 0 Then
+            '(0, 0) : pas de transfert en cours
+            ToolStripProgressBar1.Value = 0
+        Else
+            ToolStripProgressBar1.Maximum = NbOctetsTotal
+            ToolStripProgressBar1.Value = Math.Max(0, Math.Min(NbOctetsTotal, NbOctetsTotal - NbOctetsRestants))
+        End If
+    End Sub
 
 #End Region
 

@@ -208,6 +208,8 @@ Module GlobalVariable
         Dim SignalName As String
         Dim SignalLength As Integer
         Dim SignalRange As String
+        Dim SignalType As String
+        Dim SignalUnit As String
 
     End Structure
 
@@ -241,6 +243,28 @@ Module GlobalVariable
     ''' Eleven entries, indices 0 to 10.
     ''' </summary>
     Public TabNotification(10) As MemoNotificationType
+#End Region
+
+#Region "Connection to the server and the devices"
+    'Dossier de données commun (sans \DriveStudio), trouvé au chargement de FrmOscillo
+    Public AllUsersDataPath As String = ""
+    Public myChannelFactory As System.ServiceModel.ChannelFactory(Of DriveInterface.IDriveService)
+    Public myService As DriveInterface.IDriveService
+    Public MyClientNumber As Short
+    Public ConnectedOnServer As Boolean = False
+    Public AtLeastOneDriveConnected As Boolean = False
+    Structure DeviceStruct
+        Dim NodeID As Short
+        Dim DeviceName As String
+        Dim SerialNumber As UInteger
+        Dim MultiAxisDevice As Boolean
+        Dim MinimumSamplingTime As Double      'Période d'échantillonnage minimale (unité de TimeBase)
+        Dim BufferLen As Integer                'Nombre d'échantillons par voie du scope
+    End Structure
+    ''' <summary>
+    ''' Drives found by ConnectToDevices; empty (upper bound -1) when none.
+    ''' </summary>
+    Public DeviceList(-1) As DeviceStruct
 #End Region
 
 End Module
