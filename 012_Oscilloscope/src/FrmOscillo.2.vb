@@ -418,8 +418,8 @@ Partial Public Class FrmOscillo
         Try
             For Each DataRecord As String In File.ReadAllLines(FilePath)
                 Pos = InStr(DataRecord, ": ")
-                If Left(DataRecord, 1) = ";" Or Pos = 0 Then Continue For
-                Tag = Trim(Left(DataRecord, Pos - 1))
+                If DataRecord.StartsWith(";") Or Pos = 0 Then Continue For
+                Tag = Trim(Mid(DataRecord, 1, Pos - 1))
                 Valeur = Mid(DataRecord, Pos + 2)
                 Nombre = Val(Replace(Valeur, ",", "."))
 
@@ -522,7 +522,7 @@ Partial Public Class FrmOscillo
         CurrentConfiguration.TriggerTypeIndex = Cbo_TriggerType.SelectedIndex
         CurrentConfiguration.TriggerMask = ""
         For I As Integer = 15 To 0 Step -1
-            CurrentConfiguration.TriggerMask &= Left(TabLblTriggerBitMask(I).Text & "0", 1)
+            CurrentConfiguration.TriggerMask &= Mid(TabLblTriggerBitMask(I).Text & "0", 1, 1)
         Next
         CurrentConfiguration.TimeBaseIndex = Cbo_TimeBase.SelectedIndex
     End Sub
@@ -553,7 +553,7 @@ Partial Public Class FrmOscillo
                 Voie = 0
             ElseIf Pos > 0 And UBound(FileConfigurationContent) >= 0 Then
                 With FileConfigurationContent(UBound(FileConfigurationContent))
-                    Select Case Left(Ligne, Pos - 1)
+                    Select Case Mid(Ligne, 1, Pos - 1)
                         Case "TriggerSourceIndex" : .TriggerSourceIndex = Val(Mid(Ligne, Pos + 1))
                         Case "TriggerLevel" : .TriggerLevel = Val(Mid(Ligne, Pos + 1))
                         Case "TriggerDelay" : .TriggerDelay = Val(Mid(Ligne, Pos + 1))
