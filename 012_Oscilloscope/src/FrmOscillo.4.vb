@@ -195,8 +195,9 @@ Partial Public Class FrmOscillo
     Public Sub MAJ_PositionLabelsCurseurs()
         Try
             Lbl_TrigPosX.Left = Chart1.ChartAreas(0).AxisX.ValueToPixelPosition(PositionXDeclenchement()) - Lbl_TrigPosX.Width / 2
-            Lbl_ColoredTrigPosY.Top = Chart1.ChartAreas(0).AxisY.ValueToPixelPosition(PositionYDeclenchement()) - Lbl_ColoredTrigPosY.Height / 2
-            Lbl_TrigPosY.Top = Lbl_ColoredTrigPosY.Top
+            Dim Y As Double = Chart1.ChartAreas(0).AxisY.ValueToPixelPosition(PositionYDeclenchement())
+            Lbl_ColoredTrigPosY.Top = Y - Lbl_ColoredTrigPosY.Height / 2
+            Lbl_TrigPosY.Top = Y - Lbl_TrigPosY.Height / 2
         Catch ex As Exception
             MessageToLogFile("Erreur dans la procédure MAJ_PositionLabelsCurseurs du module FrmOscillo")
         End Try

@@ -176,6 +176,10 @@ Partial Public Class FrmOscillo
             TabTxtMaskCH = {Txt_MasqueCH1, Txt_MasqueCH2, Txt_MasqueCH3, Txt_MasqueCH4, Txt_MasqueCH5, Txt_MasqueCH6, Txt_MasqueCH7, Txt_MasqueCH8}
             TabLblTriggerBitMask = {Lbl_BitMask0, Lbl_BitMask1, Lbl_BitMask2, Lbl_BitMask3, Lbl_BitMask4, Lbl_BitMask5, Lbl_BitMask6, Lbl_BitMask7, Lbl_BitMask8, Lbl_BitMask9, Lbl_BitMask10, Lbl_BitMask11, Lbl_BitMask12, Lbl_BitMask13, Lbl_BitMask14, Lbl_BitMask15}
             TabLblTriggerBitMaskLegend = {Lbl_LegendMask0, Lbl_LegendMask1, Lbl_LegendMask2, Lbl_LegendMask3, Lbl_LegendMask4, Lbl_LegendMask5, Lbl_LegendMask6, Lbl_LegendMask7, Lbl_LegendMask8, Lbl_LegendMask9, Lbl_LegendMask10, Lbl_LegendMask11, Lbl_LegendMask12, Lbl_LegendMask13, Lbl_LegendMask14, Lbl_LegendMask15}
+            For J As Integer = 0 To 3
+                If TabCboMeasureType(J).Items.Count = 0 Then TabCboMeasureType(J).Items.AddRange(New Object() {"Minimum", "Maximum", "Peak to peak", "Average", "RMS"})
+                If TabCboChannelSelect(J).Items.Count = 0 Then TabCboChannelSelect(J).Items.AddRange(New Object() {"CH1", "CH2", "CH3", "CH4", "CH5", "CH6", "CH7", "CH8"})
+            Next
             TabShpCH = {Shp_StateCH1, Shp_StateCH2, Shp_StateCH3, Shp_StateCH4, Shp_StateCH5, Shp_StateCH6, Shp_StateCH7, Shp_StateCH8}
 
             'Bases de temps dans l'ordre de Cbo_TimeBase (µs par division)
