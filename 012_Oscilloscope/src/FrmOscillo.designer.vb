@@ -3269,7 +3269,6 @@ Partial Class FrmOscillo
         Me.Rtb_AdditionalTitleOnPrint.Name = "Rtb_AdditionalTitleOnPrint"
         Me.Rtb_AdditionalTitleOnPrint.Size = New System.Drawing.Size(341, 40)
         Me.Rtb_AdditionalTitleOnPrint.TabIndex = 0
-        Me.Rtb_AdditionalTitleOnPrint.Text = "< add a title >"
         '
         'Rtb_AdditionalCommentOnPrint
         '
@@ -3278,7 +3277,6 @@ Partial Class FrmOscillo
         Me.Rtb_AdditionalCommentOnPrint.Name = "Rtb_AdditionalCommentOnPrint"
         Me.Rtb_AdditionalCommentOnPrint.Size = New System.Drawing.Size(341, 80)
         Me.Rtb_AdditionalCommentOnPrint.TabIndex = 1
-        Me.Rtb_AdditionalCommentOnPrint.Text = "< add a comment >"
         '
         'Chk_PrintMeasureData
         '

@@ -197,8 +197,8 @@ Partial Public Class FrmOscillo
                 If Valeur <> "" Then AllUsersDataPath = Replace(Valeur, "\\", "\")
             Catch
             End Try
-            If AllUsersDataPath = "" Then AllUsersDataPath = Environment.GetEnvironmentVariable("ProgramData")
-            If AllUsersDataPath.EndsWith("\") Then AllUsersDataPath = Mid(AllUsersDataPath, 1, Len(AllUsersDataPath) - 1)
+            If AllUsersDataPath = "" Then AllUsersDataPath = Environment.GetEnvironmentVariable("ProgramData") & ""
+            If Strings.Right(AllUsersDataPath, 1) = "\" Then AllUsersDataPath = Mid(AllUsersDataPath, 1, Len(AllUsersDataPath) - 1)
 
             'Réglages de la dernière session
             Dim Couleurs() As Color = {My.Settings.CH1_Color, My.Settings.CH2_Color, My.Settings.CH3_Color, My.Settings.CH4_Color, My.Settings.CH5_Color, My.Settings.CH6_Color, My.Settings.CH7_Color, My.Settings.CH8_Color}
