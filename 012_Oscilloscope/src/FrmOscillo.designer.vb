@@ -91,6 +91,11 @@ Partial Class FrmOscillo
         Me.Lbl_ChannelTrigValue = New System.Windows.Forms.Label()
         Me.Lbl_CursorT1 = New System.Windows.Forms.Label()
         Me.Lbl_CursorT2 = New System.Windows.Forms.Label()
+        Me.Btn_StartAutorange = New System.Windows.Forms.Button()
+        Me.Btn_ResetOffsets = New System.Windows.Forms.Button()
+        Me.Btn_StartAutora = New System.Windows.Forms.Button()
+        Me.Btn_ResetOff = New System.Windows.Forms.Button()
+        Me.Btn_SetRangeToDefa = New System.Windows.Forms.Button()
         Me.GroupBox1 = New System.Windows.Forms.GroupBox()
         Me.Label7 = New System.Windows.Forms.Label()
         Me.Label2 = New System.Windows.Forms.Label()
@@ -170,11 +175,6 @@ Partial Class FrmOscillo
         Me.Lbl_UnitCH8 = New System.Windows.Forms.Label()
         Me.Txt_OffsetCH8 = New System.Windows.Forms.TextBox()
         Me.Chk_InvertCH8 = New System.Windows.Forms.CheckBox()
-        Me.Btn_StartAutorange = New System.Windows.Forms.Button()
-        Me.Btn_ResetOffsets = New System.Windows.Forms.Button()
-        Me.Btn_StartAutora = New System.Windows.Forms.Button()
-        Me.Btn_ResetOff = New System.Windows.Forms.Button()
-        Me.Btn_SetRangeToDefa = New System.Windows.Forms.Button()
         Me.TabControl1 = New System.Windows.Forms.TabControl()
         Me.TabTimeBase = New System.Windows.Forms.TabPage()
         Me.TabMeasure = New System.Windows.Forms.TabPage()
@@ -581,14 +581,14 @@ Partial Class FrmOscillo
         Me.StatusStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ToolStripStatusLabel1, Me.Toolstrip_ConnectionStatus, Me.ToolStripProgressBar1})
         Me.StatusStrip1.Location = New System.Drawing.Point(0, 672)
         Me.StatusStrip1.Name = "StatusStrip1"
-        Me.StatusStrip1.Size = New System.Drawing.Size(1129, 22)
+        Me.StatusStrip1.Size = New System.Drawing.Size(911, 22)
         Me.StatusStrip1.TabIndex = 4
         Me.StatusStrip1.Text = "StatusStrip1"
         '
         'ToolStripStatusLabel1
         '
         Me.ToolStripStatusLabel1.Name = "ToolStripStatusLabel1"
-        Me.ToolStripStatusLabel1.Size = New System.Drawing.Size(862, 17)
+        Me.ToolStripStatusLabel1.Size = New System.Drawing.Size(644, 17)
         Me.ToolStripStatusLabel1.Spring = True
         Me.ToolStripStatusLabel1.Text = "Ready"
         Me.ToolStripStatusLabel1.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
@@ -674,10 +674,12 @@ Partial Class FrmOscillo
         'Chart1
         '
         ChartArea1.AxisX.Interval = 500.0R
+        ChartArea1.AxisX.LabelStyle.Enabled = False
         ChartArea1.AxisX.MajorGrid.LineColor = System.Drawing.Color.DimGray
         ChartArea1.AxisX.Maximum = 5000.0R
         ChartArea1.AxisX.Minimum = 0.0R
         ChartArea1.AxisY.Interval = 500.0R
+        ChartArea1.AxisY.LabelStyle.Enabled = False
         ChartArea1.AxisY.MajorGrid.LineColor = System.Drawing.Color.DimGray
         ChartArea1.AxisY.Maximum = 5000.0R
         ChartArea1.AxisY.Minimum = 0.0R
@@ -693,7 +695,7 @@ Partial Class FrmOscillo
         Me.Chart1.Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left Or System.Windows.Forms.AnchorStyles.Right
         Me.Chart1.Location = New System.Drawing.Point(3, 36)
         Me.Chart1.Name = "Chart1"
-        Me.Chart1.Size = New System.Drawing.Size(757, 410)
+        Me.Chart1.Size = New System.Drawing.Size(541, 410)
         Me.Chart1.TabIndex = 1
         Me.Chart1.Text = "Chart1"
         Series1.ChartArea = "ChartArea1"
@@ -772,7 +774,7 @@ Partial Class FrmOscillo
         Me.Lbl_TrigPosX.BackColor = System.Drawing.Color.White
         Me.Lbl_TrigPosX.Cursor = System.Windows.Forms.Cursors.SizeWE
         Me.Lbl_TrigPosX.ForeColor = System.Drawing.Color.Red
-        Me.Lbl_TrigPosX.Location = New System.Drawing.Point(370, 0)
+        Me.Lbl_TrigPosX.Location = New System.Drawing.Point(264, 0)
         Me.Lbl_TrigPosX.Name = "Lbl_TrigPosX"
         Me.Lbl_TrigPosX.Size = New System.Drawing.Size(14, 14)
         Me.Lbl_TrigPosX.TabIndex = 0
@@ -834,6 +836,54 @@ Partial Class FrmOscillo
         Me.Lbl_CursorT2.TabIndex = 5
         Me.Lbl_CursorT2.Text = "T2"
         Me.Lbl_CursorT2.Visible = False
+        '
+        'Btn_StartAutorange
+        '
+        Me.Btn_StartAutorange.Location = New System.Drawing.Point(204, 5)
+        Me.Btn_StartAutorange.Name = "Btn_StartAutorange"
+        Me.Btn_StartAutorange.Size = New System.Drawing.Size(90, 25)
+        Me.Btn_StartAutorange.TabIndex = 5
+        Me.Btn_StartAutorange.Text = "Autorange"
+        Me.Btn_StartAutorange.UseVisualStyleBackColor = True
+        '
+        'Btn_ResetOffsets
+        '
+        Me.Btn_ResetOffsets.Location = New System.Drawing.Point(298, 5)
+        Me.Btn_ResetOffsets.Name = "Btn_ResetOffsets"
+        Me.Btn_ResetOffsets.Size = New System.Drawing.Size(90, 25)
+        Me.Btn_ResetOffsets.TabIndex = 6
+        Me.Btn_ResetOffsets.Text = "Reset offsets"
+        Me.Btn_ResetOffsets.UseVisualStyleBackColor = True
+        '
+        'Btn_StartAutora
+        '
+        Me.Btn_StartAutora.Location = New System.Drawing.Point(204, 5)
+        Me.Btn_StartAutora.Name = "Btn_StartAutora"
+        Me.Btn_StartAutora.Size = New System.Drawing.Size(90, 25)
+        Me.Btn_StartAutora.TabIndex = 7
+        Me.Btn_StartAutora.Text = "Autorange"
+        Me.Btn_StartAutora.UseVisualStyleBackColor = True
+        Me.Btn_StartAutora.Visible = False
+        '
+        'Btn_ResetOff
+        '
+        Me.Btn_ResetOff.Location = New System.Drawing.Point(298, 5)
+        Me.Btn_ResetOff.Name = "Btn_ResetOff"
+        Me.Btn_ResetOff.Size = New System.Drawing.Size(90, 25)
+        Me.Btn_ResetOff.TabIndex = 8
+        Me.Btn_ResetOff.Text = "Reset offsets"
+        Me.Btn_ResetOff.UseVisualStyleBackColor = True
+        Me.Btn_ResetOff.Visible = False
+        '
+        'Btn_SetRangeToDefa
+        '
+        Me.Btn_SetRangeToDefa.Location = New System.Drawing.Point(204, 5)
+        Me.Btn_SetRangeToDefa.Name = "Btn_SetRangeToDefa"
+        Me.Btn_SetRangeToDefa.Size = New System.Drawing.Size(90, 25)
+        Me.Btn_SetRangeToDefa.TabIndex = 9
+        Me.Btn_SetRangeToDefa.Text = "Default ranges"
+        Me.Btn_SetRangeToDefa.UseVisualStyleBackColor = True
+        Me.Btn_SetRangeToDefa.Visible = False
         '
         'GroupBox1
         '
@@ -915,15 +965,10 @@ Partial Class FrmOscillo
         Me.GroupBox1.Controls.Add(Me.Lbl_UnitCH8)
         Me.GroupBox1.Controls.Add(Me.Txt_OffsetCH8)
         Me.GroupBox1.Controls.Add(Me.Chk_InvertCH8)
-        Me.GroupBox1.Controls.Add(Me.Btn_StartAutorange)
-        Me.GroupBox1.Controls.Add(Me.Btn_ResetOffsets)
-        Me.GroupBox1.Controls.Add(Me.Btn_StartAutora)
-        Me.GroupBox1.Controls.Add(Me.Btn_ResetOff)
-        Me.GroupBox1.Controls.Add(Me.Btn_SetRangeToDefa)
         Me.GroupBox1.Anchor = System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left Or System.Windows.Forms.AnchorStyles.Right
         Me.GroupBox1.Location = New System.Drawing.Point(3, 452)
         Me.GroupBox1.Name = "GroupBox1"
-        Me.GroupBox1.Size = New System.Drawing.Size(757, 217)
+        Me.GroupBox1.Size = New System.Drawing.Size(541, 217)
         Me.GroupBox1.TabIndex = 2
         Me.GroupBox1.TabStop = False
         Me.GroupBox1.Text = "Channels"
@@ -940,7 +985,7 @@ Partial Class FrmOscillo
         'Label2
         '
         Me.Label2.AutoSize = True
-        Me.Label2.Location = New System.Drawing.Point(42, 16)
+        Me.Label2.Location = New System.Drawing.Point(36, 16)
         Me.Label2.Name = "Label2"
         Me.Label2.Size = New System.Drawing.Size(40, 13)
         Me.Label2.TabIndex = 1
@@ -948,8 +993,9 @@ Partial Class FrmOscillo
         '
         'Label3
         '
+        Me.Label3.Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right
         Me.Label3.AutoSize = True
-        Me.Label3.Location = New System.Drawing.Point(372, 16)
+        Me.Label3.Location = New System.Drawing.Point(286, 16)
         Me.Label3.Name = "Label3"
         Me.Label3.Size = New System.Drawing.Size(40, 13)
         Me.Label3.TabIndex = 2
@@ -957,8 +1003,9 @@ Partial Class FrmOscillo
         '
         'Label4
         '
+        Me.Label4.Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right
         Me.Label4.AutoSize = True
-        Me.Label4.Location = New System.Drawing.Point(428, 16)
+        Me.Label4.Location = New System.Drawing.Point(322, 16)
         Me.Label4.Name = "Label4"
         Me.Label4.Size = New System.Drawing.Size(34, 13)
         Me.Label4.TabIndex = 3
@@ -966,8 +1013,9 @@ Partial Class FrmOscillo
         '
         'Label5
         '
+        Me.Label5.Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right
         Me.Label5.AutoSize = True
-        Me.Label5.Location = New System.Drawing.Point(578, 16)
+        Me.Label5.Location = New System.Drawing.Point(464, 16)
         Me.Label5.Name = "Label5"
         Me.Label5.Size = New System.Drawing.Size(40, 13)
         Me.Label5.TabIndex = 4
@@ -975,12 +1023,13 @@ Partial Class FrmOscillo
         '
         'Label6
         '
+        Me.Label6.Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right
         Me.Label6.AutoSize = True
-        Me.Label6.Location = New System.Drawing.Point(640, 16)
+        Me.Label6.Location = New System.Drawing.Point(508, 16)
         Me.Label6.Name = "Label6"
-        Me.Label6.Size = New System.Drawing.Size(40, 13)
+        Me.Label6.Size = New System.Drawing.Size(28, 13)
         Me.Label6.TabIndex = 5
-        Me.Label6.Text = "Invert"
+        Me.Label6.Text = "Inv."
         '
         'Lbl_CH1
         '
@@ -993,29 +1042,32 @@ Partial Class FrmOscillo
         '
         'Txt_SignalOnCH1
         '
+        Me.Txt_SignalOnCH1.Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left Or System.Windows.Forms.AnchorStyles.Right
         Me.Txt_SignalOnCH1.BackColor = System.Drawing.SystemColors.Window
         Me.Txt_SignalOnCH1.ContextMenuStrip = Me.ContextMenuStrip4
         Me.Txt_SignalOnCH1.Cursor = System.Windows.Forms.Cursors.Hand
         Me.Txt_SignalOnCH1.ForeColor = System.Drawing.Color.Gray
-        Me.Txt_SignalOnCH1.Location = New System.Drawing.Point(42, 32)
+        Me.Txt_SignalOnCH1.Location = New System.Drawing.Point(36, 32)
         Me.Txt_SignalOnCH1.Name = "Txt_SignalOnCH1"
         Me.Txt_SignalOnCH1.ReadOnly = True
-        Me.Txt_SignalOnCH1.Size = New System.Drawing.Size(326, 20)
+        Me.Txt_SignalOnCH1.Size = New System.Drawing.Size(246, 20)
         Me.Txt_SignalOnCH1.TabIndex = 7
         Me.Txt_SignalOnCH1.Text = "--> Click left to select a signal / Click right to set to Off"
         '
         'Btn_CH1_Color
         '
+        Me.Btn_CH1_Color.Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right
         Me.Btn_CH1_Color.BackColor = System.Drawing.Color.Fuchsia
-        Me.Btn_CH1_Color.Location = New System.Drawing.Point(374, 32)
+        Me.Btn_CH1_Color.Location = New System.Drawing.Point(286, 32)
         Me.Btn_CH1_Color.Name = "Btn_CH1_Color"
-        Me.Btn_CH1_Color.Size = New System.Drawing.Size(40, 20)
+        Me.Btn_CH1_Color.Size = New System.Drawing.Size(30, 20)
         Me.Btn_CH1_Color.TabIndex = 8
         Me.Btn_CH1_Color.UseVisualStyleBackColor = False
         '
         'Btn_DiminuerRangeCH1
         '
-        Me.Btn_DiminuerRangeCH1.Location = New System.Drawing.Point(420, 32)
+        Me.Btn_DiminuerRangeCH1.Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right
+        Me.Btn_DiminuerRangeCH1.Location = New System.Drawing.Point(322, 32)
         Me.Btn_DiminuerRangeCH1.Name = "Btn_DiminuerRangeCH1"
         Me.Btn_DiminuerRangeCH1.Size = New System.Drawing.Size(20, 20)
         Me.Btn_DiminuerRangeCH1.TabIndex = 9
@@ -1024,15 +1076,17 @@ Partial Class FrmOscillo
         '
         'Txt_RangeCH1
         '
-        Me.Txt_RangeCH1.Location = New System.Drawing.Point(442, 32)
+        Me.Txt_RangeCH1.Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right
+        Me.Txt_RangeCH1.Location = New System.Drawing.Point(344, 32)
         Me.Txt_RangeCH1.Name = "Txt_RangeCH1"
-        Me.Txt_RangeCH1.Size = New System.Drawing.Size(64, 20)
+        Me.Txt_RangeCH1.Size = New System.Drawing.Size(50, 20)
         Me.Txt_RangeCH1.TabIndex = 10
         Me.Txt_RangeCH1.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
         'Btn_AugmenterRangeCH1
         '
-        Me.Btn_AugmenterRangeCH1.Location = New System.Drawing.Point(508, 32)
+        Me.Btn_AugmenterRangeCH1.Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right
+        Me.Btn_AugmenterRangeCH1.Location = New System.Drawing.Point(396, 32)
         Me.Btn_AugmenterRangeCH1.Name = "Btn_AugmenterRangeCH1"
         Me.Btn_AugmenterRangeCH1.Size = New System.Drawing.Size(20, 20)
         Me.Btn_AugmenterRangeCH1.TabIndex = 11
@@ -1041,25 +1095,28 @@ Partial Class FrmOscillo
         '
         'Lbl_UnitCH1
         '
-        Me.Lbl_UnitCH1.Location = New System.Drawing.Point(530, 35)
+        Me.Lbl_UnitCH1.Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right
+        Me.Lbl_UnitCH1.Location = New System.Drawing.Point(418, 35)
         Me.Lbl_UnitCH1.Name = "Lbl_UnitCH1"
-        Me.Lbl_UnitCH1.Size = New System.Drawing.Size(46, 13)
+        Me.Lbl_UnitCH1.Size = New System.Drawing.Size(44, 13)
         Me.Lbl_UnitCH1.TabIndex = 12
         Me.Lbl_UnitCH1.Text = "/div"
         '
         'Txt_OffsetCH1
         '
-        Me.Txt_OffsetCH1.Location = New System.Drawing.Point(578, 32)
+        Me.Txt_OffsetCH1.Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right
+        Me.Txt_OffsetCH1.Location = New System.Drawing.Point(464, 32)
         Me.Txt_OffsetCH1.Name = "Txt_OffsetCH1"
-        Me.Txt_OffsetCH1.Size = New System.Drawing.Size(56, 20)
+        Me.Txt_OffsetCH1.Size = New System.Drawing.Size(50, 20)
         Me.Txt_OffsetCH1.TabIndex = 13
         Me.Txt_OffsetCH1.Text = "0"
         Me.Txt_OffsetCH1.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
         'Chk_InvertCH1
         '
+        Me.Chk_InvertCH1.Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right
         Me.Chk_InvertCH1.AutoSize = True
-        Me.Chk_InvertCH1.Location = New System.Drawing.Point(650, 35)
+        Me.Chk_InvertCH1.Location = New System.Drawing.Point(520, 35)
         Me.Chk_InvertCH1.Name = "Chk_InvertCH1"
         Me.Chk_InvertCH1.Size = New System.Drawing.Size(15, 14)
         Me.Chk_InvertCH1.TabIndex = 14
@@ -1076,29 +1133,32 @@ Partial Class FrmOscillo
         '
         'Txt_SignalOnCH2
         '
+        Me.Txt_SignalOnCH2.Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left Or System.Windows.Forms.AnchorStyles.Right
         Me.Txt_SignalOnCH2.BackColor = System.Drawing.SystemColors.Window
         Me.Txt_SignalOnCH2.ContextMenuStrip = Me.ContextMenuStrip4
         Me.Txt_SignalOnCH2.Cursor = System.Windows.Forms.Cursors.Hand
         Me.Txt_SignalOnCH2.ForeColor = System.Drawing.Color.Gray
-        Me.Txt_SignalOnCH2.Location = New System.Drawing.Point(42, 54)
+        Me.Txt_SignalOnCH2.Location = New System.Drawing.Point(36, 54)
         Me.Txt_SignalOnCH2.Name = "Txt_SignalOnCH2"
         Me.Txt_SignalOnCH2.ReadOnly = True
-        Me.Txt_SignalOnCH2.Size = New System.Drawing.Size(326, 20)
+        Me.Txt_SignalOnCH2.Size = New System.Drawing.Size(246, 20)
         Me.Txt_SignalOnCH2.TabIndex = 16
         Me.Txt_SignalOnCH2.Text = "--> Click left to select a signal / Click right to set to Off"
         '
         'Btn_CH2_Color
         '
+        Me.Btn_CH2_Color.Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right
         Me.Btn_CH2_Color.BackColor = System.Drawing.Color.Green
-        Me.Btn_CH2_Color.Location = New System.Drawing.Point(374, 54)
+        Me.Btn_CH2_Color.Location = New System.Drawing.Point(286, 54)
         Me.Btn_CH2_Color.Name = "Btn_CH2_Color"
-        Me.Btn_CH2_Color.Size = New System.Drawing.Size(40, 20)
+        Me.Btn_CH2_Color.Size = New System.Drawing.Size(30, 20)
         Me.Btn_CH2_Color.TabIndex = 17
         Me.Btn_CH2_Color.UseVisualStyleBackColor = False
         '
         'Btn_DiminuerRangeCH2
         '
-        Me.Btn_DiminuerRangeCH2.Location = New System.Drawing.Point(420, 54)
+        Me.Btn_DiminuerRangeCH2.Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right
+        Me.Btn_DiminuerRangeCH2.Location = New System.Drawing.Point(322, 54)
         Me.Btn_DiminuerRangeCH2.Name = "Btn_DiminuerRangeCH2"
         Me.Btn_DiminuerRangeCH2.Size = New System.Drawing.Size(20, 20)
         Me.Btn_DiminuerRangeCH2.TabIndex = 18
@@ -1107,15 +1167,17 @@ Partial Class FrmOscillo
         '
         'Txt_RangeCH2
         '
-        Me.Txt_RangeCH2.Location = New System.Drawing.Point(442, 54)
+        Me.Txt_RangeCH2.Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right
+        Me.Txt_RangeCH2.Location = New System.Drawing.Point(344, 54)
         Me.Txt_RangeCH2.Name = "Txt_RangeCH2"
-        Me.Txt_RangeCH2.Size = New System.Drawing.Size(64, 20)
+        Me.Txt_RangeCH2.Size = New System.Drawing.Size(50, 20)
         Me.Txt_RangeCH2.TabIndex = 19
         Me.Txt_RangeCH2.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
         'Btn_AugmenterRangeCH2
         '
-        Me.Btn_AugmenterRangeCH2.Location = New System.Drawing.Point(508, 54)
+        Me.Btn_AugmenterRangeCH2.Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right
+        Me.Btn_AugmenterRangeCH2.Location = New System.Drawing.Point(396, 54)
         Me.Btn_AugmenterRangeCH2.Name = "Btn_AugmenterRangeCH2"
         Me.Btn_AugmenterRangeCH2.Size = New System.Drawing.Size(20, 20)
         Me.Btn_AugmenterRangeCH2.TabIndex = 20
@@ -1124,25 +1186,28 @@ Partial Class FrmOscillo
         '
         'Lbl_UnitCH2
         '
-        Me.Lbl_UnitCH2.Location = New System.Drawing.Point(530, 57)
+        Me.Lbl_UnitCH2.Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right
+        Me.Lbl_UnitCH2.Location = New System.Drawing.Point(418, 57)
         Me.Lbl_UnitCH2.Name = "Lbl_UnitCH2"
-        Me.Lbl_UnitCH2.Size = New System.Drawing.Size(46, 13)
+        Me.Lbl_UnitCH2.Size = New System.Drawing.Size(44, 13)
         Me.Lbl_UnitCH2.TabIndex = 21
         Me.Lbl_UnitCH2.Text = "/div"
         '
         'Txt_OffsetCH2
         '
-        Me.Txt_OffsetCH2.Location = New System.Drawing.Point(578, 54)
+        Me.Txt_OffsetCH2.Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right
+        Me.Txt_OffsetCH2.Location = New System.Drawing.Point(464, 54)
         Me.Txt_OffsetCH2.Name = "Txt_OffsetCH2"
-        Me.Txt_OffsetCH2.Size = New System.Drawing.Size(56, 20)
+        Me.Txt_OffsetCH2.Size = New System.Drawing.Size(50, 20)
         Me.Txt_OffsetCH2.TabIndex = 22
         Me.Txt_OffsetCH2.Text = "0"
         Me.Txt_OffsetCH2.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
         'Chk_InvertCH2
         '
+        Me.Chk_InvertCH2.Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right
         Me.Chk_InvertCH2.AutoSize = True
-        Me.Chk_InvertCH2.Location = New System.Drawing.Point(650, 57)
+        Me.Chk_InvertCH2.Location = New System.Drawing.Point(520, 57)
         Me.Chk_InvertCH2.Name = "Chk_InvertCH2"
         Me.Chk_InvertCH2.Size = New System.Drawing.Size(15, 14)
         Me.Chk_InvertCH2.TabIndex = 23
@@ -1159,29 +1224,32 @@ Partial Class FrmOscillo
         '
         'Txt_SignalOnCH3
         '
+        Me.Txt_SignalOnCH3.Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left Or System.Windows.Forms.AnchorStyles.Right
         Me.Txt_SignalOnCH3.BackColor = System.Drawing.SystemColors.Window
         Me.Txt_SignalOnCH3.ContextMenuStrip = Me.ContextMenuStrip4
         Me.Txt_SignalOnCH3.Cursor = System.Windows.Forms.Cursors.Hand
         Me.Txt_SignalOnCH3.ForeColor = System.Drawing.Color.Gray
-        Me.Txt_SignalOnCH3.Location = New System.Drawing.Point(42, 76)
+        Me.Txt_SignalOnCH3.Location = New System.Drawing.Point(36, 76)
         Me.Txt_SignalOnCH3.Name = "Txt_SignalOnCH3"
         Me.Txt_SignalOnCH3.ReadOnly = True
-        Me.Txt_SignalOnCH3.Size = New System.Drawing.Size(326, 20)
+        Me.Txt_SignalOnCH3.Size = New System.Drawing.Size(246, 20)
         Me.Txt_SignalOnCH3.TabIndex = 25
         Me.Txt_SignalOnCH3.Text = "--> Click left to select a signal / Click right to set to Off"
         '
         'Btn_CH3_Color
         '
+        Me.Btn_CH3_Color.Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right
         Me.Btn_CH3_Color.BackColor = System.Drawing.Color.Navy
-        Me.Btn_CH3_Color.Location = New System.Drawing.Point(374, 76)
+        Me.Btn_CH3_Color.Location = New System.Drawing.Point(286, 76)
         Me.Btn_CH3_Color.Name = "Btn_CH3_Color"
-        Me.Btn_CH3_Color.Size = New System.Drawing.Size(40, 20)
+        Me.Btn_CH3_Color.Size = New System.Drawing.Size(30, 20)
         Me.Btn_CH3_Color.TabIndex = 26
         Me.Btn_CH3_Color.UseVisualStyleBackColor = False
         '
         'Btn_DiminuerRangeCH3
         '
-        Me.Btn_DiminuerRangeCH3.Location = New System.Drawing.Point(420, 76)
+        Me.Btn_DiminuerRangeCH3.Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right
+        Me.Btn_DiminuerRangeCH3.Location = New System.Drawing.Point(322, 76)
         Me.Btn_DiminuerRangeCH3.Name = "Btn_DiminuerRangeCH3"
         Me.Btn_DiminuerRangeCH3.Size = New System.Drawing.Size(20, 20)
         Me.Btn_DiminuerRangeCH3.TabIndex = 27
@@ -1190,15 +1258,17 @@ Partial Class FrmOscillo
         '
         'Txt_RangeCH3
         '
-        Me.Txt_RangeCH3.Location = New System.Drawing.Point(442, 76)
+        Me.Txt_RangeCH3.Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right
+        Me.Txt_RangeCH3.Location = New System.Drawing.Point(344, 76)
         Me.Txt_RangeCH3.Name = "Txt_RangeCH3"
-        Me.Txt_RangeCH3.Size = New System.Drawing.Size(64, 20)
+        Me.Txt_RangeCH3.Size = New System.Drawing.Size(50, 20)
         Me.Txt_RangeCH3.TabIndex = 28
         Me.Txt_RangeCH3.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
         'Btn_AugmenterRangeCH3
         '
-        Me.Btn_AugmenterRangeCH3.Location = New System.Drawing.Point(508, 76)
+        Me.Btn_AugmenterRangeCH3.Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right
+        Me.Btn_AugmenterRangeCH3.Location = New System.Drawing.Point(396, 76)
         Me.Btn_AugmenterRangeCH3.Name = "Btn_AugmenterRangeCH3"
         Me.Btn_AugmenterRangeCH3.Size = New System.Drawing.Size(20, 20)
         Me.Btn_AugmenterRangeCH3.TabIndex = 29
@@ -1207,25 +1277,28 @@ Partial Class FrmOscillo
         '
         'Lbl_UnitCH3
         '
-        Me.Lbl_UnitCH3.Location = New System.Drawing.Point(530, 79)
+        Me.Lbl_UnitCH3.Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right
+        Me.Lbl_UnitCH3.Location = New System.Drawing.Point(418, 79)
         Me.Lbl_UnitCH3.Name = "Lbl_UnitCH3"
-        Me.Lbl_UnitCH3.Size = New System.Drawing.Size(46, 13)
+        Me.Lbl_UnitCH3.Size = New System.Drawing.Size(44, 13)
         Me.Lbl_UnitCH3.TabIndex = 30
         Me.Lbl_UnitCH3.Text = "/div"
         '
         'Txt_OffsetCH3
         '
-        Me.Txt_OffsetCH3.Location = New System.Drawing.Point(578, 76)
+        Me.Txt_OffsetCH3.Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right
+        Me.Txt_OffsetCH3.Location = New System.Drawing.Point(464, 76)
         Me.Txt_OffsetCH3.Name = "Txt_OffsetCH3"
-        Me.Txt_OffsetCH3.Size = New System.Drawing.Size(56, 20)
+        Me.Txt_OffsetCH3.Size = New System.Drawing.Size(50, 20)
         Me.Txt_OffsetCH3.TabIndex = 31
         Me.Txt_OffsetCH3.Text = "0"
         Me.Txt_OffsetCH3.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
         'Chk_InvertCH3
         '
+        Me.Chk_InvertCH3.Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right
         Me.Chk_InvertCH3.AutoSize = True
-        Me.Chk_InvertCH3.Location = New System.Drawing.Point(650, 79)
+        Me.Chk_InvertCH3.Location = New System.Drawing.Point(520, 79)
         Me.Chk_InvertCH3.Name = "Chk_InvertCH3"
         Me.Chk_InvertCH3.Size = New System.Drawing.Size(15, 14)
         Me.Chk_InvertCH3.TabIndex = 32
@@ -1242,29 +1315,32 @@ Partial Class FrmOscillo
         '
         'Txt_SignalOnCH4
         '
+        Me.Txt_SignalOnCH4.Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left Or System.Windows.Forms.AnchorStyles.Right
         Me.Txt_SignalOnCH4.BackColor = System.Drawing.SystemColors.Window
         Me.Txt_SignalOnCH4.ContextMenuStrip = Me.ContextMenuStrip4
         Me.Txt_SignalOnCH4.Cursor = System.Windows.Forms.Cursors.Hand
         Me.Txt_SignalOnCH4.ForeColor = System.Drawing.Color.Gray
-        Me.Txt_SignalOnCH4.Location = New System.Drawing.Point(42, 98)
+        Me.Txt_SignalOnCH4.Location = New System.Drawing.Point(36, 98)
         Me.Txt_SignalOnCH4.Name = "Txt_SignalOnCH4"
         Me.Txt_SignalOnCH4.ReadOnly = True
-        Me.Txt_SignalOnCH4.Size = New System.Drawing.Size(326, 20)
+        Me.Txt_SignalOnCH4.Size = New System.Drawing.Size(246, 20)
         Me.Txt_SignalOnCH4.TabIndex = 34
         Me.Txt_SignalOnCH4.Text = "--> Click left to select a signal / Click right to set to Off"
         '
         'Btn_CH4_Color
         '
+        Me.Btn_CH4_Color.Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right
         Me.Btn_CH4_Color.BackColor = System.Drawing.Color.Blue
-        Me.Btn_CH4_Color.Location = New System.Drawing.Point(374, 98)
+        Me.Btn_CH4_Color.Location = New System.Drawing.Point(286, 98)
         Me.Btn_CH4_Color.Name = "Btn_CH4_Color"
-        Me.Btn_CH4_Color.Size = New System.Drawing.Size(40, 20)
+        Me.Btn_CH4_Color.Size = New System.Drawing.Size(30, 20)
         Me.Btn_CH4_Color.TabIndex = 35
         Me.Btn_CH4_Color.UseVisualStyleBackColor = False
         '
         'Btn_DiminuerRangeCH4
         '
-        Me.Btn_DiminuerRangeCH4.Location = New System.Drawing.Point(420, 98)
+        Me.Btn_DiminuerRangeCH4.Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right
+        Me.Btn_DiminuerRangeCH4.Location = New System.Drawing.Point(322, 98)
         Me.Btn_DiminuerRangeCH4.Name = "Btn_DiminuerRangeCH4"
         Me.Btn_DiminuerRangeCH4.Size = New System.Drawing.Size(20, 20)
         Me.Btn_DiminuerRangeCH4.TabIndex = 36
@@ -1273,15 +1349,17 @@ Partial Class FrmOscillo
         '
         'Txt_RangeCH4
         '
-        Me.Txt_RangeCH4.Location = New System.Drawing.Point(442, 98)
+        Me.Txt_RangeCH4.Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right
+        Me.Txt_RangeCH4.Location = New System.Drawing.Point(344, 98)
         Me.Txt_RangeCH4.Name = "Txt_RangeCH4"
-        Me.Txt_RangeCH4.Size = New System.Drawing.Size(64, 20)
+        Me.Txt_RangeCH4.Size = New System.Drawing.Size(50, 20)
         Me.Txt_RangeCH4.TabIndex = 37
         Me.Txt_RangeCH4.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
         'Btn_AugmenterRangeCH4
         '
-        Me.Btn_AugmenterRangeCH4.Location = New System.Drawing.Point(508, 98)
+        Me.Btn_AugmenterRangeCH4.Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right
+        Me.Btn_AugmenterRangeCH4.Location = New System.Drawing.Point(396, 98)
         Me.Btn_AugmenterRangeCH4.Name = "Btn_AugmenterRangeCH4"
         Me.Btn_AugmenterRangeCH4.Size = New System.Drawing.Size(20, 20)
         Me.Btn_AugmenterRangeCH4.TabIndex = 38
@@ -1290,25 +1368,28 @@ Partial Class FrmOscillo
         '
         'Lbl_UnitCH4
         '
-        Me.Lbl_UnitCH4.Location = New System.Drawing.Point(530, 101)
+        Me.Lbl_UnitCH4.Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right
+        Me.Lbl_UnitCH4.Location = New System.Drawing.Point(418, 101)
         Me.Lbl_UnitCH4.Name = "Lbl_UnitCH4"
-        Me.Lbl_UnitCH4.Size = New System.Drawing.Size(46, 13)
+        Me.Lbl_UnitCH4.Size = New System.Drawing.Size(44, 13)
         Me.Lbl_UnitCH4.TabIndex = 39
         Me.Lbl_UnitCH4.Text = "/div"
         '
         'Txt_OffsetCH4
         '
-        Me.Txt_OffsetCH4.Location = New System.Drawing.Point(578, 98)
+        Me.Txt_OffsetCH4.Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right
+        Me.Txt_OffsetCH4.Location = New System.Drawing.Point(464, 98)
         Me.Txt_OffsetCH4.Name = "Txt_OffsetCH4"
-        Me.Txt_OffsetCH4.Size = New System.Drawing.Size(56, 20)
+        Me.Txt_OffsetCH4.Size = New System.Drawing.Size(50, 20)
         Me.Txt_OffsetCH4.TabIndex = 40
         Me.Txt_OffsetCH4.Text = "0"
         Me.Txt_OffsetCH4.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
         'Chk_InvertCH4
         '
+        Me.Chk_InvertCH4.Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right
         Me.Chk_InvertCH4.AutoSize = True
-        Me.Chk_InvertCH4.Location = New System.Drawing.Point(650, 101)
+        Me.Chk_InvertCH4.Location = New System.Drawing.Point(520, 101)
         Me.Chk_InvertCH4.Name = "Chk_InvertCH4"
         Me.Chk_InvertCH4.Size = New System.Drawing.Size(15, 14)
         Me.Chk_InvertCH4.TabIndex = 41
@@ -1325,29 +1406,32 @@ Partial Class FrmOscillo
         '
         'Txt_SignalOnCH5
         '
+        Me.Txt_SignalOnCH5.Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left Or System.Windows.Forms.AnchorStyles.Right
         Me.Txt_SignalOnCH5.BackColor = System.Drawing.SystemColors.Window
         Me.Txt_SignalOnCH5.ContextMenuStrip = Me.ContextMenuStrip4
         Me.Txt_SignalOnCH5.Cursor = System.Windows.Forms.Cursors.Hand
         Me.Txt_SignalOnCH5.ForeColor = System.Drawing.Color.Gray
-        Me.Txt_SignalOnCH5.Location = New System.Drawing.Point(42, 120)
+        Me.Txt_SignalOnCH5.Location = New System.Drawing.Point(36, 120)
         Me.Txt_SignalOnCH5.Name = "Txt_SignalOnCH5"
         Me.Txt_SignalOnCH5.ReadOnly = True
-        Me.Txt_SignalOnCH5.Size = New System.Drawing.Size(326, 20)
+        Me.Txt_SignalOnCH5.Size = New System.Drawing.Size(246, 20)
         Me.Txt_SignalOnCH5.TabIndex = 43
         Me.Txt_SignalOnCH5.Text = "--> Click left to select a signal / Click right to set to Off"
         '
         'Btn_CH5_Color
         '
+        Me.Btn_CH5_Color.Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right
         Me.Btn_CH5_Color.BackColor = System.Drawing.Color.Purple
-        Me.Btn_CH5_Color.Location = New System.Drawing.Point(374, 120)
+        Me.Btn_CH5_Color.Location = New System.Drawing.Point(286, 120)
         Me.Btn_CH5_Color.Name = "Btn_CH5_Color"
-        Me.Btn_CH5_Color.Size = New System.Drawing.Size(40, 20)
+        Me.Btn_CH5_Color.Size = New System.Drawing.Size(30, 20)
         Me.Btn_CH5_Color.TabIndex = 44
         Me.Btn_CH5_Color.UseVisualStyleBackColor = False
         '
         'Btn_DiminuerRangeCH5
         '
-        Me.Btn_DiminuerRangeCH5.Location = New System.Drawing.Point(420, 120)
+        Me.Btn_DiminuerRangeCH5.Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right
+        Me.Btn_DiminuerRangeCH5.Location = New System.Drawing.Point(322, 120)
         Me.Btn_DiminuerRangeCH5.Name = "Btn_DiminuerRangeCH5"
         Me.Btn_DiminuerRangeCH5.Size = New System.Drawing.Size(20, 20)
         Me.Btn_DiminuerRangeCH5.TabIndex = 45
@@ -1356,15 +1440,17 @@ Partial Class FrmOscillo
         '
         'Txt_RangeCH5
         '
-        Me.Txt_RangeCH5.Location = New System.Drawing.Point(442, 120)
+        Me.Txt_RangeCH5.Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right
+        Me.Txt_RangeCH5.Location = New System.Drawing.Point(344, 120)
         Me.Txt_RangeCH5.Name = "Txt_RangeCH5"
-        Me.Txt_RangeCH5.Size = New System.Drawing.Size(64, 20)
+        Me.Txt_RangeCH5.Size = New System.Drawing.Size(50, 20)
         Me.Txt_RangeCH5.TabIndex = 46
         Me.Txt_RangeCH5.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
         'Btn_AugmenterRangeCH5
         '
-        Me.Btn_AugmenterRangeCH5.Location = New System.Drawing.Point(508, 120)
+        Me.Btn_AugmenterRangeCH5.Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right
+        Me.Btn_AugmenterRangeCH5.Location = New System.Drawing.Point(396, 120)
         Me.Btn_AugmenterRangeCH5.Name = "Btn_AugmenterRangeCH5"
         Me.Btn_AugmenterRangeCH5.Size = New System.Drawing.Size(20, 20)
         Me.Btn_AugmenterRangeCH5.TabIndex = 47
@@ -1373,25 +1459,28 @@ Partial Class FrmOscillo
         '
         'Lbl_UnitCH5
         '
-        Me.Lbl_UnitCH5.Location = New System.Drawing.Point(530, 123)
+        Me.Lbl_UnitCH5.Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right
+        Me.Lbl_UnitCH5.Location = New System.Drawing.Point(418, 123)
         Me.Lbl_UnitCH5.Name = "Lbl_UnitCH5"
-        Me.Lbl_UnitCH5.Size = New System.Drawing.Size(46, 13)
+        Me.Lbl_UnitCH5.Size = New System.Drawing.Size(44, 13)
         Me.Lbl_UnitCH5.TabIndex = 48
         Me.Lbl_UnitCH5.Text = "/div"
         '
         'Txt_OffsetCH5
         '
-        Me.Txt_OffsetCH5.Location = New System.Drawing.Point(578, 120)
+        Me.Txt_OffsetCH5.Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right
+        Me.Txt_OffsetCH5.Location = New System.Drawing.Point(464, 120)
         Me.Txt_OffsetCH5.Name = "Txt_OffsetCH5"
-        Me.Txt_OffsetCH5.Size = New System.Drawing.Size(56, 20)
+        Me.Txt_OffsetCH5.Size = New System.Drawing.Size(50, 20)
         Me.Txt_OffsetCH5.TabIndex = 49
         Me.Txt_OffsetCH5.Text = "0"
         Me.Txt_OffsetCH5.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
         'Chk_InvertCH5
         '
+        Me.Chk_InvertCH5.Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right
         Me.Chk_InvertCH5.AutoSize = True
-        Me.Chk_InvertCH5.Location = New System.Drawing.Point(650, 123)
+        Me.Chk_InvertCH5.Location = New System.Drawing.Point(520, 123)
         Me.Chk_InvertCH5.Name = "Chk_InvertCH5"
         Me.Chk_InvertCH5.Size = New System.Drawing.Size(15, 14)
         Me.Chk_InvertCH5.TabIndex = 50
@@ -1408,29 +1497,32 @@ Partial Class FrmOscillo
         '
         'Txt_SignalOnCH6
         '
+        Me.Txt_SignalOnCH6.Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left Or System.Windows.Forms.AnchorStyles.Right
         Me.Txt_SignalOnCH6.BackColor = System.Drawing.SystemColors.Window
         Me.Txt_SignalOnCH6.ContextMenuStrip = Me.ContextMenuStrip4
         Me.Txt_SignalOnCH6.Cursor = System.Windows.Forms.Cursors.Hand
         Me.Txt_SignalOnCH6.ForeColor = System.Drawing.Color.Gray
-        Me.Txt_SignalOnCH6.Location = New System.Drawing.Point(42, 142)
+        Me.Txt_SignalOnCH6.Location = New System.Drawing.Point(36, 142)
         Me.Txt_SignalOnCH6.Name = "Txt_SignalOnCH6"
         Me.Txt_SignalOnCH6.ReadOnly = True
-        Me.Txt_SignalOnCH6.Size = New System.Drawing.Size(326, 20)
+        Me.Txt_SignalOnCH6.Size = New System.Drawing.Size(246, 20)
         Me.Txt_SignalOnCH6.TabIndex = 52
         Me.Txt_SignalOnCH6.Text = "--> Click left to select a signal / Click right to set to Off"
         '
         'Btn_CH6_Color
         '
+        Me.Btn_CH6_Color.Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right
         Me.Btn_CH6_Color.BackColor = System.Drawing.Color.MediumTurquoise
-        Me.Btn_CH6_Color.Location = New System.Drawing.Point(374, 142)
+        Me.Btn_CH6_Color.Location = New System.Drawing.Point(286, 142)
         Me.Btn_CH6_Color.Name = "Btn_CH6_Color"
-        Me.Btn_CH6_Color.Size = New System.Drawing.Size(40, 20)
+        Me.Btn_CH6_Color.Size = New System.Drawing.Size(30, 20)
         Me.Btn_CH6_Color.TabIndex = 53
         Me.Btn_CH6_Color.UseVisualStyleBackColor = False
         '
         'Btn_DiminuerRangeCH6
         '
-        Me.Btn_DiminuerRangeCH6.Location = New System.Drawing.Point(420, 142)
+        Me.Btn_DiminuerRangeCH6.Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right
+        Me.Btn_DiminuerRangeCH6.Location = New System.Drawing.Point(322, 142)
         Me.Btn_DiminuerRangeCH6.Name = "Btn_DiminuerRangeCH6"
         Me.Btn_DiminuerRangeCH6.Size = New System.Drawing.Size(20, 20)
         Me.Btn_DiminuerRangeCH6.TabIndex = 54
@@ -1439,15 +1531,17 @@ Partial Class FrmOscillo
         '
         'Txt_RangeCH6
         '
-        Me.Txt_RangeCH6.Location = New System.Drawing.Point(442, 142)
+        Me.Txt_RangeCH6.Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right
+        Me.Txt_RangeCH6.Location = New System.Drawing.Point(344, 142)
         Me.Txt_RangeCH6.Name = "Txt_RangeCH6"
-        Me.Txt_RangeCH6.Size = New System.Drawing.Size(64, 20)
+        Me.Txt_RangeCH6.Size = New System.Drawing.Size(50, 20)
         Me.Txt_RangeCH6.TabIndex = 55
         Me.Txt_RangeCH6.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
         'Btn_AugmenterRangeCH6
         '
-        Me.Btn_AugmenterRangeCH6.Location = New System.Drawing.Point(508, 142)
+        Me.Btn_AugmenterRangeCH6.Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right
+        Me.Btn_AugmenterRangeCH6.Location = New System.Drawing.Point(396, 142)
         Me.Btn_AugmenterRangeCH6.Name = "Btn_AugmenterRangeCH6"
         Me.Btn_AugmenterRangeCH6.Size = New System.Drawing.Size(20, 20)
         Me.Btn_AugmenterRangeCH6.TabIndex = 56
@@ -1456,25 +1550,28 @@ Partial Class FrmOscillo
         '
         'Lbl_UnitCH6
         '
-        Me.Lbl_UnitCH6.Location = New System.Drawing.Point(530, 145)
+        Me.Lbl_UnitCH6.Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right
+        Me.Lbl_UnitCH6.Location = New System.Drawing.Point(418, 145)
         Me.Lbl_UnitCH6.Name = "Lbl_UnitCH6"
-        Me.Lbl_UnitCH6.Size = New System.Drawing.Size(46, 13)
+        Me.Lbl_UnitCH6.Size = New System.Drawing.Size(44, 13)
         Me.Lbl_UnitCH6.TabIndex = 57
         Me.Lbl_UnitCH6.Text = "/div"
         '
         'Txt_OffsetCH6
         '
-        Me.Txt_OffsetCH6.Location = New System.Drawing.Point(578, 142)
+        Me.Txt_OffsetCH6.Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right
+        Me.Txt_OffsetCH6.Location = New System.Drawing.Point(464, 142)
         Me.Txt_OffsetCH6.Name = "Txt_OffsetCH6"
-        Me.Txt_OffsetCH6.Size = New System.Drawing.Size(56, 20)
+        Me.Txt_OffsetCH6.Size = New System.Drawing.Size(50, 20)
         Me.Txt_OffsetCH6.TabIndex = 58
         Me.Txt_OffsetCH6.Text = "0"
         Me.Txt_OffsetCH6.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
         'Chk_InvertCH6
         '
+        Me.Chk_InvertCH6.Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right
         Me.Chk_InvertCH6.AutoSize = True
-        Me.Chk_InvertCH6.Location = New System.Drawing.Point(650, 145)
+        Me.Chk_InvertCH6.Location = New System.Drawing.Point(520, 145)
         Me.Chk_InvertCH6.Name = "Chk_InvertCH6"
         Me.Chk_InvertCH6.Size = New System.Drawing.Size(15, 14)
         Me.Chk_InvertCH6.TabIndex = 59
@@ -1491,29 +1588,32 @@ Partial Class FrmOscillo
         '
         'Txt_SignalOnCH7
         '
+        Me.Txt_SignalOnCH7.Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left Or System.Windows.Forms.AnchorStyles.Right
         Me.Txt_SignalOnCH7.BackColor = System.Drawing.SystemColors.Window
         Me.Txt_SignalOnCH7.ContextMenuStrip = Me.ContextMenuStrip4
         Me.Txt_SignalOnCH7.Cursor = System.Windows.Forms.Cursors.Hand
         Me.Txt_SignalOnCH7.ForeColor = System.Drawing.Color.Gray
-        Me.Txt_SignalOnCH7.Location = New System.Drawing.Point(42, 164)
+        Me.Txt_SignalOnCH7.Location = New System.Drawing.Point(36, 164)
         Me.Txt_SignalOnCH7.Name = "Txt_SignalOnCH7"
         Me.Txt_SignalOnCH7.ReadOnly = True
-        Me.Txt_SignalOnCH7.Size = New System.Drawing.Size(326, 20)
+        Me.Txt_SignalOnCH7.Size = New System.Drawing.Size(246, 20)
         Me.Txt_SignalOnCH7.TabIndex = 61
         Me.Txt_SignalOnCH7.Text = "--> Click left to select a signal / Click right to set to Off"
         '
         'Btn_CH7_Color
         '
+        Me.Btn_CH7_Color.Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right
         Me.Btn_CH7_Color.BackColor = System.Drawing.Color.Coral
-        Me.Btn_CH7_Color.Location = New System.Drawing.Point(374, 164)
+        Me.Btn_CH7_Color.Location = New System.Drawing.Point(286, 164)
         Me.Btn_CH7_Color.Name = "Btn_CH7_Color"
-        Me.Btn_CH7_Color.Size = New System.Drawing.Size(40, 20)
+        Me.Btn_CH7_Color.Size = New System.Drawing.Size(30, 20)
         Me.Btn_CH7_Color.TabIndex = 62
         Me.Btn_CH7_Color.UseVisualStyleBackColor = False
         '
         'Btn_DiminuerRangeCH7
         '
-        Me.Btn_DiminuerRangeCH7.Location = New System.Drawing.Point(420, 164)
+        Me.Btn_DiminuerRangeCH7.Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right
+        Me.Btn_DiminuerRangeCH7.Location = New System.Drawing.Point(322, 164)
         Me.Btn_DiminuerRangeCH7.Name = "Btn_DiminuerRangeCH7"
         Me.Btn_DiminuerRangeCH7.Size = New System.Drawing.Size(20, 20)
         Me.Btn_DiminuerRangeCH7.TabIndex = 63
@@ -1522,15 +1622,17 @@ Partial Class FrmOscillo
         '
         'Txt_RangeCH7
         '
-        Me.Txt_RangeCH7.Location = New System.Drawing.Point(442, 164)
+        Me.Txt_RangeCH7.Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right
+        Me.Txt_RangeCH7.Location = New System.Drawing.Point(344, 164)
         Me.Txt_RangeCH7.Name = "Txt_RangeCH7"
-        Me.Txt_RangeCH7.Size = New System.Drawing.Size(64, 20)
+        Me.Txt_RangeCH7.Size = New System.Drawing.Size(50, 20)
         Me.Txt_RangeCH7.TabIndex = 64
         Me.Txt_RangeCH7.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
         'Btn_AugmenterRangeCH7
         '
-        Me.Btn_AugmenterRangeCH7.Location = New System.Drawing.Point(508, 164)
+        Me.Btn_AugmenterRangeCH7.Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right
+        Me.Btn_AugmenterRangeCH7.Location = New System.Drawing.Point(396, 164)
         Me.Btn_AugmenterRangeCH7.Name = "Btn_AugmenterRangeCH7"
         Me.Btn_AugmenterRangeCH7.Size = New System.Drawing.Size(20, 20)
         Me.Btn_AugmenterRangeCH7.TabIndex = 65
@@ -1539,25 +1641,28 @@ Partial Class FrmOscillo
         '
         'Lbl_UnitCH7
         '
-        Me.Lbl_UnitCH7.Location = New System.Drawing.Point(530, 167)
+        Me.Lbl_UnitCH7.Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right
+        Me.Lbl_UnitCH7.Location = New System.Drawing.Point(418, 167)
         Me.Lbl_UnitCH7.Name = "Lbl_UnitCH7"
-        Me.Lbl_UnitCH7.Size = New System.Drawing.Size(46, 13)
+        Me.Lbl_UnitCH7.Size = New System.Drawing.Size(44, 13)
         Me.Lbl_UnitCH7.TabIndex = 66
         Me.Lbl_UnitCH7.Text = "/div"
         '
         'Txt_OffsetCH7
         '
-        Me.Txt_OffsetCH7.Location = New System.Drawing.Point(578, 164)
+        Me.Txt_OffsetCH7.Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right
+        Me.Txt_OffsetCH7.Location = New System.Drawing.Point(464, 164)
         Me.Txt_OffsetCH7.Name = "Txt_OffsetCH7"
-        Me.Txt_OffsetCH7.Size = New System.Drawing.Size(56, 20)
+        Me.Txt_OffsetCH7.Size = New System.Drawing.Size(50, 20)
         Me.Txt_OffsetCH7.TabIndex = 67
         Me.Txt_OffsetCH7.Text = "0"
         Me.Txt_OffsetCH7.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
         'Chk_InvertCH7
         '
+        Me.Chk_InvertCH7.Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right
         Me.Chk_InvertCH7.AutoSize = True
-        Me.Chk_InvertCH7.Location = New System.Drawing.Point(650, 167)
+        Me.Chk_InvertCH7.Location = New System.Drawing.Point(520, 167)
         Me.Chk_InvertCH7.Name = "Chk_InvertCH7"
         Me.Chk_InvertCH7.Size = New System.Drawing.Size(15, 14)
         Me.Chk_InvertCH7.TabIndex = 68
@@ -1574,29 +1679,32 @@ Partial Class FrmOscillo
         '
         'Txt_SignalOnCH8
         '
+        Me.Txt_SignalOnCH8.Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left Or System.Windows.Forms.AnchorStyles.Right
         Me.Txt_SignalOnCH8.BackColor = System.Drawing.SystemColors.Window
         Me.Txt_SignalOnCH8.ContextMenuStrip = Me.ContextMenuStrip4
         Me.Txt_SignalOnCH8.Cursor = System.Windows.Forms.Cursors.Hand
         Me.Txt_SignalOnCH8.ForeColor = System.Drawing.Color.Gray
-        Me.Txt_SignalOnCH8.Location = New System.Drawing.Point(42, 186)
+        Me.Txt_SignalOnCH8.Location = New System.Drawing.Point(36, 186)
         Me.Txt_SignalOnCH8.Name = "Txt_SignalOnCH8"
         Me.Txt_SignalOnCH8.ReadOnly = True
-        Me.Txt_SignalOnCH8.Size = New System.Drawing.Size(326, 20)
+        Me.Txt_SignalOnCH8.Size = New System.Drawing.Size(246, 20)
         Me.Txt_SignalOnCH8.TabIndex = 70
         Me.Txt_SignalOnCH8.Text = "--> Click left to select a signal / Click right to set to Off"
         '
         'Btn_CH8_Color
         '
+        Me.Btn_CH8_Color.Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right
         Me.Btn_CH8_Color.BackColor = System.Drawing.Color.Olive
-        Me.Btn_CH8_Color.Location = New System.Drawing.Point(374, 186)
+        Me.Btn_CH8_Color.Location = New System.Drawing.Point(286, 186)
         Me.Btn_CH8_Color.Name = "Btn_CH8_Color"
-        Me.Btn_CH8_Color.Size = New System.Drawing.Size(40, 20)
+        Me.Btn_CH8_Color.Size = New System.Drawing.Size(30, 20)
         Me.Btn_CH8_Color.TabIndex = 71
         Me.Btn_CH8_Color.UseVisualStyleBackColor = False
         '
         'Btn_DiminuerRangeCH8
         '
-        Me.Btn_DiminuerRangeCH8.Location = New System.Drawing.Point(420, 186)
+        Me.Btn_DiminuerRangeCH8.Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right
+        Me.Btn_DiminuerRangeCH8.Location = New System.Drawing.Point(322, 186)
         Me.Btn_DiminuerRangeCH8.Name = "Btn_DiminuerRangeCH8"
         Me.Btn_DiminuerRangeCH8.Size = New System.Drawing.Size(20, 20)
         Me.Btn_DiminuerRangeCH8.TabIndex = 72
@@ -1605,15 +1713,17 @@ Partial Class FrmOscillo
         '
         'Txt_RangeCH8
         '
-        Me.Txt_RangeCH8.Location = New System.Drawing.Point(442, 186)
+        Me.Txt_RangeCH8.Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right
+        Me.Txt_RangeCH8.Location = New System.Drawing.Point(344, 186)
         Me.Txt_RangeCH8.Name = "Txt_RangeCH8"
-        Me.Txt_RangeCH8.Size = New System.Drawing.Size(64, 20)
+        Me.Txt_RangeCH8.Size = New System.Drawing.Size(50, 20)
         Me.Txt_RangeCH8.TabIndex = 73
         Me.Txt_RangeCH8.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
         'Btn_AugmenterRangeCH8
         '
-        Me.Btn_AugmenterRangeCH8.Location = New System.Drawing.Point(508, 186)
+        Me.Btn_AugmenterRangeCH8.Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right
+        Me.Btn_AugmenterRangeCH8.Location = New System.Drawing.Point(396, 186)
         Me.Btn_AugmenterRangeCH8.Name = "Btn_AugmenterRangeCH8"
         Me.Btn_AugmenterRangeCH8.Size = New System.Drawing.Size(20, 20)
         Me.Btn_AugmenterRangeCH8.TabIndex = 74
@@ -1622,77 +1732,32 @@ Partial Class FrmOscillo
         '
         'Lbl_UnitCH8
         '
-        Me.Lbl_UnitCH8.Location = New System.Drawing.Point(530, 189)
+        Me.Lbl_UnitCH8.Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right
+        Me.Lbl_UnitCH8.Location = New System.Drawing.Point(418, 189)
         Me.Lbl_UnitCH8.Name = "Lbl_UnitCH8"
-        Me.Lbl_UnitCH8.Size = New System.Drawing.Size(46, 13)
+        Me.Lbl_UnitCH8.Size = New System.Drawing.Size(44, 13)
         Me.Lbl_UnitCH8.TabIndex = 75
         Me.Lbl_UnitCH8.Text = "/div"
         '
         'Txt_OffsetCH8
         '
-        Me.Txt_OffsetCH8.Location = New System.Drawing.Point(578, 186)
+        Me.Txt_OffsetCH8.Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right
+        Me.Txt_OffsetCH8.Location = New System.Drawing.Point(464, 186)
         Me.Txt_OffsetCH8.Name = "Txt_OffsetCH8"
-        Me.Txt_OffsetCH8.Size = New System.Drawing.Size(56, 20)
+        Me.Txt_OffsetCH8.Size = New System.Drawing.Size(50, 20)
         Me.Txt_OffsetCH8.TabIndex = 76
         Me.Txt_OffsetCH8.Text = "0"
         Me.Txt_OffsetCH8.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
         'Chk_InvertCH8
         '
+        Me.Chk_InvertCH8.Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right
         Me.Chk_InvertCH8.AutoSize = True
-        Me.Chk_InvertCH8.Location = New System.Drawing.Point(650, 189)
+        Me.Chk_InvertCH8.Location = New System.Drawing.Point(520, 189)
         Me.Chk_InvertCH8.Name = "Chk_InvertCH8"
         Me.Chk_InvertCH8.Size = New System.Drawing.Size(15, 14)
         Me.Chk_InvertCH8.TabIndex = 77
         Me.Chk_InvertCH8.UseVisualStyleBackColor = True
-        '
-        'Btn_StartAutorange
-        '
-        Me.Btn_StartAutorange.Location = New System.Drawing.Point(672, 30)
-        Me.Btn_StartAutorange.Name = "Btn_StartAutorange"
-        Me.Btn_StartAutorange.Size = New System.Drawing.Size(80, 24)
-        Me.Btn_StartAutorange.TabIndex = 78
-        Me.Btn_StartAutorange.Text = "Autorange"
-        Me.Btn_StartAutorange.UseVisualStyleBackColor = True
-        '
-        'Btn_ResetOffsets
-        '
-        Me.Btn_ResetOffsets.Location = New System.Drawing.Point(672, 58)
-        Me.Btn_ResetOffsets.Name = "Btn_ResetOffsets"
-        Me.Btn_ResetOffsets.Size = New System.Drawing.Size(80, 24)
-        Me.Btn_ResetOffsets.TabIndex = 79
-        Me.Btn_ResetOffsets.Text = "Reset offsets"
-        Me.Btn_ResetOffsets.UseVisualStyleBackColor = True
-        '
-        'Btn_StartAutora
-        '
-        Me.Btn_StartAutora.Location = New System.Drawing.Point(672, 86)
-        Me.Btn_StartAutora.Name = "Btn_StartAutora"
-        Me.Btn_StartAutora.Size = New System.Drawing.Size(80, 24)
-        Me.Btn_StartAutora.TabIndex = 80
-        Me.Btn_StartAutora.Text = "Autorange"
-        Me.Btn_StartAutora.UseVisualStyleBackColor = True
-        Me.Btn_StartAutora.Visible = False
-        '
-        'Btn_ResetOff
-        '
-        Me.Btn_ResetOff.Location = New System.Drawing.Point(672, 114)
-        Me.Btn_ResetOff.Name = "Btn_ResetOff"
-        Me.Btn_ResetOff.Size = New System.Drawing.Size(80, 24)
-        Me.Btn_ResetOff.TabIndex = 81
-        Me.Btn_ResetOff.Text = "Reset offsets"
-        Me.Btn_ResetOff.UseVisualStyleBackColor = True
-        Me.Btn_ResetOff.Visible = False
-        '
-        'Btn_SetRangeToDefa
-        '
-        Me.Btn_SetRangeToDefa.Location = New System.Drawing.Point(672, 142)
-        Me.Btn_SetRangeToDefa.Name = "Btn_SetRangeToDefa"
-        Me.Btn_SetRangeToDefa.Size = New System.Drawing.Size(80, 24)
-        Me.Btn_SetRangeToDefa.TabIndex = 82
-        Me.Btn_SetRangeToDefa.Text = "Default ranges"
-        Me.Btn_SetRangeToDefa.UseVisualStyleBackColor = True
-        Me.Btn_SetRangeToDefa.Visible = False
         '
         'TabControl1
         '
@@ -1704,7 +1769,7 @@ Partial Class FrmOscillo
         Me.TabControl1.Controls.Add(Me.TabPrint)
         Me.TabControl1.Controls.Add(Me.TabInfo)
         Me.TabControl1.Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right
-        Me.TabControl1.Location = New System.Drawing.Point(765, 3)
+        Me.TabControl1.Location = New System.Drawing.Point(547, 3)
         Me.TabControl1.Name = "TabControl1"
         Me.TabControl1.SelectedIndex = 0
         Me.TabControl1.Size = New System.Drawing.Size(361, 666)
@@ -3178,13 +3243,11 @@ Partial Class FrmOscillo
         'Chk_SplashScreen
         '
         Me.Chk_SplashScreen.AutoSize = True
-        Me.Chk_SplashScreen.CheckState = System.Windows.Forms.CheckState.Checked
-        Me.Chk_SplashScreen.Checked = True
         Me.Chk_SplashScreen.Location = New System.Drawing.Point(10, 58)
         Me.Chk_SplashScreen.Name = "Chk_SplashScreen"
         Me.Chk_SplashScreen.Size = New System.Drawing.Size(196, 17)
         Me.Chk_SplashScreen.TabIndex = 1
-        Me.Chk_SplashScreen.Text = "Show the splash screen at start-up"
+        Me.Chk_SplashScreen.Text = "Do not show the splash screen at start-up"
         Me.Chk_SplashScreen.UseVisualStyleBackColor = True
         '
         'Btn_FichierLog
@@ -3269,7 +3332,7 @@ Partial Class FrmOscillo
         Me.Rtb_AdditionalTitleOnPrint.Name = "Rtb_AdditionalTitleOnPrint"
         Me.Rtb_AdditionalTitleOnPrint.Size = New System.Drawing.Size(341, 40)
         Me.Rtb_AdditionalTitleOnPrint.TabIndex = 0
-        Me.Rtb_AdditionalTitleOnPrint.Text = "< add a title >"
+        Me.Rtb_AdditionalTitleOnPrint.Text = ""
         '
         'Rtb_AdditionalCommentOnPrint
         '
@@ -3278,7 +3341,7 @@ Partial Class FrmOscillo
         Me.Rtb_AdditionalCommentOnPrint.Name = "Rtb_AdditionalCommentOnPrint"
         Me.Rtb_AdditionalCommentOnPrint.Size = New System.Drawing.Size(341, 80)
         Me.Rtb_AdditionalCommentOnPrint.TabIndex = 1
-        Me.Rtb_AdditionalCommentOnPrint.Text = "< add a comment >"
+        Me.Rtb_AdditionalCommentOnPrint.Text = ""
         '
         'Chk_PrintMeasureData
         '
@@ -3374,9 +3437,14 @@ Partial Class FrmOscillo
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
-        Me.ClientSize = New System.Drawing.Size(1129, 694)
+        Me.ClientSize = New System.Drawing.Size(911, 694)
         Me.Controls.Add(Me.TabControl1)
         Me.Controls.Add(Me.GroupBox1)
+        Me.Controls.Add(Me.Btn_SetRangeToDefa)
+        Me.Controls.Add(Me.Btn_ResetOff)
+        Me.Controls.Add(Me.Btn_StartAutora)
+        Me.Controls.Add(Me.Btn_ResetOffsets)
+        Me.Controls.Add(Me.Btn_StartAutorange)
         Me.Controls.Add(Me.Chart1)
         Me.Controls.Add(Me.Panel_QuickMenu)
         Me.Controls.Add(Me.StatusStrip1)
