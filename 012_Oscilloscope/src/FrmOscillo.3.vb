@@ -602,8 +602,8 @@ Partial Public Class FrmOscillo
             'Source du trigger : voie du scope du drive de trigger (le premier drive par défaut)
             If UBound(DeviceList) >= 0 Then
                 If Array.FindIndex(DeviceList, Function(D) D.NodeID = NodeIDAxeTrig) < 0 Then NodeIDAxeTrig = DeviceList(0).NodeID
-                V = CByte(1)
-                ReadDriveParameter(NodeIDAxeTrig, ScopeTriggerSourceIndex, ScopeTriggerSourceSubIndex, DataTypes.Unsigned8, V, 1)
+                V = 1
+                ReadDriveParameter(NodeIDAxeTrig, ScopeTriggerSourceIndex, ScopeTriggerSourceSubIndex, DataTypes.Unsigned16, V, 1)
                 DriveChannelTrigNbr = V
                 PCChannelTrigNbr = 1
                 For I = 0 To 7

@@ -22,7 +22,7 @@ Module ScopeObjects
     'Tampon de la voie n (1 à 4), OctetString ro : BufferLen échantillons de 4 octets little-endian, décodés selon le type du signal
     Public Const ScopeBufferIndex As String = "5803"
 
-    'Source du trigger, U8 rw : voie du scope 1 à 4 (DriveChannelTrigNbr)
+    'Source du trigger, U16 rw : voie du scope 1 à 4 (DriveChannelTrigNbr)
     Public Const ScopeTriggerSourceIndex As String = "5822"
     Public Const ScopeTriggerSourceSubIndex As String = "01"
 
