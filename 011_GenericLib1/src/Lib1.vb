@@ -132,7 +132,7 @@ Public Class Lib1
       ' key, "=", then decimal or "0x" hex, with no spaces around "=". Quoted values may hold
       ' spaces, punctuation and some accented letters but no "=", so Split("=") below always
       ' yields the value as element 1.
-      Dim RegExpParen As New Regex("^([0-9a-zA-Z_]{1,255})=""([0-9a-zA-Z:/\\\\._,;éèàê°'()-ëîïô!?%*€ ]{1,255})""$")
+      Dim RegExpParen As New Regex("^([0-9a-zA-Z_]{1,255})=""([0-9a-zA-Z:/\\\\._,;éèàê°'()\-ëîïô!?%*€ ]{1,255})""$")
 
       Dim line As String
       Dim Paren As Boolean
@@ -388,7 +388,7 @@ Public Class Lib1
   Public Function ReadBlockTXT_Order_keywords_retValue(ByVal lstInKeyWord As List(Of String), ByRef arr_lstString() As List(Of UInt32), ByVal path As String, ByRef Err As Boolean, ByRef ErrStr As String, Optional ByVal bClearLstBefore As Boolean = False) As Boolean
     '-------------------------------------------------------------
     ' Read and store in order of FIND in a list<String> array
-    ' ATTENTION :IF A VALUE IS MISSING 0 IS RETURNED !!!
+    ' ATTENTION :IF A VALUE IS MISSING ITS LIST STAYS EMPTY !!!
     '-------------------------------------------------------------
     Dim KeyWordValue As String
     Dim retb As Boolean = False
@@ -434,7 +434,7 @@ Public Class Lib1
             Return (False)
           End If
 
-          If line.StartsWith(lstInKeyWord(IndexInList)) Then
+          If IndexInList < lstInKeyWord.Count AndAlso line.StartsWith(lstInKeyWord(IndexInList)) Then
             Splitstring = line.Split("=")
             ' value
             KeyWordValue = Splitstring(1)
