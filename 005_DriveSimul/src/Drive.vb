@@ -136,7 +136,7 @@ Partial Public Class Drive
 
                 'Ecriture dans la table de dico
                 Result = WriteObjectValue()
-                If Not Result Then Exit Sub 'Message SDO Abort a effectuer
+                If Not Result Then GoTo Failed 'Message SDO Abort a effectuer
             ElseIf e = 0 And s = 1 Then
                 'Mode normal
                 '-----------
@@ -205,7 +205,7 @@ BlockSegmentTx:
                 NbrBytesWritten += 7 - n
                 'Ecriture dans la table de dico
                 Result = WriteObjectValue()
-                If Not Result Then Exit Sub 'Message SDO Abort a effectuer
+                If Not Result Then GoTo Failed 'Message SDO Abort a effectuer
             Else
                 'ecriture (fin du buffer NbrBytesToWrite - (NbrBytesWritten-1) ou 7)
                 'ne gère pas l'écriture quand le buffer excede le nombre de données récu
@@ -285,7 +285,7 @@ InitUpload:
                     NbrBytesRead = 0
 
                 End If
-            Else : Exit Sub 'erreur deja en place voir Abort du sous programme
+            Else : GoTo Failed
             End If
 
         Catch
@@ -330,6 +330,11 @@ SegmentUpload:
         Catch
             Abort(2)
         End Try
+        Exit Sub
+
+Failed:
+        ' A refused read or write that sent no abort of its own answers 0x06040043.
+        If SDOclient(0) <> &H80 Then Abort(13)
     End Sub
 
     Sub TransmitMessage(ByRef CanMessage() As Byte)

@@ -251,7 +251,6 @@ Partial Public Class Drive
         ' Each call creates a new worker and nothing cancels the previous one. Overlapping calls
         ' each clear bit 15 when their own delay ends.
         DriveBusyTask = New System.ComponentModel.BackgroundWorker()
-        AddHandler DriveBusyTask.DoWork, AddressOf DriveBusyTask_DoWork
         DriveBusyTask.RunWorkerAsync(NbSecondes)
     End Sub
 
@@ -500,6 +499,7 @@ Partial Public Class Drive
                 ' NbrBytesToWrite = 0 the loop does not run and the value stays empty.
                 ObjectList(IndexInObjectList).DefaultValue = ObjectList(IndexInObjectList).DefaultValue & ChrW(BufferToWrite(i))
             Next
+            DriveFct_5F40_0 = True
         End If
     End Function
 
