@@ -12,6 +12,8 @@ Public Class DictionaryTests
         Assert.Equal(&H20192L, ReadNumber(10, &H1000, 0))
         Assert.Equal(57600L, ReadNumber(10, &H2300, 1))
         Assert.Equal("DriveSimul axis", Encoding.ASCII.GetString(Read(10, &H1008, 0)))
+        ' The oscilloscope's objects close the file, so every entry before them was read.
+        Assert.Equal(0L, ReadNumber(10, &H5829, 0))
     End Sub
 
     <Fact>
