@@ -55,7 +55,8 @@ Namespace Bal
         ''' 0x580 + node. Returns False while the line is stopped.
         ''' </summary>
         Friend Function Transmit(ByVal Message As CanMessage) As Boolean
-            If Simulateur Is Nothing Then Return False
+            Dim Drive = Simulateur
+            If Drive Is Nothing Then Return False
             If Message.SelfReceptionRequest Then Deliver(Message.Copy())
             If Message.FrameType = CanMsgFrameType.Data AndAlso Not Message.RemoteTransmissionRequest AndAlso
                Message.Identifier > &H600UI AndAlso Message.Identifier < &H680UI Then
@@ -64,9 +65,9 @@ Namespace Bal
                     Request(i) = Message.Data(i)
                 Next
                 Dim Reply(7) As Byte
-                SyncLock Simulateur
-                    Simulateur.SendMessage(Message.Identifier, Request)
-                    Simulateur.ReadMessage(Message.Identifier - &H80UI, Reply)
+                SyncLock Drive
+                    Drive.SendMessage(Message.Identifier, Request)
+                    Drive.ReadMessage(Message.Identifier - &H80UI, Reply)
                 End SyncLock
                 Dim Answer As CanMessage
                 Answer.Identifier = Message.Identifier - &H80UI

@@ -110,6 +110,7 @@ namespace EthercatCom
         // Description    : SDO upload (expedited or segmented) of an object of the drive NodeID
         // Return type    : int  >0:OK  -500:SDO abort (AbortCode)  <0:Error (ErrorAdditionalInfo)
         //
+        // Argument       : ushort NbBytes ( In ) (not used: the drive gives the size)
         // Argument       : byte[] Data ( Ref ) (resized to the bytes received)
         // Argument       : byte TimeOut_s ( In ) (time allowed for each answer)
         public int SDOr(byte NodeID, ushort Index, byte SubIndex, ushort NbBytes, ref byte[] Data, out uint AbortCode, byte TimeOut_s, out uint ErrorAdditionalInfo)
