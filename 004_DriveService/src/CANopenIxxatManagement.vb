@@ -507,6 +507,7 @@ Module CANopenIxxatManagement
         Dim NbOctetsInCurrentRequestSegment As Byte
         Dim SendedOctets As Int32
         Dim OctetsInProgress As Int32
+        SDO_RX_COB_ID = SDO_RX + NodeID : SDO_TX_COB_ID = SDO_TX + NodeID
         ' AbortCode is only set from a received frame, so send failures and timeouts leave it at
         ' 0.
         AbortCode = 0

@@ -4,7 +4,6 @@ Imports System.Math
 Imports System.Threading
 Imports System.Windows.Forms
 Imports System.Runtime.InteropServices
-Imports DriveServer_ec
 
 Module ComPortManagement
 

@@ -342,12 +342,12 @@ Module EthercatManagement
         ' Reports at most about once per second, plus the first and last segments. For example,
         ' events at 10.2 s, 10.9 s and 11.5 s report only at 10.2 s and 11.5 s. Math.Abs also lets
         ' a midnight wrap trigger a report.
-        If Math.Abs(LastTime - Timer) > 1 Or LastSeg = True Or FirstSeg = True Then
+        If Math.Abs(LastTime - DateAndTime.Timer) > 1 Or LastSeg = True Or FirstSeg = True Then
             IdentClient(SdoProgressIdClient).Callback.Sub_ServerCommandProgress(TotalBytes, BytesRemaining)
             ' The transfer runs on this thread, so pending window messages are processed here
             ' while it is in progress.
             System.Windows.Forms.Application.DoEvents()
-            LastTime = Timer
+            LastTime = DateAndTime.Timer
         End If
     End Sub
 

@@ -5,17 +5,6 @@ Module GlobalDeclarations
     ''' </summary>
     Public Declare Function GetPrivateProfileString Lib "kernel32" Alias "GetPrivateProfileStringA" (ByVal lpApplicationName As String, ByVal lpKeyName As String, ByVal lpDefault As String, ByVal lpReturnedString As System.Text.StringBuilder, ByVal nSize As Integer, ByVal lpFileName As String) As Integer
 
-    'Communication control variables
-    Public Structure CommConfigType
-        ''' <summary>
-        ''' PeripheralType is 2 for EtherCAT and -1 when no connection is open. PeripheralState is 1
-        ''' when connected and -1 after a failed connect.
-        ''' </summary>
-        Dim PeripheralType As SByte
-        Dim PeripheralInfos As String
-        Dim PeripheralState As SByte
-    End Structure
-
 
     Public FenetreComConfig As ComConfig = New ComConfig() 'Creates the com config window
     Public Const c_COM_TIMEOUT As Int16 = 1 'Communication timeout value
@@ -28,7 +17,7 @@ Module GlobalDeclarations
     ''' </summary>
     Public LastPeripheralParam(4) As String
 
-    Public CommunicationConfig As CommConfigType
+    Public CommunicationConfig As DriveInterface.CommConfig
 
 
     ''' <summary>

@@ -82,6 +82,7 @@ Module SimulatorManagement
         ' Every failure jumps to End_Function, which returns False; Exit Function skips it on
         ' success.
         Send_SIMULATOR_SDO = True
+        SDO_RX_COB_ID = SDO_RX + NodeID : SDO_TX_COB_ID = SDO_TX + NodeID
 
         ' AbortCode is reset so a code from an earlier call does not survive. It stays 0 when
         ' sending fails.

@@ -88,6 +88,45 @@ Module USBManagement
 
 #Region "Function/Sub to manage the USB Device"
     ''' <summary>
+    ''' Noms "COMn" des ports COM virtuels USB (Win32_SerialPort dont le PNPDeviceID commence par USB),
+    ''' Nothing s'il n'y en a aucun ou si WMI échoue.
+    ''' </summary>
+    Public Function USBComPortAvailable() As String()
+        Dim Liste As New List(Of String)
+        Try
+            For Each WmiUSBDevice As ManagementObject In New ManagementObjectSearcher("root\cimv2", "SELECT * FROM Win32_SerialPort").Get
+                If UCase(CStr(WmiUSBDevice("PNPDeviceID"))).StartsWith("USB") Then Liste.Add(CStr(WmiUSBDevice("DeviceID")))
+            Next
+        Catch ex As Exception
+            MessageToLogFile("USBComPortAvailable procedure failed (" & ex.Message & ")")
+        End Try
+        If Liste.Count = 0 Then Return Nothing
+        Return Liste.ToArray
+    End Function
+
+    ''' <summary>
+    ''' Ouvre le port USB choisi et lance sa surveillance.
+    ''' </summary>
+    Public Function USB_Connect() As Boolean
+        Try
+            If ComPort.IsOpen Then ComPort.Close()
+            ComPort.PortName = "COM" & FenetreComConfig.CboSelectUSBComPort.Tag(FenetreComConfig.CboSelectUSBComPort.SelectedIndex)
+            ComPort.Open()
+            TimerSurveillanceUSB.Enabled = True
+            CommunicationConfig.PeripheralType = 4
+            CommunicationConfig.PeripheralState = 1
+            CommunicationConfig.PeripheralInfos = ComPort.PortName
+            USB_Connect = True
+        Catch ex As Exception
+            CommunicationConfig.PeripheralType = -1
+            CommunicationConfig.PeripheralInfos = ""
+            CommunicationConfig.PeripheralState = -1
+            USB_Connect = False
+            MessageToLogFile("USB_Connect procedure failed (" & ex.Message & ")")
+        End Try
+    End Function
+
+    ''' <summary>
     ''' Elapsed runs on a thread-pool thread; the flag skips a tick while the previous check is
     ''' still running.
     ''' </summary>
