@@ -9,9 +9,9 @@ Public NotInheritable Class ComConfig
     ''' <summary>
     ''' These flags are set only by ReadINIfile and stay False until it has run.
     ''' </summary>
-    Private EthercatAutorized As Boolean = False
-    Private IXXATAutorized As Boolean = False
-    Private USBAutorized As Boolean = False
+    Friend EthercatAutorized As Boolean = False
+    Friend IXXATAutorized As Boolean = False
+    Friend USBAutorized As Boolean = False
 
     Public Sub ReadINIfile()
 
