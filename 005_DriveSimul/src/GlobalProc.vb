@@ -37,7 +37,7 @@ Module GlobalProc
             If Right(AllUsersDataPath, 1) = "\" Then
                 AllUsersDataPath = Mid(AllUsersDataPath, 1, Len(AllUsersDataPath) - 1)
             End If
-            SimulPath = AllUsersDataPath & "\DriveStudio\Driveserver\"
+            SimulPath = AllUsersDataPath & "\DriveStudio\DriveServer\"
 
             ' Deleting with all contents means every start begins with an empty DriveSimul folder.
             If My.Computer.FileSystem.DirectoryExists(SimulPath & "DriveSimul") Then My.Computer.FileSystem.DeleteDirectory(SimulPath & "DriveSimul", FileIO.DeleteDirectoryOption.DeleteAllContents)
