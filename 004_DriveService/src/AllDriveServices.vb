@@ -27,7 +27,7 @@ Public Class AllDriveServices
         Catch
         End Try
         If Valeur = "" Then Valeur = Environment.GetEnvironmentVariable("ProgramData")
-        AllUsersDataPath = Replace(Valeur, "\\", "\").TrimEnd("\"c)
+        AllUsersDataPath = (Valeur & "").Replace("\\", "\").TrimEnd("\"c)
         Var_COM_TIMEOUT = c_COM_TIMEOUT
         FenetreComConfig.UpdateInterface()
         FenetreComConfig.TranslateForm()
