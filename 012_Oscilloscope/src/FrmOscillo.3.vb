@@ -834,6 +834,7 @@ Partial Public Class FrmOscillo
         Dim TmpBuffer As String
 
         If Not NoEvent Then
+            NoEvent = True
 
             TmpBuffer = Rtb_AdditionalTitleOnPrint.Text
             If InStr(TmpBuffer, "< add a title >") <> 0 Then
@@ -849,6 +850,7 @@ Partial Public Class FrmOscillo
 
                 End If
             End If
+            NoEvent = False
 
         End If
 
@@ -881,6 +883,7 @@ Partial Public Class FrmOscillo
         Dim TmpBuffer As String
 
         If Not NoEvent Then
+            NoEvent = True
 
             TmpBuffer = Rtb_AdditionalCommentOnPrint.Text
             If InStr(TmpBuffer, "< add a comment >") <> 0 Then
@@ -896,6 +899,7 @@ Partial Public Class FrmOscillo
 
                 End If
             End If
+            NoEvent = False
 
         End If
 
