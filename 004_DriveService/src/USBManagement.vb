@@ -46,6 +46,8 @@ Module USBManagement
                     ' to a number from 0 to 255 throws and ends this block, leaving the list
                     ' partly filled.
                     ComNumber = Replace(UCase(AvailableUSBComPortList(i)), "COM", "")
+                    ' The list is Sorted: the numbers of the items placed after Fb move down one slot with them.
+                    Array.Copy(FenetreComConfig.CboSelectUSBComPort.Tag, Fb, FenetreComConfig.CboSelectUSBComPort.Tag, Fb + 1, i - Fb)
                     FenetreComConfig.CboSelectUSBComPort.Tag(Fb) = ComNumber
                 Next
                 If FenetreComConfig.CboSelectUSBComPort.Items.Count >= 1 Then FenetreComConfig.CboSelectUSBComPort.SelectedIndex = 0

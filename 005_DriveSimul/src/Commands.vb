@@ -25,7 +25,7 @@ Public Class Commands
     Dim DriveFound As Boolean = False 'Drive in simulator and not in application
 
         For CanMessageIndex = 0 To UBound(SimulDeviceList)
-            If Identifier = SimulDeviceList(CanMessageIndex).NodeID Then
+            If Identifier = SimulDeviceList(CanMessageIndex).NodeID And SimulDeviceList(CanMessageIndex).DriveClass IsNot Nothing Then
                 DriveFound = True
                 Exit For
             End If
