@@ -267,7 +267,7 @@ Partial Public Class FrmOscillo
         MAJ_CurseursT()
     End Sub
 
-    'Etiquettes T1/T2 sous leurs lignes et écart de temps dT (µs, la base de temps étant en µs par division)
+    'Etiquettes T1/T2 au pied de leurs lignes et écart de temps dT (µs, la base de temps étant en µs par division)
     Private Sub MAJ_CurseursT()
         Dim Etiquettes() As Label = {Lbl_CursorT1, Lbl_CursorT2}
         Dim X As Double
@@ -276,7 +276,7 @@ Partial Public Class FrmOscillo
                 X = PositionCurseurT(N)
                 With Chart1.ChartAreas(0).AxisX
                     Etiquettes(N - 1).Visible = Not Double.IsNaN(X) AndAlso X >= .Minimum AndAlso X <= .Maximum
-                    If Etiquettes(N - 1).Visible Then Etiquettes(N - 1).Left = .ValueToPixelPosition(X) - Etiquettes(N - 1).Width / 2
+                    If Etiquettes(N - 1).Visible Then Etiquettes(N - 1).Location = New Point(.ValueToPixelPosition(X) - Etiquettes(N - 1).Width / 2, Chart1.ClientSize.Height - Etiquettes(N - 1).Height - 2)
                 End With
             Next
             If Double.IsNaN(PositionCurseurT(1)) Or Double.IsNaN(PositionCurseurT(2)) Then
