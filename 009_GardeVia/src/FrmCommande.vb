@@ -1,5 +1,7 @@
 Public Class FrmCommande
 
+    Private SplashScreenWindow As New FrmSplashScreen
+
     Private Sub FrmCommande_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         ' The timer stays off until the module has been referenced. Otherwise a tick would find no

@@ -14,4 +14,13 @@ Module GlobalProc
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Sets LangueCourante from the line "Langue=N" of the configuration file.
+    ''' </summary>
+    Sub AnalyserConfig(ByVal FileName As String)
+        For Each Ligne As String In System.IO.File.ReadAllLines(FileName)
+            If Ligne.StartsWith("Langue=") Then LangueCourante = CInt(Val(Mid(Ligne, 8)))
+        Next
+    End Sub
+
 End Module

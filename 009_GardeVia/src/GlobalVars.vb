@@ -23,4 +23,25 @@ Module GlobalVars
 
     Public TimerStopWrapper As System.Windows.Forms.Timer
 
+    ''' <summary>
+    ''' Data folder: &lt;Common AppData&gt;\DriveStudio.
+    ''' </summary>
+    Public AllUsersDataPath As String
+    ''' <summary>
+    ''' Language index given to Translate: 3 = English, the default.
+    ''' </summary>
+    Public LangueCourante As Integer = 3
+    ''' <summary>
+    ''' Read from HKEY_USERS\.Default\Software\DriveServer\Infos: the server's process name (no .exe), its exe's
+    ''' full path and the dictionaries folder handed on to the module.
+    ''' </summary>
+    Public DriveServerNameKey As String
+    Public DriveServerPathKey As String
+    Public DictionariesPathKey As String
+    Public DriveServerStarted As Boolean
+    ''' <summary>
+    ''' The wrapper instance handed to the module.
+    ''' </summary>
+    Public objMyClassInstance As Object
+
 End Module
