@@ -562,6 +562,7 @@ Partial Public Class FrmOscillo
         AtLeastOneDriveConnected = False
         ReDim DeviceList(-1)
         Toolstrip_ConnectionStatus.Text = "Disconnected"
+        Btn_Connect.Text = "Connect"
 
     End Sub
     'Lecture de la configuration du scope des drives : signaux des voies, trigger, base de temps

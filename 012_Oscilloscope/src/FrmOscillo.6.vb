@@ -16,7 +16,6 @@ Partial Public Class FrmOscillo
 
         If ConnectedOnServer Then
             DisconnectFromDevices()
-            Btn_Connect.Text = "Connect"
             MessageInfos("Disconnected from the drive server", Color.Black)
             Exit Sub
         End If
@@ -82,7 +81,6 @@ Partial Public Class FrmOscillo
         Catch ex As Exception
             MessageToLogFile("Erreur de Fct_CommConfig : " & ex.Message)
             DisconnectFromDevices()
-            Btn_Connect.Text = "Connect"
             MessageInfos("Connection to the drive server failed!", Color.Red)
             Exit Sub
         End Try

@@ -28,10 +28,10 @@ Public Class ConnectTriggerTests
     Private Shared Drive As DriveInterface.IDriveService, NumeroClient As Short
 
     Private ReadOnly Messages As New List(Of String)
-    Private WithEvents Automate As New Timer With {.Interval = 100, .Enabled = True}
+    Private WithEvents Automate As New Timer With {.Interval = 100}
 
     Public Sub New()
-        If FenetreServeur IsNot Nothing Then Exit Sub
+        If Hote IsNot Nothing Then Exit Sub
         Dim Donnees As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "DonneesServeur")
         My.Computer.FileSystem.CopyDirectory(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Dictionaries"), Path.Combine(Donnees, "DriveStudio", "DriveServer", "Dictionaries"), True)
         Registry.LocalMachine.CreateSubKey("SOFTWARE\Microsoft\Windows\CurrentVersion\Explorer\Shell Folders").SetValue("Common AppData", Donnees)
@@ -39,18 +39,21 @@ Public Class ConnectTriggerTests
         Registry.Users.CreateSubKey(".DEFAULT\Software\DriveServer\Infos").SetValue("DriveServerName", Process.GetCurrentProcess.ProcessName)
         Registry.Users.CreateSubKey(".DEFAULT\Software\DriveServer\Infos").SetValue("DriveServerPath", Path.Combine(Donnees, "absent.exe"))
 
-        Dim Pret As New Threading.ManualResetEvent(False)
-        Dim Fil As New Threading.Thread(Sub()
-                                            Dim F As New Form With {.ShowInTaskbar = False}
-                                            AddHandler F.Load, Sub() Pret.Set()
-                                            FenetreServeur = F
-                                            Application.Run(F)
-                                        End Sub) With {.IsBackground = True}
-        Fil.SetApartmentState(Threading.ApartmentState.STA)
-        Fil.Start()
-        Pret.WaitOne()
-        Hote = New ServiceHost(GetType(DriveService.AllDriveServices))
-        Hote.Open()
+        If FenetreServeur Is Nothing Then
+            Dim Pret As New Threading.ManualResetEvent(False)
+            Dim Fil As New Threading.Thread(Sub()
+                                                Dim F As New Form With {.ShowInTaskbar = False}
+                                                AddHandler F.Load, Sub() Pret.Set()
+                                                FenetreServeur = F
+                                                Application.Run(F)
+                                            End Sub) With {.IsBackground = True}
+            Fil.SetApartmentState(Threading.ApartmentState.STA)
+            Fil.Start()
+            Pret.WaitOne()
+        End If
+        Dim Nouveau As New ServiceHost(GetType(DriveService.AllDriveServices))
+        Nouveau.Open()
+        Hote = Nouveau
 
         'Le simulateur choisi dans la fenêtre du serveur, puis DRIVEPAR.TXT et "load" : le drive a son dictionnaire
         Client()
@@ -157,6 +160,7 @@ Public Class ConnectTriggerTests
     End Sub
 
     Private Function Connecter(Optional ByVal ServeurPresent As Boolean = True) As FrmOscillo
+        Automate.Enabled = True
         Dim Depart As New FrmStart
         Depart.Show()
         Attendre(Function() MyFrmOscillo IsNot Nothing AndAlso MyFrmOscillo.Visible)
@@ -189,6 +193,7 @@ Public Class ConnectTriggerTests
         Fenetre.Btn_Connect.PerformClick()
         Assert.False(ConnectedOnServer)
         Assert.Equal("Disconnected", Fenetre.Toolstrip_ConnectionStatus.Text)
+        Assert.Equal("Connect", Fenetre.Btn_Connect.Text)
     End Sub
 
     <Fact>
