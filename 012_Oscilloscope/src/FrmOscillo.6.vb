@@ -327,8 +327,7 @@ Partial Public Class FrmOscillo
         If ReadTriggerStatus() And TriggeringInProgress And Not BufferReadingInProgress Then
             TriggeringInProgress = False
             TimTrigger.Enabled = False
-            'Point d'appel de la lecture des tampons (issue 11 écrit StartReadDevicesBuffers) :
-            'StartReadDevicesBuffers()
+            StartReadDevicesBuffers()
         End If
 
     End Sub

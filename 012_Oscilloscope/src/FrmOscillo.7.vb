@@ -49,7 +49,8 @@ Partial Public Class FrmOscillo
 
         Dim I As Integer = IndiceVoie(sender)
 
-        If Not LoadCompleted Then Exit Sub
+        'Rien tant que la fiche n'a pas rempli ses tableaux de contrôles (Me.Load)
+        If Not LoadCompleted OrElse TabTxtSignalOnCH(I) IsNot sender Then Exit Sub
         If Channel(I).SignalName = "" Then
             TabTxtSignalOnCH(I).ForeColor = Color.Gray
         Else
@@ -131,7 +132,7 @@ Partial Public Class FrmOscillo
     'Signaux sur les voies du scope (5802), trigger et base de temps, puis armement (5800 = 1) et attente du trigger (TimTrigger)
     Private Function DemarrerAcquisition() As Boolean
 
-        Dim Mapping As UInteger, d As Double, Facteur As Integer, Pretrig As Integer
+        Dim Mapping As UInteger, Facteur As Integer
         Dim Utilise As Boolean
         Dim Codes() As Integer = {0, 1, 2, 3, 12, 8}
 
@@ -164,10 +165,8 @@ Partial Public Class FrmOscillo
                 For I As Integer = 0 To 7
                     If Channel(I).DeviceNodeID = Appareil.NodeID Then Channel(I).SamplingFactor = Facteur
                 Next
-                d = Facteur * Appareil.MinimumSamplingTime
-                Pretrig = Math.Max(0, Math.Min(Appareil.BufferLen, Math.Round(Val(Replace(Txt_TriggerPosition.Text, ",", ".")) / d + Appareil.BufferLen - TimeBaseCourante() * 10 / d / 2)))
-                WriteDriveParameter(Appareil.NodeID, "5805", "00", DataTypes.Integer32, Pretrig, 1)
             Next
+            EcrirePretrigger(Val(Replace(Txt_TriggerPosition.Text, ",", ".")))
 
             'Trigger : source, type et niveau sur le drive de trigger
             WriteDriveParameter(NodeIDAxeTrig, ScopeTriggerSourceIndex, ScopeTriggerSourceSubIndex, DataTypes.Unsigned16, Channel(VoieTrigger()).DeviceChannelNumber, 1)

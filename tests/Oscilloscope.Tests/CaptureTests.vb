@@ -1,0 +1,205 @@
+Imports System.IO
+Imports System.Linq
+Imports System.Reflection
+Imports System.ServiceModel
+Imports System.Windows.Forms
+Imports Microsoft.Win32
+Imports System.Drawing
+Imports Xunit
+Imports Serveur = DriveService
+
+''' <summary>
+''' Issue 11 : le serveur dans le processus (ServiceHost(AllDriveServices), son thread de fenêtres comme DriveHost),
+''' le simulateur connecté et le drive 1 chargé. Si un autre test du processus a déjà ouvert le serveur (le port
+''' est pris), celui-ci sert tel quel.
+''' </summary>
+Public Class ServeurSimule
+    Implements IDisposable
+    Public ReadOnly Donnees As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "CaptureData")
+    Private Hote As ServiceHost
+    Private Client As DriveInterface.IDriveService
+
+    Public Sub New()
+        Dim Dictionnaires = Path.Combine(Donnees, "DriveStudio", "DriveServer", "Dictionaries")
+        Dim Installes = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Dictionaries")
+        My.Computer.FileSystem.CopyDirectory(Installes, Dictionnaires, True)
+        Registry.Users.CreateSubKey(".DEFAULT\Software\DriveServer\Infos").SetValue("DictionariesPath", Dictionnaires)
+        Hote = New ServiceHost(GetType(Serveur.AllDriveServices))
+        Try
+            Hote.Open()
+        Catch
+            Hote = Nothing
+            Exit Sub
+        End Try
+        Registry.LocalMachine.CreateSubKey("SOFTWARE\Microsoft\Windows\CurrentVersion\Explorer\Shell Folders").SetValue("Common AppData", Donnees)
+
+        'Le thread de fenêtres du serveur, ouvert avant l'oscilloscope (AllDriveServices passe par la première fenêtre)
+        Dim Pret As New Threading.ManualResetEvent(False)
+        Dim F As New Form With {.ShowInTaskbar = False}
+        AddHandler F.Load, Sub() Pret.Set()
+        Dim Fil As New Threading.Thread(Sub() Application.Run(F)) With {.IsBackground = True}
+        Fil.SetApartmentState(Threading.ApartmentState.STA)
+        Fil.Start()
+        Pret.WaitOne()
+
+        'Un client choisit le simulateur dans la fenêtre du serveur et charge le drive 1
+        Client = New DuplexChannelFactory(Of DriveInterface.IDriveService)(New InstanceContext(New CbCallbackClass), "NetTcpBinding_IDriveService").CreateChannel()
+        Dim N = Client.Fct_AddClientReference(False), Type As SByte, Infos As String = Nothing
+        Dim Choix = Threading.Tasks.Task.Run(Function() Client.Fct_CommConfig(N, Type, Infos, 3))
+        Dim ComConfig As Form = Nothing
+        Do While ComConfig Is Nothing
+            Threading.Thread.Sleep(100)
+            ComConfig = F.Invoke(New Func(Of Form)(Function() Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(X) X.GetType.Name = "ComConfig" AndAlso X.Visible)))
+        Loop
+        ComConfig.Invoke(New Action(Sub()
+                                        CType(ComConfig.Controls.Find("Opt_Simulator", True)(0), RadioButton).Checked = True
+                                        CType(ComConfig.Controls.Find("Btn_StartStopCOM", True)(0), Button).PerformClick()
+                                    End Sub))
+        Assert.Equal(CSByte(1), Choix.Result)
+        Dim Octets = System.Text.Encoding.ASCII.GetBytes("DRIVEPAR.TXT")
+        Assert.Equal(1, Client.Fct_WritePort(N, 1, "5F40", "00", Octets))
+        Octets = File.ReadAllBytes(Path.Combine(Installes, "DRIVEPAR.TXT"))
+        Assert.Equal(1, Client.Fct_WritePort(N, 1, "5F49", "00", Octets))
+        Octets = System.Text.Encoding.ASCII.GetBytes("load")
+        Assert.Equal(1, Client.Fct_WritePort(N, 1, "1011", "01", Octets))
+    End Sub
+
+    'Simulateur arrêté, serveur fermé : un autre test peut ouvrir le sien (le thread de fenêtres reste)
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If Hote Is Nothing Then Exit Sub
+        Client.Sub_StopPeripheral()
+        Hote.Abort()
+    End Sub
+End Class
+
+Public Class CaptureTests
+    Implements IClassFixture(Of ServeurSimule), IDisposable
+
+    Private ReadOnly Fenetre As FrmOscillo
+    'Signal à choisir dans le sélecteur ouvert (objet du dictionnaire)
+    Private SignalAChoisir As String = ""
+    Private WithEvents Automate As New Timer With {.Interval = 100, .Enabled = True}
+
+    'La fenêtre ouverte par FrmStart, reliée au serveur comme Btn_Connect le fait
+    Public Sub New(ByVal Serveur As ServeurSimule)
+        Dim Depart As New FrmStart
+        Depart.Show()
+        Attendre(Function() MyFrmOscillo IsNot Nothing AndAlso MyFrmOscillo.Visible)
+        Fenetre = MyFrmOscillo
+        AllUsersDataPath = Serveur.Donnees
+        myChannelFactory = New DuplexChannelFactory(Of DriveInterface.IDriveService)(New InstanceContext(New CbCallbackClass), "NetTcpBinding_IDriveService")
+        myService = myChannelFactory.CreateChannel()
+        MyClientNumber = myService.Fct_AddClientReference(True)
+        ConnectedOnServer = True
+        Fenetre.ConnectToDevices()
+        Fenetre.ReadDevicesParameters()
+        Fenetre.ClearInterface()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Automate.Dispose()
+        Fenetre.DisconnectFromDevices()
+        Fenetre.Close()
+    End Sub
+
+    Private Sub Automate_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Automate.Tick
+        Dim Selecteur = Application.OpenForms.OfType(Of FrmSelectObject).FirstOrDefault(Function(F) F.Visible)
+        If Selecteur Is Nothing Or SignalAChoisir = "" Then Exit Sub
+        Selecteur.Lvw_Objects.Items.Cast(Of ListViewItem).First(Function(O) O.Text = SignalAChoisir).Selected = True
+        SignalAChoisir = ""
+        Selecteur.Btn_OK.PerformClick()
+    End Sub
+
+    Private Shared Sub Attendre(ByVal Condition As Func(Of Boolean), Optional ByVal Ms As Integer = 10000)
+        Dim Chrono = Stopwatch.StartNew
+        Do Until Condition() Or Chrono.ElapsedMilliseconds > Ms
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        Loop
+    End Sub
+
+    Private Shared Sub Evenement(ByVal Controle As Control, ByVal Nom As String, ByVal Args As EventArgs)
+        Controle.GetType.GetMethod(Nom, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Controle, {Args})
+    End Sub
+
+    Private Sub Choisir(ByVal Zone As Control, ByVal Signal As String)
+        SignalAChoisir = Signal
+        Evenement(Zone, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
+        Evenement(Zone, "OnClick", EventArgs.Empty)
+    End Sub
+
+    Private Function Lire(ByVal Index As String, ByVal SousIndex As String) As Object
+        Dim V As Object = Nothing
+        Assert.Equal(1, Fenetre.ReadDriveParameter(1, Index, SousIndex, DriveInterface.DataTypes.Unsigned32, V, 1))
+        Return V
+    End Function
+
+    <Fact>
+    Public Sub DeuxSignauxChoisisSontCapturesEtTraces()
+        Choisir(Fenetre.Txt_SignalOnCH1, "0x6041/00")
+        Choisir(Fenetre.Lbl_CH2, "0x6060/00")
+        Assert.Equal("0x6041/00 on DriveSimul axis", Fenetre.Txt_SignalOnCH1.Text)
+        Assert.Equal(Fenetre.Btn_CH2_Color.BackColor, Fenetre.Txt_SignalOnCH2.ForeColor)
+        Assert.Equal({1, 2}, {Channel(0).DeviceChannelNumber, Channel(1).DeviceChannelNumber})
+        Assert.Equal(2, Fenetre.Cbo_TriggerSource.Items.Count)
+
+        Fenetre.Btn_Start.PerformClick()
+        Assert.Equal(&H60410010UI, Lire("5802", "01"))
+        Assert.Equal(&H60600008UI, Lire("5802", "02"))
+        Assert.Equal(1UI, Lire("5800", "00"))
+        Attendre(Function() Channel(1).Points IsNot Nothing And Not Fenetre.BufferReadingInProgress)
+
+        'Tampon par défaut du dictionnaire (4 espaces) : un échantillon, U16 sur la voie 1, I8 sur la voie 2
+        Assert.Equal({8224.0}, Channel(0).Points)
+        Assert.Equal({32.0}, Channel(1).Points)
+        Assert.Equal(1, Fenetre.Chart1.Series("Channel_1").Points.Count)
+        Assert.Equal(1, Fenetre.Chart1.Series("Channel_2").Points.Count)
+    End Sub
+
+    <Fact>
+    Public Sub StopPendantLAttenteFinitSansLecture()
+        Choisir(Fenetre.Txt_SignalOnCH1, "0x6041/00")
+        Fenetre.Btn_Start.PerformClick()
+        Fenetre.Btn_Stop.PerformClick()
+        Attendre(Function() False, 1000)
+
+        Assert.Null(Channel(0).Points)
+        Assert.False(Fenetre.TriggeringInProgress Or Fenetre.BufferReadingInProgress)
+        Assert.Equal(0UI, Lire("5800", "00"))
+    End Sub
+
+    <Fact>
+    Public Sub UneVoiePuisToutesRepassentAOff()
+        Choisir(Fenetre.Txt_SignalOnCH1, "0x6041/00")
+        Choisir(Fenetre.Txt_SignalOnCH2, "0x6060/00")
+        Evenement(Fenetre.Txt_SignalOnCH2, "OnMouseDown", New MouseEventArgs(MouseButtons.Right, 1, 5, 5, 0))
+        Fenetre.CMS4_SetThisChannelToOff.PerformClick()
+
+        Assert.Equal(DefaultSignalText, Fenetre.Txt_SignalOnCH2.Text)
+        Assert.Equal(Color.Gray, Fenetre.Txt_SignalOnCH2.ForeColor)
+        Assert.Equal("", Channel(1).SignalName)
+        Assert.Equal(1, Fenetre.Cbo_TriggerSource.Items.Count)
+
+        Fenetre.CMS4_SetAllChannelsToOff.PerformClick()
+        Assert.Equal(DefaultSignalText, Fenetre.Txt_SignalOnCH1.Text)
+        Assert.Equal(0, Fenetre.Cbo_TriggerSource.Items.Count)
+    End Sub
+
+    <Fact>
+    Public Sub RefreshEnchaineLesCapturesJusquAStopRefresh()
+        Choisir(Fenetre.Txt_SignalOnCH1, "0x6041/00")
+        Fenetre.Btn_Refresh.PerformClick()
+        For Capture As Integer = 1 To 2
+            Attendre(Function() Channel(0).Points IsNot Nothing)
+            Assert.NotNull(Channel(0).Points)
+            Channel(0).Points = Nothing
+        Next
+        Fenetre.Btn_StopRefresh.PerformClick()
+        Attendre(Function() Not Fenetre.TriggeringInProgress And Not Fenetre.BufferReadingInProgress)
+        Channel(0).Points = Nothing
+        Attendre(Function() False, 1000)
+
+        Assert.Null(Channel(0).Points)
+    End Sub
+
+End Class
