@@ -6,87 +6,27 @@ Imports System.Windows.Forms
 Imports Microsoft.Win32
 Imports System.Drawing
 Imports Xunit
-Imports Serveur = DriveService
 
-''' <summary>
-''' Issue 11 : le serveur dans le processus (ServiceHost(AllDriveServices), son thread de fenêtres comme DriveHost),
-''' le simulateur connecté et le drive 1 chargé. Si un autre test du processus a déjà ouvert le serveur (le port
-''' est pris), celui-ci sert tel quel.
-''' </summary>
-Public Class ServeurSimule
-    Implements IDisposable
-    Public ReadOnly Donnees As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "CaptureData")
-    Private Hote As ServiceHost
-    Private Client As DriveInterface.IDriveService
-
-    Public Sub New()
-        Dim Dictionnaires = Path.Combine(Donnees, "DriveStudio", "DriveServer", "Dictionaries")
-        Dim Installes = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Dictionaries")
-        My.Computer.FileSystem.CopyDirectory(Installes, Dictionnaires, True)
-        Registry.Users.CreateSubKey(".DEFAULT\Software\DriveServer\Infos").SetValue("DictionariesPath", Dictionnaires)
-        Hote = New ServiceHost(GetType(Serveur.AllDriveServices))
-        Try
-            Hote.Open()
-        Catch
-            Hote = Nothing
-            Exit Sub
-        End Try
-        Registry.LocalMachine.CreateSubKey("SOFTWARE\Microsoft\Windows\CurrentVersion\Explorer\Shell Folders").SetValue("Common AppData", Donnees)
-
-        'Le thread de fenêtres du serveur, ouvert avant l'oscilloscope (AllDriveServices passe par la première fenêtre)
-        Dim Pret As New Threading.ManualResetEvent(False)
-        Dim F As New Form With {.ShowInTaskbar = False}
-        AddHandler F.Load, Sub() Pret.Set()
-        Dim Fil As New Threading.Thread(Sub() Application.Run(F)) With {.IsBackground = True}
-        Fil.SetApartmentState(Threading.ApartmentState.STA)
-        Fil.Start()
-        Pret.WaitOne()
-
-        'Un client choisit le simulateur dans la fenêtre du serveur et charge le drive 1
-        Client = New DuplexChannelFactory(Of DriveInterface.IDriveService)(New InstanceContext(New CbCallbackClass), "NetTcpBinding_IDriveService").CreateChannel()
-        Dim N = Client.Fct_AddClientReference(False), Type As SByte, Infos As String = Nothing
-        Dim Choix = Threading.Tasks.Task.Run(Function() Client.Fct_CommConfig(N, Type, Infos, 3))
-        Dim ComConfig As Form = Nothing
-        Do While ComConfig Is Nothing
-            Threading.Thread.Sleep(100)
-            ComConfig = F.Invoke(New Func(Of Form)(Function() Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(X) X.GetType.Name = "ComConfig" AndAlso X.Visible)))
-        Loop
-        ComConfig.Invoke(New Action(Sub()
-                                        CType(ComConfig.Controls.Find("Opt_Simulator", True)(0), RadioButton).Checked = True
-                                        CType(ComConfig.Controls.Find("Btn_StartStopCOM", True)(0), Button).PerformClick()
-                                    End Sub))
-        Assert.Equal(CSByte(1), Choix.Result)
-        Dim Octets = System.Text.Encoding.ASCII.GetBytes("DRIVEPAR.TXT")
-        Assert.Equal(1, Client.Fct_WritePort(N, 1, "5F40", "00", Octets))
-        Octets = File.ReadAllBytes(Path.Combine(Installes, "DRIVEPAR.TXT"))
-        Assert.Equal(1, Client.Fct_WritePort(N, 1, "5F49", "00", Octets))
-        Octets = System.Text.Encoding.ASCII.GetBytes("load")
-        Assert.Equal(1, Client.Fct_WritePort(N, 1, "1011", "01", Octets))
-    End Sub
-
-    'Simulateur arrêté, serveur fermé : un autre test peut ouvrir le sien (le thread de fenêtres reste)
-    Public Sub Dispose() Implements IDisposable.Dispose
-        If Hote Is Nothing Then Exit Sub
-        Client.Sub_StopPeripheral()
-        Hote.Abort()
-    End Sub
-End Class
-
+'Issue 11 : signaux choisis dans le sélecteur, capture, Stop, Refresh, voies remises à Off, sur le serveur du processus
+'(ConnectTriggerTests le démarre une fois : simulateur connecté, drive 1 chargé)
 Public Class CaptureTests
-    Implements IClassFixture(Of ServeurSimule), IDisposable
+    Implements IDisposable
 
     Private ReadOnly Fenetre As FrmOscillo
     'Signal à choisir dans le sélecteur ouvert (objet du dictionnaire)
     Private SignalAChoisir As String = ""
     Private WithEvents Automate As New Timer With {.Interval = 100, .Enabled = True}
 
-    'La fenêtre ouverte par FrmStart, reliée au serveur comme Btn_Connect le fait
-    Public Sub New(ByVal Serveur As ServeurSimule)
+    'La fenêtre ouverte par FrmStart, reliée au serveur comme Btn_Connect le fait (sans la fenêtre de configuration)
+    Public Sub New()
+        Dim Serveur As New ConnectTriggerTests
+        Dim Donnees As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "DonneesServeur")
+        Registry.Users.CreateSubKey(".DEFAULT\Software\DriveServer\Infos").SetValue("DictionariesPath", Path.Combine(Donnees, "DriveStudio", "DriveServer", "Dictionaries"))
         Dim Depart As New FrmStart
         Depart.Show()
         Attendre(Function() MyFrmOscillo IsNot Nothing AndAlso MyFrmOscillo.Visible)
         Fenetre = MyFrmOscillo
-        AllUsersDataPath = Serveur.Donnees
+        AllUsersDataPath = Donnees
         myChannelFactory = New DuplexChannelFactory(Of DriveInterface.IDriveService)(New InstanceContext(New CbCallbackClass), "NetTcpBinding_IDriveService")
         myService = myChannelFactory.CreateChannel()
         MyClientNumber = myService.Fct_AddClientReference(True)
