@@ -69,6 +69,8 @@ Public Class DisplayTests
     Public Sub Dispose() Implements IDisposable.Dispose
         Automate.Dispose()
         If Not F.IsDisposed Then F.Close()
+        'Les couleurs choisies passent dans My.Settings : les tests suivants repartent des réglages d'origine
+        Global.Oscilloscope.My.MySettings.Default.Reload()
     End Sub
 
     Private Shared Sub Attendre(ByVal Condition As Func(Of Boolean))
