@@ -106,7 +106,6 @@ Partial Public Class FrmOscillo
     Private Sub Cbo_TimeBase_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cbo_TimeBase.Click, Cbo_TimeBase.SelectedIndexChanged
 
         Dim Position As Double
-        Dim Facteur As Short
 
         If NoEvent Or Cbo_TimeBase.SelectedIndex < 0 Then Exit Sub
 
@@ -114,9 +113,7 @@ Partial Public Class FrmOscillo
             If AtLeastOneDriveConnected Then
                 Position = Val(Replace(Txt_TriggerPosition.Text, ",", "."))
                 For Each Appareil As DeviceStruct In DeviceList
-                    'Tampon entier = 10 divisions : facteur · période minimale · BufferLen = TimeBase · 10
-                    Facteur = Math.Max(1, Math.Round(TimeBaseCourante() * 10 / (Appareil.MinimumSamplingTime * Appareil.BufferLen)))
-                    WriteDriveParameter(Appareil.NodeID, "5804", "04", DataTypes.Integer16, Facteur, 1)
+                    WriteDriveParameter(Appareil.NodeID, "5804", "04", DataTypes.Integer16, FacteurEchantillonnage(Appareil), 1)
                 Next
                 EcrirePretrigger(Position)
                 ReadDevicesTimeBaseConfiguration()
@@ -132,6 +129,12 @@ Partial Public Class FrmOscillo
         End Try
 
     End Sub
+
+    'Facteur d'échantillonnage d'un drive pour la base de temps choisie : tampon entier = 10 divisions
+    '(facteur · période minimale · BufferLen = TimeBase · 10), inverse de ReadDevicesTimeBaseConfiguration
+    Private Function FacteurEchantillonnage(ByVal Appareil As DeviceStruct) As Short
+        Return Math.Max(1, Math.Round(TimeBaseCourante() * 10 / (Appareil.MinimumSamplingTime * Appareil.BufferLen)))
+    End Function
 
     'Période d'échantillonnage du drive de trigger à côté de la base de temps
     Private Sub AfficherPeriodeEchantillonnage()
@@ -181,10 +184,12 @@ Partial Public Class FrmOscillo
 
     End Sub
 
+    'Code 0x5822:02 de chaque élément de Cbo_TriggerType
+    Private Shared ReadOnly CodesTypeTrigger() As Short = {0, 1, 2, 3, 12, 8}
+
     'Type du trigger : code 0x5822:02 (inverse de ReadDevicesTriggerConfiguration) ; masque affiché pour "Bit mask" et "Trigger pattern"
     Private Sub Cbo_TriggerType_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cbo_TriggerType.Click, Cbo_TriggerType.SelectedIndexChanged
 
-        Dim Codes() As Short = {0, 1, 2, 3, 12, 8}
         Dim AvecMasque As Boolean = (Cbo_TriggerType.SelectedIndex = 4 Or Cbo_TriggerType.SelectedIndex = 5)
 
         For I As Integer = 0 To 15
@@ -195,7 +200,7 @@ Partial Public Class FrmOscillo
         Btn_HelpTriggerMask.Visible = AvecMasque
 
         If NoEvent Or Cbo_TriggerType.SelectedIndex < 0 Or Not AtLeastOneDriveConnected Then Exit Sub
-        WriteDriveParameter(NodeIDAxeTrig, "5822", "02", DataTypes.Integer16, Codes(Cbo_TriggerType.SelectedIndex), 1)
+        WriteDriveParameter(NodeIDAxeTrig, "5822", "02", DataTypes.Integer16, CodesTypeTrigger(Cbo_TriggerType.SelectedIndex), 1)
 
     End Sub
 
@@ -207,7 +212,14 @@ Partial Public Class FrmOscillo
         Return Nothing
     End Function
 
-    'Niveau du trigger sur Entrée : 0x5822:03 = niveau / facteur d'unité de la voie de trigger
+    '0x5822:03 = niveau / facteur d'unité de la voie de trigger
+    Private Sub EcrireNiveauTrigger(ByVal Niveau As Double)
+        Dim UnitFactor As Double = Channel(VoieTrigger()).DisplayParameters.UnitFactor
+        If UnitFactor = 0 Then UnitFactor = 1
+        WriteDriveParameter(NodeIDAxeTrig, "5822", "03", DataTypes.Integer32, CInt(Math.Round(Niveau / UnitFactor)), 1)
+    End Sub
+
+    'Niveau du trigger sur Entrée
     Private Sub Txt_TriggerLevel_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Txt_TriggerLevel.KeyDown
 
         If e.KeyCode <> Keys.Enter Then Exit Sub
@@ -216,11 +228,7 @@ Partial Public Class FrmOscillo
         Dim Niveau As Double? = ValeurSaisie(Txt_TriggerLevel)
         If Not Niveau.HasValue Then Exit Sub
 
-        Dim UnitFactor As Double = Channel(Math.Max(0, PCChannelTrigNbr - 1)).DisplayParameters.UnitFactor
-        If UnitFactor = 0 Then UnitFactor = 1
-        If AtLeastOneDriveConnected Then
-            WriteDriveParameter(NodeIDAxeTrig, "5822", "03", DataTypes.Integer32, CInt(Math.Round(Niveau.Value / UnitFactor)), 1)
-        End If
+        If AtLeastOneDriveConnected Then EcrireNiveauTrigger(Niveau.Value)
         MAJ_PositionLignesDeclenchement()
         MAJ_PositionLabelsCurseurs()
 

@@ -134,7 +134,6 @@ Partial Public Class FrmOscillo
 
         Dim Mapping As UInteger, Facteur As Integer
         Dim Utilise As Boolean
-        Dim Codes() As Integer = {0, 1, 2, 3, 12, 8}
 
         If TriggeringInProgress Or BufferReadingInProgress Then Return False
         If Not AtLeastOneDriveConnected OrElse Not Channel.Any(Function(C) C.Selected And C.SignalName <> "") Then
@@ -160,7 +159,7 @@ Partial Public Class FrmOscillo
                 If Not Utilise Then Continue For
 
                 'Base de temps : la mémoire du scope couvre les 10 divisions (inverse de ReadDevicesTimeBaseConfiguration)
-                Facteur = Math.Max(1, Math.Round(TimeBaseCourante() * 10 / (Appareil.MinimumSamplingTime * Appareil.BufferLen)))
+                Facteur = FacteurEchantillonnage(Appareil)
                 WriteDriveParameter(Appareil.NodeID, "5804", "04", DataTypes.Integer16, Facteur, 1)
                 For I As Integer = 0 To 7
                     If Channel(I).DeviceNodeID = Appareil.NodeID Then Channel(I).SamplingFactor = Facteur
@@ -170,10 +169,8 @@ Partial Public Class FrmOscillo
 
             'Trigger : source, type et niveau sur le drive de trigger
             WriteDriveParameter(NodeIDAxeTrig, ScopeTriggerSourceIndex, ScopeTriggerSourceSubIndex, DataTypes.Unsigned16, Channel(VoieTrigger()).DeviceChannelNumber, 1)
-            If Cbo_TriggerType.SelectedIndex >= 0 Then WriteDriveParameter(NodeIDAxeTrig, "5822", "02", DataTypes.Integer16, Codes(Cbo_TriggerType.SelectedIndex), 1)
-            With Channel(VoieTrigger()).DisplayParameters
-                WriteDriveParameter(NodeIDAxeTrig, "5822", "03", DataTypes.Integer32, Math.Round(Val(Replace(Txt_TriggerLevel.Text, ",", ".")) / If(.UnitFactor = 0, 1, .UnitFactor)), 1)
-            End With
+            If Cbo_TriggerType.SelectedIndex >= 0 Then WriteDriveParameter(NodeIDAxeTrig, "5822", "02", DataTypes.Integer16, CodesTypeTrigger(Cbo_TriggerType.SelectedIndex), 1)
+            EcrireNiveauTrigger(Val(Replace(Txt_TriggerLevel.Text, ",", ".")))
 
             'Armement
             For Each Appareil As DeviceStruct In DeviceList
