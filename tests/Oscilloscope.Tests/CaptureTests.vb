@@ -50,22 +50,10 @@ Public Class CaptureTests
         Selecteur.Btn_OK.PerformClick()
     End Sub
 
-    Private Shared Sub Attendre(ByVal Condition As Func(Of Boolean), Optional ByVal Ms As Integer = 10000)
-        Dim Chrono = Stopwatch.StartNew
-        Do Until Condition() Or Chrono.ElapsedMilliseconds > Ms
-            Application.DoEvents()
-            Threading.Thread.Sleep(20)
-        Loop
-    End Sub
-
-    Private Shared Sub Evenement(ByVal Controle As Control, ByVal Nom As String, ByVal Args As EventArgs)
-        Controle.GetType.GetMethod(Nom, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Controle, {Args})
-    End Sub
-
     Private Sub Choisir(ByVal Zone As Control, ByVal Signal As String)
         SignalAChoisir = Signal
-        Evenement(Zone, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
-        Evenement(Zone, "OnClick", EventArgs.Empty)
+        Declencher(Zone, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
+        Declencher(Zone, "OnClick", EventArgs.Empty)
     End Sub
 
     Private Function Lire(ByVal Index As String, ByVal SousIndex As String) As Object
@@ -112,7 +100,7 @@ Public Class CaptureTests
     Public Sub UneVoiePuisToutesRepassentAOff()
         Choisir(Fenetre.Txt_SignalOnCH1, "0x6041/00")
         Choisir(Fenetre.Txt_SignalOnCH2, "0x6060/00")
-        Evenement(Fenetre.Txt_SignalOnCH2, "OnMouseDown", New MouseEventArgs(MouseButtons.Right, 1, 5, 5, 0))
+        Declencher(Fenetre.Txt_SignalOnCH2, "OnMouseDown", New MouseEventArgs(MouseButtons.Right, 1, 5, 5, 0))
         Fenetre.CMS4_SetThisChannelToOff.PerformClick()
 
         Assert.Equal(DefaultSignalText, Fenetre.Txt_SignalOnCH2.Text)

@@ -104,31 +104,12 @@ Public Class ConnectTriggerTests
     End Function
 
     Private Sub Automate_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Automate.Tick
-        For Each F As Form In Application.OpenForms.Cast(Of Form).ToList
-            If F.GetType.Name = "MessageBoxForm" AndAlso F.Visible Then
-                Dim Type = F.GetType
-                Messages.Add(Type.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(F))
-                F.DialogResult = DialogResult.OK
-            End If
-        Next
+        RepondreMessages(Messages)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Automate.Dispose()
         If MyFrmOscillo IsNot Nothing AndAlso Not MyFrmOscillo.IsDisposed Then MyFrmOscillo.Close()
-    End Sub
-
-    Private Shared Sub Attendre(ByVal Condition As Func(Of Boolean))
-        Dim Chrono = Stopwatch.StartNew
-        Do Until Condition() Or Chrono.ElapsedMilliseconds > 10000
-            Application.DoEvents()
-            Threading.Thread.Sleep(20)
-        Loop
-    End Sub
-
-    'Evénement d'un contrôle comme l'utilisateur le déclenche (OnClick, OnKeyDown)
-    Private Shared Sub Declencher(ByVal Controle As Control, ByVal Methode As String, ByVal Args As EventArgs)
-        GetType(Control).GetMethod(Methode, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Controle, {Args})
     End Sub
 
     Private Shared Sub Saisir(ByVal Champ As TextBox, ByVal Texte As String)

@@ -22,34 +22,21 @@ Public Class DisplayTests
     Private WithEvents Automate As New Timer With {.Interval = 100, .Enabled = True}
     Private F As FrmOscillo
 
-    Private Shared Function Membre(ByVal Objet As Object, ByVal Nom As String) As Object
-        Dim Type = Objet.GetType
-        Do Until Type.GetField(Nom, BindingFlags.NonPublic Or BindingFlags.Instance) IsNot Nothing
-            Type = Type.BaseType
-        Loop
-        Return Type.GetField(Nom, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Objet)
-    End Function
-
     Private Sub Automate_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Automate.Tick
-        For Each Fenetre As Form In Application.OpenForms.Cast(Of Form).ToList
-            If Fenetre.GetType.Name = "MessageBoxForm" AndAlso Fenetre.Visible Then
-                Messages.Add(Membre(Fenetre, "msgbox_text"))
-                Fenetre.DialogResult = DialogResult.OK
-            End If
-        Next
+        RepondreMessages(Messages)
         If MyFrmOscillo Is Nothing Then Exit Sub
-        Dim Dialogue As Form = Membre(MyFrmOscillo.ColorDialog1, "form")
+        Dim Dialogue As Form = Champ(MyFrmOscillo.ColorDialog1, "form")
         If Not CouleurAChoisir.IsEmpty AndAlso Dialogue IsNot Nothing AndAlso Dialogue.Visible Then
-            CType(Membre(MyFrmOscillo.ColorDialog1, "selectedColorPanel"), Panel).BackColor = CouleurAChoisir
+            CType(Champ(MyFrmOscillo.ColorDialog1, "selectedColorPanel"), Panel).BackColor = CouleurAChoisir
             CouleurAChoisir = Color.Empty
             GetType(ColorDialog).GetMethod("OnClickOkButton", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(MyFrmOscillo.ColorDialog1, {Nothing, EventArgs.Empty})
         End If
         If FichierAOuvrir <> "" Then
-            Dim Nom As ComboBox = Membre(MyFrmOscillo.OpenFileDialog1, "fileNameComboBox")
+            Dim Nom As ComboBox = Champ(MyFrmOscillo.OpenFileDialog1, "fileNameComboBox")
             If Nom IsNot Nothing AndAlso Nom.FindForm IsNot Nothing AndAlso Nom.FindForm.Visible Then
                 Nom.Text = FichierAOuvrir
                 FichierAOuvrir = ""
-                CType(Membre(MyFrmOscillo.OpenFileDialog1, "openSaveButton"), Button).PerformClick()
+                CType(Champ(MyFrmOscillo.OpenFileDialog1, "openSaveButton"), Button).PerformClick()
             End If
         End If
     End Sub
@@ -71,14 +58,6 @@ Public Class DisplayTests
         If Not F.IsDisposed Then F.Close()
         'Les couleurs choisies passent dans My.Settings : les tests suivants repartent des réglages d'origine
         Global.Oscilloscope.My.MySettings.Default.Reload()
-    End Sub
-
-    Private Shared Sub Attendre(ByVal Condition As Func(Of Boolean))
-        Dim Chrono = Stopwatch.StartNew
-        Do Until Condition() Or Chrono.ElapsedMilliseconds > 10000
-            Application.DoEvents()
-            Threading.Thread.Sleep(20)
-        Loop
     End Sub
 
     'Un bouton ne réagit que visible : sa page est affichée d'abord

@@ -22,22 +22,9 @@ Public Class FilesPrintTests
         "Channel: 3", "DeviceName: Drive1", "SignalName: Courant", "SignalUnit: A", "MinimumSamplingTime: 62.5", "SamplingFactor: 4",
         "Signe: 1", "UnitFactor: 1", "Offset: 2500", "Color: -16776961", "NumberOfSamples: 2", "SampleValue: 1", "SampleValue: 2")
 
-    Private Shared Function Champ(ByVal Objet As Object, ByVal Nom As String) As Object
-        Dim Type = Objet.GetType
-        Do Until Type.GetField(Nom, BindingFlags.NonPublic Or BindingFlags.Instance) IsNot Nothing
-            Type = Type.BaseType
-        Loop
-        Return Type.GetField(Nom, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Objet)
-    End Function
-
     'Messages : OK (texte noté) ; dialogues d'ouverture et d'enregistrement : le fichier suivant de la file
     Private Sub Automate_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Automate.Tick
-        For Each F As Form In Application.OpenForms.Cast(Of Form).ToList
-            If F.GetType.Name = "MessageBoxForm" AndAlso F.Visible Then
-                Messages.Add(Champ(F, "msgbox_text"))
-                F.DialogResult = DialogResult.OK
-            End If
-        Next
+        RepondreMessages(Messages)
         If Fichiers.Count = 0 OrElse MyFrmOscillo Is Nothing Then Exit Sub
         For Each Dialogue As FileDialog In {MyFrmOscillo.OpenFileDialog1, MyFrmOscillo.SaveFileDialog1}
             Dim Nom As ComboBox = Champ(Dialogue, "fileNameComboBox")

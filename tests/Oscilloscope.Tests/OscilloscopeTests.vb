@@ -15,21 +15,8 @@ Public Class OscilloscopeTests
     Private FichierAOuvrir As String = ""
     Private WithEvents Automate As New Timer With {.Interval = 100, .Enabled = True}
 
-    Private Shared Function Champ(ByVal Objet As Object, ByVal Nom As String) As Object
-        Dim Type = Objet.GetType
-        Do Until Type.GetField(Nom, BindingFlags.NonPublic Or BindingFlags.Instance) IsNot Nothing
-            Type = Type.BaseType
-        Loop
-        Return Type.GetField(Nom, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Objet)
-    End Function
-
     Private Sub Automate_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Automate.Tick
-        For Each F As Form In Application.OpenForms.Cast(Of Form).ToList
-            If F.GetType.Name = "MessageBoxForm" AndAlso F.Visible Then
-                Messages.Add(Champ(F, "msgbox_text"))
-                F.DialogResult = DialogResult.OK
-            End If
-        Next
+        RepondreMessages(Messages)
         If FichierAOuvrir <> "" AndAlso MyFrmOscillo IsNot Nothing Then
             Dim Nom As ComboBox = Champ(MyFrmOscillo.OpenFileDialog1, "fileNameComboBox")
             If Nom IsNot Nothing AndAlso Nom.FindForm IsNot Nothing AndAlso Nom.FindForm.Visible Then
@@ -44,14 +31,6 @@ Public Class OscilloscopeTests
     Public Sub Dispose() Implements IDisposable.Dispose
         Automate.Dispose()
         If MyFrmOscillo IsNot Nothing AndAlso Not MyFrmOscillo.IsDisposed Then MyFrmOscillo.Close()
-    End Sub
-
-    Private Shared Sub Attendre(ByVal Condition As Func(Of Boolean))
-        Dim Chrono = Stopwatch.StartNew
-        Do Until Condition() Or Chrono.ElapsedMilliseconds > 10000
-            Application.DoEvents()
-            Threading.Thread.Sleep(20)
-        Loop
     End Sub
 
     'Un bouton ne réagit que visible : sa page est affichée d'abord
