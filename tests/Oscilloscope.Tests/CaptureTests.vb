@@ -7,7 +7,7 @@ Imports Microsoft.Win32
 Imports System.Drawing
 Imports Xunit
 
-'Issue 11 : signaux choisis dans le sélecteur, capture, Stop, Refresh, voies remises à Off, sur le serveur du processus
+'Issue 11 : signaux choisis dans le sélecteur, capture, Stop, Refresh, voies remises à Off, sur le serveur de ServeurDeTest
 '(ConnectTriggerTests le démarre une fois : simulateur connecté, drive 1 chargé)
 Public Class CaptureTests
     Implements IDisposable
@@ -62,7 +62,7 @@ Public Class CaptureTests
         Return V
     End Function
 
-    <Fact(Skip:="Under Mono the in-process server's window thread and these capture runs crash or stall the test host (native SIGSEGV in WinForms); to be run against a server in its own process")>
+    <Fact>
     Public Sub DeuxSignauxChoisisSontCapturesEtTraces()
         Choisir(Fenetre.Txt_SignalOnCH1, "0x6041/00")
         Choisir(Fenetre.Lbl_CH2, "0x6060/00")
@@ -84,7 +84,7 @@ Public Class CaptureTests
         Assert.Equal(1, Fenetre.Chart1.Series("Channel_2").Points.Count)
     End Sub
 
-    <Fact(Skip:="Under Mono the in-process server's window thread and these capture runs crash or stall the test host (native SIGSEGV in WinForms); to be run against a server in its own process")>
+    <Fact>
     Public Sub StopPendantLAttenteFinitSansLecture()
         Choisir(Fenetre.Txt_SignalOnCH1, "0x6041/00")
         Fenetre.Btn_Start.PerformClick()
@@ -96,7 +96,7 @@ Public Class CaptureTests
         Assert.Equal(0UI, Lire("5800", "00"))
     End Sub
 
-    <Fact(Skip:="Under Mono the in-process server's window thread and these capture runs crash or stall the test host (native SIGSEGV in WinForms); to be run against a server in its own process")>
+    <Fact>
     Public Sub UneVoiePuisToutesRepassentAOff()
         Choisir(Fenetre.Txt_SignalOnCH1, "0x6041/00")
         Choisir(Fenetre.Txt_SignalOnCH2, "0x6060/00")
@@ -113,7 +113,7 @@ Public Class CaptureTests
         Assert.Equal(0, Fenetre.Cbo_TriggerSource.Items.Count)
     End Sub
 
-    <Fact(Skip:="Under Mono the in-process server's window thread and these capture runs crash or stall the test host (native SIGSEGV in WinForms); to be run against a server in its own process")>
+    <Fact>
     Public Sub RefreshEnchaineLesCapturesJusquAStopRefresh()
         Choisir(Fenetre.Txt_SignalOnCH1, "0x6041/00")
         Fenetre.Btn_Refresh.PerformClick()

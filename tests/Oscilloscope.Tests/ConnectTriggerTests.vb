@@ -2,13 +2,12 @@ Imports System.IO
 Imports System.Linq
 Imports System.Reflection
 Imports System.ServiceModel
-Imports System.Threading.Tasks
 Imports System.Windows.Forms
 Imports Microsoft.Win32
 Imports Oscilloscope
 Imports Xunit
 
-'Issue 10 : Btn_Connect sur un ServiceHost(AllDriveServices) du test (simulateur connecté, dictionnaire du drive chargé),
+'Issue 10 : Btn_Connect sur le serveur de ServeurDeTest (simulateur connecté, dictionnaire du drive chargé),
 'puis base de temps et trigger lus et écrits dans le drive
 Public Class ConnectTriggerTests
     Implements IDisposable
@@ -21,46 +20,45 @@ Public Class ConnectTriggerTests
         End Sub
     End Class
 
-    'Fenêtre du thread d'interface du serveur (comme Form1 de DriveHost) : ouverte avant l'oscilloscope, car
-    'AllDriveServices fait son travail par la première fenêtre ouverte
-    Private Shared FenetreServeur As Form
-    Private Shared Hote As ServiceHost
+    'Le serveur (ServeurDeTest), dans son propre processus
+    Private Shared Serveur As Process
     Private Shared Drive As DriveInterface.IDriveService, NumeroClient As Short
 
     Private ReadOnly Messages As New List(Of String)
     Private WithEvents Automate As New Timer With {.Interval = 100}
 
     Public Sub New()
-        If Hote IsNot Nothing Then Exit Sub
+        If Serveur IsNot Nothing AndAlso Not Serveur.HasExited Then Exit Sub
         Dim Donnees As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "DonneesServeur")
         My.Computer.FileSystem.CopyDirectory(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Dictionaries"), Path.Combine(Donnees, "DriveStudio", "DriveServer", "Dictionaries"), True)
-        Registry.LocalMachine.CreateSubKey("SOFTWARE\Microsoft\Windows\CurrentVersion\Explorer\Shell Folders").SetValue("Common AppData", Donnees)
-        'Le serveur "tourne" : c'est ce processus
-        Registry.Users.CreateSubKey(".DEFAULT\Software\DriveServer\Infos").SetValue("DriveServerName", Process.GetCurrentProcess.ProcessName)
-        Registry.Users.CreateSubKey(".DEFAULT\Software\DriveServer\Infos").SetValue("DriveServerPath", Path.Combine(Donnees, "absent.exe"))
+        'Ecrites sur disque (Close) pour le processus du serveur
+        With Registry.LocalMachine.CreateSubKey("SOFTWARE\Microsoft\Windows\CurrentVersion\Explorer\Shell Folders")
+            .SetValue("Common AppData", Donnees)
+            .Close()
+        End With
+        'Le serveur "tourne" : l'oscilloscope cherche le nom de ce processus
+        With Registry.Users.CreateSubKey(".DEFAULT\Software\DriveServer\Infos")
+            .SetValue("DriveServerName", Process.GetCurrentProcess.ProcessName)
+            .SetValue("DriveServerPath", Path.Combine(Donnees, "absent.exe"))
+            .Close()
+        End With
 
-        If FenetreServeur Is Nothing Then
-            Dim Pret As New Threading.ManualResetEvent(False)
-            Dim Fil As New Threading.Thread(Sub()
-                                                Dim F As New Form With {.ShowInTaskbar = False}
-                                                AddHandler F.Load, Sub() Pret.Set()
-                                                FenetreServeur = F
-                                                Application.Run(F)
-                                            End Sub) With {.IsBackground = True}
-            Fil.SetApartmentState(Threading.ApartmentState.STA)
-            Fil.Start()
-            Pret.WaitOne()
-        End If
-        Dim Nouveau As New ServiceHost(GetType(DriveService.AllDriveServices))
-        Nouveau.Open()
-        Hote = Nouveau
+        'Un serveur neuf : le client de l'ancien ne vaut plus
+        Drive = Nothing
+        Serveur = Process.Start(New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ServeurDeTest.exe") & """ " & Process.GetCurrentProcess.Id) With {.UseShellExecute = False})
+        Dim Fin As Date = Now.AddSeconds(30)
+        Do
+            Try
+                Client()
+                Exit Do
+            Catch When Now < Fin
+                Threading.Thread.Sleep(200)
+            End Try
+        Loop
 
         'Le simulateur choisi dans la fenêtre du serveur, puis DRIVEPAR.TXT et "load" : le drive a son dictionnaire
-        Client()
         Dim Type As SByte, Infos As String = Nothing
-        Dim Choix = Task.Run(Function() Drive.Fct_CommConfig(NumeroClient, Type, Infos, 3))
-        RepondreComConfig("Btn_StartStopCOM", "Opt_Simulator").Wait()
-        Assert.Equal(CSByte(1), Choix.Result)
+        Assert.Equal(CSByte(1), Drive.Fct_CommConfig(NumeroClient, Type, Infos, 3))
         Dim Fichier() As Byte = File.ReadAllBytes(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Dictionaries", "DRIVEPAR.TXT"))
         Assert.Equal(1, Drive.Fct_WritePort(NumeroClient, 1, "5F40", "0", Text.Encoding.ASCII.GetBytes("DRIVEPAR.TXT")))
         Assert.Equal(1, Drive.Fct_WritePort(NumeroClient, 1, "5F49", "0", Fichier))
@@ -86,22 +84,6 @@ Public Class ConnectTriggerTests
         Client()
         Assert.Equal(1, Drive.Fct_WritePort(NumeroClient, 1, Index, SousIndex, BitConverter.GetBytes(Valeur).Take(Taille).ToArray))
     End Sub
-
-    'Attend la fenêtre de configuration du serveur, coche l'option donnée et appuie sur le bouton
-    Private Shared Function RepondreComConfig(ByVal Bouton As String, Optional ByVal Choix As String = "") As Task
-        Return Task.Run(Sub()
-                            Dim F As Form = Nothing
-                            Dim Fin As Date = Now.AddSeconds(20)
-                            Do While F Is Nothing And Now < Fin
-                                Threading.Thread.Sleep(100)
-                                F = FenetreServeur.Invoke(New Func(Of Form)(Function() Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(X) X.GetType.Name = "ComConfig" AndAlso X.Visible)))
-                            Loop
-                            F.Invoke(New Action(Sub()
-                                                    If Choix <> "" Then CType(F.Controls.Find(Choix, True)(0), RadioButton).Checked = True
-                                                    CType(F.Controls.Find(Bouton, True)(0), Button).PerformClick()
-                                                End Sub))
-                        End Sub)
-    End Function
 
     Private Sub Automate_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Automate.Tick
         RepondreMessages(Messages)
@@ -140,14 +122,12 @@ Public Class ConnectTriggerTests
         Application.DoEvents()
     End Sub
 
-    Private Function Connecter(Optional ByVal ServeurPresent As Boolean = True) As FrmOscillo
+    Private Function Connecter() As FrmOscillo
         Automate.Enabled = True
         Dim Depart As New FrmStart
         Depart.Show()
         Attendre(Function() MyFrmOscillo IsNot Nothing AndAlso MyFrmOscillo.Visible)
         AllUsersDataPath = Path.Combine(Path.GetTempPath, "OscilloscopeTests")
-        'Le simulateur est déjà connecté : la fenêtre du serveur est fermée
-        If ServeurPresent Then RepondreComConfig("Btn_Close")
         Afficher(MyFrmOscillo.Btn_Connect)
         MyFrmOscillo.Btn_Connect.PerformClick()
         Afficher(MyFrmOscillo.Cbo_TriggerType)
@@ -227,17 +207,12 @@ Public Class ConnectTriggerTests
 
     <Fact>
     Public Sub SansServeurQuiRepondLaConnexionEchoue()
-        Hote.Abort()
-        Try
-            Dim Fenetre = Connecter(False)
-            Assert.Equal({"Connection to the drive server failed!"}, Messages)
-            Assert.False(ConnectedOnServer)
-            Assert.Equal("Connect", Fenetre.Btn_Connect.Text)
-        Finally
-            Drive = Nothing
-            Hote = New ServiceHost(GetType(DriveService.AllDriveServices))
-            Hote.Open()
-        End Try
+        Serveur.Kill()
+        Serveur.WaitForExit()
+        Dim Fenetre = Connecter()
+        Assert.Equal({"Connection to the drive server failed!"}, Messages)
+        Assert.False(ConnectedOnServer)
+        Assert.Equal("Connect", Fenetre.Btn_Connect.Text)
     End Sub
 
 End Class
