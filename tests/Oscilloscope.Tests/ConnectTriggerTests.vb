@@ -112,16 +112,6 @@ Public Class ConnectTriggerTests
         Ecrire("5805", "00", 4, 1010)
     End Sub
 
-    'Un contrôle ne réagit que visible : sa page est affichée d'abord
-    Private Shared Sub Afficher(ByVal Controle As Control)
-        Dim Page = Controle.Parent
-        Do Until Page Is Nothing OrElse TypeOf Page Is TabPage
-            Page = Page.Parent
-        Loop
-        If Page IsNot Nothing Then MyFrmOscillo.TabControl1.SelectedTab = Page
-        Application.DoEvents()
-    End Sub
-
     Private Function Connecter() As FrmOscillo
         Automate.Enabled = True
         Dim Depart As New FrmStart

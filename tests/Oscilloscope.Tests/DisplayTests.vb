@@ -31,14 +31,7 @@ Public Class DisplayTests
             CouleurAChoisir = Color.Empty
             GetType(ColorDialog).GetMethod("OnClickOkButton", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(MyFrmOscillo.ColorDialog1, {Nothing, EventArgs.Empty})
         End If
-        If FichierAOuvrir <> "" Then
-            Dim Nom As ComboBox = Champ(MyFrmOscillo.OpenFileDialog1, "fileNameComboBox")
-            If Nom IsNot Nothing AndAlso Nom.FindForm IsNot Nothing AndAlso Nom.FindForm.Visible Then
-                Nom.Text = FichierAOuvrir
-                FichierAOuvrir = ""
-                CType(Champ(MyFrmOscillo.OpenFileDialog1, "openSaveButton"), Button).PerformClick()
-            End If
-        End If
+        If FichierAOuvrir <> "" AndAlso RepondreFichier(MyFrmOscillo.OpenFileDialog1, FichierAOuvrir) Then FichierAOuvrir = ""
     End Sub
 
     Public Sub New()
@@ -58,17 +51,6 @@ Public Class DisplayTests
         If Not F.IsDisposed Then F.Close()
         'Les couleurs choisies passent dans My.Settings : les tests suivants repartent des réglages d'origine
         Global.Oscilloscope.My.MySettings.Default.Reload()
-    End Sub
-
-    'Un bouton ne réagit que visible : sa page est affichée d'abord
-    Private Sub Cliquer(ByVal Bouton As Button)
-        Dim Page = Bouton.Parent
-        Do Until Page Is Nothing OrElse TypeOf Page Is TabPage
-            Page = Page.Parent
-        Loop
-        If Page IsNot Nothing Then F.TabControl1.SelectedTab = Page
-        Application.DoEvents()
-        Bouton.PerformClick()
     End Sub
 
     Private Function Y(Optional ByVal Serie As String = "Channel_1") As Double()

@@ -27,10 +27,8 @@ Public Class FilesPrintTests
         RepondreMessages(Messages)
         If Fichiers.Count = 0 OrElse MyFrmOscillo Is Nothing Then Exit Sub
         For Each Dialogue As FileDialog In {MyFrmOscillo.OpenFileDialog1, MyFrmOscillo.SaveFileDialog1}
-            Dim Nom As ComboBox = Champ(Dialogue, "fileNameComboBox")
-            If Nom IsNot Nothing AndAlso Nom.FindForm IsNot Nothing AndAlso Nom.FindForm.Visible Then
-                Nom.Text = Fichiers.Dequeue
-                CType(Champ(Dialogue, "openSaveButton"), Button).PerformClick()
+            If RepondreFichier(Dialogue, Fichiers.Peek) Then
+                Fichiers.Dequeue()
                 Exit For
             End If
         Next
@@ -50,9 +48,7 @@ Public Class FilesPrintTests
     'Clic d'un bouton (sa page affichée d'abord) avec le fichier à donner au dialogue
     Private Sub Cliquer(ByVal Bouton As Button, Optional ByVal Fichier As String = Nothing)
         If Fichier IsNot Nothing Then Fichiers.Enqueue(Fichier)
-        MyFrmOscillo.TabControl1.SelectedTab = Bouton.Parent
-        Application.DoEvents()
-        Bouton.PerformClick()
+        Aides.Cliquer(Bouton)
     End Sub
 
     'La fenêtre ouverte par FrmStart, la trace de test chargée par Btn_LoadTrace

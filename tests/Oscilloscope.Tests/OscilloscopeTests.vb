@@ -17,31 +17,13 @@ Public Class OscilloscopeTests
 
     Private Sub Automate_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Automate.Tick
         RepondreMessages(Messages)
-        If FichierAOuvrir <> "" AndAlso MyFrmOscillo IsNot Nothing Then
-            Dim Nom As ComboBox = Champ(MyFrmOscillo.OpenFileDialog1, "fileNameComboBox")
-            If Nom IsNot Nothing AndAlso Nom.FindForm IsNot Nothing AndAlso Nom.FindForm.Visible Then
-                Nom.Text = FichierAOuvrir
-                FichierAOuvrir = ""
-                CType(Champ(MyFrmOscillo.OpenFileDialog1, "openSaveButton"), Button).PerformClick()
-            End If
-        End If
+        If FichierAOuvrir <> "" AndAlso MyFrmOscillo IsNot Nothing AndAlso RepondreFichier(MyFrmOscillo.OpenFileDialog1, FichierAOuvrir) Then FichierAOuvrir = ""
     End Sub
 
     'xunit crée une instance par test : la fenêtre et l'automate du test s'arrêtent avec lui
     Public Sub Dispose() Implements IDisposable.Dispose
         Automate.Dispose()
         If MyFrmOscillo IsNot Nothing AndAlso Not MyFrmOscillo.IsDisposed Then MyFrmOscillo.Close()
-    End Sub
-
-    'Un bouton ne réagit que visible : sa page est affichée d'abord
-    Private Shared Sub Cliquer(ByVal Bouton As Button)
-        Dim Page = Bouton.Parent
-        Do Until Page Is Nothing OrElse TypeOf Page Is TabPage
-            Page = Page.Parent
-        Loop
-        If Page IsNot Nothing Then MyFrmOscillo.TabControl1.SelectedTab = Page
-        Application.DoEvents()
-        Bouton.PerformClick()
     End Sub
 
     Private Function Ouvrir() As FrmStart
