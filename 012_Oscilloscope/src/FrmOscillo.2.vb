@@ -483,6 +483,7 @@ Partial Public Class FrmOscillo
                 End If
             Next
             UpdateTriggerSources()
+            SelectTriggerSourceItem()
             Return True
 
         Catch ex As Exception

@@ -159,12 +159,13 @@ Partial Public Class FrmOscillo
     End Sub
 
     ' Designer and Me.Load set these boxes too; Me.Load reads Screen from My.Settings after InitializeComponent, and
-    ' FrmOscillo_FormClosing writes Screen back to My.Settings.
+    ' FrmOscillo_FormClosing writes Screen back to My.Settings. Each box sets only its own value: while Me.Load sets
+    ' them one by one, the boxes not yet set still hold their designer defaults.
     Private Sub Chk_Grid_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Chk_HorizontalGrid.CheckedChanged, Chk_VerticalGrid.CheckedChanged, Chk_Origin.CheckedChanged
         Try
-            GlobalVariable.Screen.HorizontalGrid = Chk_HorizontalGrid.Checked
-            GlobalVariable.Screen.VerticalGrid = Chk_VerticalGrid.Checked
-            GlobalVariable.Screen.Origin = Chk_Origin.Checked
+            If sender Is Chk_HorizontalGrid Then GlobalVariable.Screen.HorizontalGrid = Chk_HorizontalGrid.Checked
+            If sender Is Chk_VerticalGrid Then GlobalVariable.Screen.VerticalGrid = Chk_VerticalGrid.Checked
+            If sender Is Chk_Origin Then GlobalVariable.Screen.Origin = Chk_Origin.Checked
             Chart1.ChartAreas(0).AxisY.MajorGrid.Enabled = GlobalVariable.Screen.HorizontalGrid
             Chart1.ChartAreas(0).AxisX.MajorGrid.Enabled = GlobalVariable.Screen.VerticalGrid
             Chart1.Series("X_Origin").Enabled = GlobalVariable.Screen.Origin

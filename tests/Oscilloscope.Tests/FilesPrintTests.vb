@@ -72,6 +72,7 @@ Public Class FilesPrintTests
         Cliquer(Fenetre.Btn_SaveTrace, Sauvee)
         Fenetre.Cbo_TimeBase.SelectedIndex = 0
         Fenetre.Txt_TriggerPosition.Text = "0"
+        Fenetre.Cbo_TriggerSource.SelectedIndex = 1
 
         Cliquer(Fenetre.Btn_LoadTrace, Sauvee)
         Cliquer(Fenetre.Btn_SaveTrace, Resauvee)
@@ -80,6 +81,8 @@ Public Class FilesPrintTests
         Assert.Equal(File.ReadAllText(Sauvee), File.ReadAllText(Resauvee))
         Assert.Equal(7, Fenetre.Cbo_TimeBase.SelectedIndex)
         Assert.Equal("250", Fenetre.Txt_TriggerPosition.Text)
+        'La source de trigger affichée est celle en usage
+        Assert.StartsWith("CH" & PCChannelTrigNbr & " ", Fenetre.Cbo_TriggerSource.Text)
         Assert.Equal({True, False, True, False}, Channel.Take(4).Select(Function(C) C.Selected).ToArray)
         Assert.Equal({10.0, -20.5, 30.0}, Channel(0).Points)
         Assert.Equal({&H606C, -1, 4.0, Color.Fuchsia.ToArgb}, {Channel(0).SignalIndex, Channel(0).DisplayParameters.Signe, Channel(0).SamplingFactor, Channel(0).DisplayParameters.Color.ToArgb})

@@ -24,6 +24,8 @@ Public Class OscilloscopeTests
     Public Sub Dispose() Implements IDisposable.Dispose
         Automate.Dispose()
         If MyFrmOscillo IsNot Nothing AndAlso Not MyFrmOscillo.IsDisposed Then MyFrmOscillo.Close()
+        'Les réglages écrits à la fermeture ne passent pas au test suivant
+        Global.Oscilloscope.My.MySettings.Default.Reload()
     End Sub
 
     Private Function Ouvrir() As FrmStart
@@ -50,9 +52,16 @@ Public Class OscilloscopeTests
         Assert.Equal(7, Fenetre.TabControl1.TabPages.Count)
         Assert.Equal(DefaultSignalText, Fenetre.Txt_SignalOnCH1.Text)
         Assert.Equal(Color.Fuchsia, Fenetre.Chart1.Series("Channel_1").Color)
+        'Grilles et origine ôtées : elles le restent au démarrage suivant
+        Fenetre.Chk_Origin.Checked = False
+        Fenetre.Chk_VerticalGrid.Checked = False
+        Fenetre.Chk_HorizontalGrid.Checked = False
         Fenetre.Close()
         Attendre(Function() Depart.IsDisposed)
         Assert.True(Depart.IsDisposed)
+        Ouvrir()
+        Assert.Equal({False, False, False}, {MyFrmOscillo.Chk_Origin.Checked, MyFrmOscillo.Chk_VerticalGrid.Checked, MyFrmOscillo.Chk_HorizontalGrid.Checked})
+        Assert.False(MyFrmOscillo.Chart1.ChartAreas(0).AxisY.MajorGrid.Enabled)
     End Sub
 
     <Fact>
