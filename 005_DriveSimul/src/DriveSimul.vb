@@ -235,6 +235,13 @@ Partial Public Class Drive
             ObjectList(Index).Procedure = AddressOf DriveFct_6510_5
         End If
 
+        For Channel As Byte = 1 To 4
+            Index = FindObjectInList(&H5803S, Channel)
+            If Index <> -1 Then
+                ObjectList(Index).Procedure = AddressOf DriveFct_5803
+            End If
+        Next
+
     End Sub
 
     '===============================================================================

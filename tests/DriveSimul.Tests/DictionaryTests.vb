@@ -77,4 +77,18 @@ Public Class DictionaryTests
         Assert.Equal(&H6040043UI, Write(15, &H1010, 1, Text("evas")))
     End Sub
 
+    <Fact>
+    Public Sub ScopeBufferHoldsTheMappedObjectsValue()
+        LoadDrive(16)
+        Dim Abort As UInteger
+        ' 5802:01 maps nothing yet: its buffer is refused.
+        Assert.Null(Read(16, &H5803, 1, Abort))
+        Assert.Equal(&H6040043UI, Abort)
+        Assert.Equal(0UI, Write(16, &H6510, 1, BitConverter.GetBytes(12345)))
+        Assert.Equal(0UI, Write(16, &H5802, 1, BitConverter.GetBytes(&H65100120)))
+        Dim Buffer() As Byte = Read(16, &H5803, 1)
+        Assert.Equal(4 * ReadNumber(16, &H5801, 2), Buffer.Length)
+        Assert.All(Enumerable.Range(0, Buffer.Length \ 4), Sub(K) Assert.Equal(12345, BitConverter.ToInt32(Buffer, 4 * K)))
+    End Sub
+
 End Class

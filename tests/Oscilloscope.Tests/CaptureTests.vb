@@ -64,24 +64,26 @@ Public Class CaptureTests
 
     <Fact>
     Public Sub DeuxSignauxChoisisSontCapturesEtTraces()
-        Choisir(Fenetre.Txt_SignalOnCH1, "0x6041/00")
+        Assert.Equal(1, Fenetre.WriteDriveParameter(1, "6510", "01", DriveInterface.DataTypes.Unsigned32, 12345, 1))
+        Assert.Equal(1, Fenetre.WriteDriveParameter(1, "6060", "00", DriveInterface.DataTypes.Integer8, -3, 1))
+        Choisir(Fenetre.Txt_SignalOnCH1, "0x6510/01")
         Choisir(Fenetre.Lbl_CH2, "0x6060/00")
-        Assert.Equal("0x6041/00 on DriveSimul axis", Fenetre.Txt_SignalOnCH1.Text)
+        Assert.Equal("0x6510/01 on DriveSimul axis", Fenetre.Txt_SignalOnCH1.Text)
         Assert.Equal(Fenetre.Btn_CH2_Color.BackColor, Fenetre.Txt_SignalOnCH2.ForeColor)
         Assert.Equal({1, 2}, {Channel(0).DeviceChannelNumber, Channel(1).DeviceChannelNumber})
         Assert.Equal(2, Fenetre.Cbo_TriggerSource.Items.Count)
 
         Fenetre.Btn_Start.PerformClick()
-        Assert.Equal(&H60410010UI, Lire("5802", "01"))
+        Assert.Equal(&H65100120UI, Lire("5802", "01"))
         Assert.Equal(&H60600008UI, Lire("5802", "02"))
         Assert.Equal(1UI, Lire("5800", "00"))
         Attendre(Function() Channel(1).Points IsNot Nothing And Not Fenetre.BufferReadingInProgress)
 
-        'Tampon par défaut du dictionnaire (4 espaces) : un échantillon, U16 sur la voie 1, I8 sur la voie 2
-        Assert.Equal({8224.0}, Channel(0).Points)
-        Assert.Equal({32.0}, Channel(1).Points)
-        Assert.Equal(1, Fenetre.Chart1.Series("Channel_1").Points.Count)
-        Assert.Equal(1, Fenetre.Chart1.Series("Channel_2").Points.Count)
+        'Le drive simulé échantillonne la valeur de l'objet : BufferLen points égaux, U32 sur la voie 1, I8 sur la voie 2
+        Dim BufferLen As Integer = Lire("5801", "02")
+        Assert.Equal(Enumerable.Repeat(12345.0, BufferLen), Channel(0).Points)
+        Assert.Equal(Enumerable.Repeat(-3.0, BufferLen), Channel(1).Points)
+        Assert.Equal(BufferLen, Fenetre.Chart1.Series("Channel_2").Points.Count)
     End Sub
 
     <Fact>
