@@ -1,6 +1,7 @@
 ' Part of the module stand-ins (CALVOBEXModule, and OscilloscopeModule, which links this file): the calls that the
-' wrapper's arguments name ("read NODE INDEX SUB", "write NODE INDEX SUB HEXBYTES", one after the other), made through
-' the wrapper after its communication configuration is read, each result handed to Log.
+' wrapper's arguments name ("read NODE INDEX SUB", "write NODE INDEX SUB HEXBYTES", "config", "stop", "restart",
+' "notify TYPE PARAM1 PARAM2", one after the other), made through the wrapper after its communication configuration is
+' read, each result handed to Log. A call that the wrapper lacks is logged as such.
 Friend Module ScriptCalls
 
     Friend Sub RunCalls(ByVal Wrapper As Object, ByVal Mots() As String, ByVal Log As Action(Of String))
@@ -23,6 +24,27 @@ Friend Module ScriptCalls
                 Dim Ret As Integer = Wrapper.WritePort(CShort(Mots(i + 1)), Mots(i + 2), Mots(i + 3), Donnees, 10)
                 Log("write " & Mots(i + 1) & " " & Mots(i + 2) & " " & Mots(i + 3) & " " & Mots(i + 4) & " -> " & Ret)
                 i += 5
+            ElseIf Mots(i) = "config" Or Mots(i) = "stop" Or Mots(i) = "restart" Or (Mots(i) = "notify" And i + 3 < Mots.Length) Then
+                Try
+                    Select Case Mots(i)
+                        Case "config"
+                            ' The server's settings window stays open until it is closed.
+                            Dim Ok As Boolean = Wrapper.CommConfiguration(PeripheralType, PeripheralInfos, 3)
+                            Log("config -> " & Ok & " type=" & PeripheralType & " infos=" & PeripheralInfos)
+                        Case "stop"
+                            Wrapper.StopPeripheral()
+                            Log("stop")
+                        Case "restart"
+                            Wrapper.RestartPeripheral()
+                            Log("restart")
+                        Case "notify"
+                            Wrapper.NotifyAllClients(CShort(Mots(i + 1)), Mots(i + 2), Mots(i + 3))
+                            Log("notify " & Mots(i + 1) & " " & Mots(i + 2) & " " & Mots(i + 3))
+                    End Select
+                Catch ex As MissingMemberException
+                    Log(Mots(i) & ": this wrapper has no such call")
+                End Try
+                i += If(Mots(i) = "notify", 4, 1)
             Else
                 Log("unknown " & Mots(i))
                 i += 1
