@@ -1,8 +1,9 @@
-' Stands in for CALVOBEXModule.CbClientClass, the outside COM module that GardeVia creates and hands its wrapper to.
-' It makes through the wrapper the calls that GardeVia's arguments name ("read NODE INDEX SUB", "write NODE INDEX SUB
-' HEXBYTES", "config", "stop", "restart", "notify TYPE PARAM1 PARAM2", one after the other: ScriptCalls.vb), writes each result and each progress report to CALVOBEXModule.log beside the
-' program, then closes the wrapper. It returns only when done: it lives in GardeVia's process, so once it returns no
-' CALVOBEXModule process is left and GardeVia's watchdog ends GardeVia, as it does when the real module exits.
+' Stands in for CALVOBEXModule.CbClientClass, the outside COM module that GardeVia creates and hands its wrapper to. It
+' makes through the wrapper the calls that GardeVia's arguments name ("read NODE INDEX SUB", "write NODE INDEX SUB
+' HEXBYTES", "config", "stop", "restart", "notify TYPE PARAM1 PARAM2", one after the other: ScriptCalls.vb), writes each
+' result and each progress report to CALVOBEXModule.log beside the program, then closes the wrapper. It returns only
+' when done: it lives in GardeVia's process, so once it returns no CALVOBEXModule process is left and GardeVia's
+' watchdog ends GardeVia, as it does when the real module exits.
 <System.Runtime.InteropServices.ProgId("CALVOBEXModule.CbClientClass")> _
 Public Class CbClientClass
 

@@ -28,7 +28,7 @@ Friend Module ScriptCalls
                 Try
                     Select Case Mots(i)
                         Case "config"
-                            ' The server's settings window stays open until it is closed.
+                            ' Returns when the server's settings window closes.
                             Dim Ok As Boolean = Wrapper.CommConfiguration(PeripheralType, PeripheralInfos, 3)
                             Log("config -> " & Ok & " type=" & PeripheralType & " infos=" & PeripheralInfos)
                         Case "stop"

@@ -1,9 +1,9 @@
 ' Stands in for OscilloscopeModule.CbClientClass, the outside COM module that OscilloscopeWrapper creates and hands its
 ' wrapper to. It connects through the wrapper (ReferenceToServer), makes the calls that OscilloscopeWrapper's arguments
-' name ("read NODE INDEX SUB", "write NODE INDEX SUB HEXBYTES", "config", …, one after the other: ScriptCalls.vb), writes each result and each server
-' notification to OscilloscopeModule.log beside the program, then closes the wrapper. It returns only when done: it
-' lives in OscilloscopeWrapper's process, so once it returns no OscilloscopeModule process is left and the wrapper's
-' watchdog ends the wrapper, as it does when the real module exits.
+' name ("read NODE INDEX SUB", "write NODE INDEX SUB HEXBYTES", "config", …, one after the other: ScriptCalls.vb),
+' writes each result and each server notification to OscilloscopeModule.log beside the program, then closes the wrapper.
+' It returns only when done: it lives in OscilloscopeWrapper's process, so once it returns no OscilloscopeModule process
+' is left and the wrapper's watchdog ends the wrapper, as it does when the real module exits.
 <System.Runtime.InteropServices.ProgId("OscilloscopeModule.CbClientClass")> _
 Public Class CbClientClass
 
