@@ -14,7 +14,7 @@ Partial Public Class Drive
     Private NodeID As Short
     Private SDOclient(7) As Byte 'buffer Tx
     'Expediteur SDO (Client)
-    Private CCS As Byte '2 bits - Specifier indiquant quel action le client demande
+    Private CCS As Byte '3 bits - Specifier indiquant quel action le client demande
     '1-Toggle bit
     Private n As Byte '3 bits - nombre of octets dans Data[4-7] qui ne contient pas de données à lire ou à écrire
     Private e As Byte '1 bit - Flag indiquant le protocol d'échange (0=segmented transfert)
@@ -93,9 +93,9 @@ Partial Public Class Drive
         ' Clearing first leaves unused reply bytes at zero.
         Array.Clear(SDOclient, 0, SDOclient.Length)
 
-        ' The command specifier is taken from bits 5-6. Case 1 leaves the Select and continues
+        ' The command specifier is taken from bits 5-7. Case 1 leaves the Select and continues
         ' into the download-initiate code below it.
-        CCS = (CanMessage(0) >> 5) And &H3
+        CCS = (CanMessage(0) >> 5) And &H7
         Select Case CCS
             Case 0
                 GoTo BlockSegmentTx

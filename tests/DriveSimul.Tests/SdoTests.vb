@@ -22,6 +22,14 @@ Public Class SdoTests
     End Sub
 
     <Fact>
+    Public Sub AbortAndBlockRequestsAreRefused()
+        ' A client abort (0x80) inside a segmented download is no segment, a block download (0xC0) no upload.
+        Assert.Equal(&H60, Exchange(5, &H21, &H40, &H5F, 0, 12, 0, 0, 0)(0))
+        Assert.Equal(&H5040001UI, BitConverter.ToUInt32(Exchange(5, &H80, &H40, &H5F, 0, 0, 0, 4, 5), 4))
+        Assert.Equal(&H5040001UI, BitConverter.ToUInt32(Exchange(5, &HC0, &H40, &H5F, 0, 0, 0, 0, 0), 4))
+    End Sub
+
+    <Fact>
     Public Sub MissingObjectAborts()
         ' Before a dictionary is loaded only the file objects and 1011:01 exist.
         Assert.Equal(New Byte() {&H80, 0, &H10, 0, 0, 0, 2, 6}, Exchange(3, &H40, 0, &H10, 0, 0, 0, 0, 0))
