@@ -234,7 +234,7 @@ Partial Public Class Drive
                 FileReader.Close()
 
             Catch
-                FileReader.Close()
+                If FileReader IsNot Nothing Then FileReader.Close()
             End Try
         End If
 
@@ -305,6 +305,7 @@ Partial Public Class Drive
                     idxCommaFound = InStr(1, TempValue, ",")
                     idx2ndCommaFound = InStr(idxCommaFound + 1, TempValue, ",")
                     idxEqualFound = InStr(1, TempValue, "=")
+                    If idx2ndCommaFound > idxEqualFound Then idx2ndCommaFound = 0
 
                     If idx2ndCommaFound <> 0 Then
                         ' A third field makes the line a bit write, as in '0x6040,0,4=1'. A bit
@@ -322,6 +323,7 @@ Partial Public Class Drive
 
 
                     LineToProceed = Mid(TempValue, 1, idxCommaFound - 1)
+                    CurrentIndex = "" : CurrentSubIndex = ""
 
                     If InStr(1, LineToProceed, "0x") Then
                         ' Up to four characters after the prefix are kept, so '0x6040' gives
@@ -354,9 +356,9 @@ Partial Public Class Drive
 
                     TempString = Mid(TempValue, idxEqualFound + 1)
 
-                    ' -1 means no entry matches, and the line is ignored. A subindex above FF
-                    ' makes CByte throw, which ends reading of the whole file.
-                    TempInteger = FindObjectInList(CUShort("&H" & CurrentIndex), CByte("&H" & CurrentSubIndex))
+                    ' -1 means no entry matches or a key is neither hex nor numeric, and the line is
+                    ' ignored. A subindex above FF makes CByte throw, which ends reading of the whole file.
+                    TempInteger = If(CurrentIndex = "" Or CurrentSubIndex = "", -1, FindObjectInList(CUShort("&H" & CurrentIndex), CByte("&H" & CurrentSubIndex)))
 
                     If TempInteger <> -1 Then
 
@@ -391,7 +393,7 @@ Partial Public Class Drive
                                 End If
                             Else
                                 If TempBit = 31 Then
-                                    ReturnLong = ReturnLong Or &H80000000
+                                    ReturnLong = ReturnLong Or &H80000000L
                                 Else
                                     ReturnLong = ReturnLong Or 2 ^ TempBit
                                 End If

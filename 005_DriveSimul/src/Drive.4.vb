@@ -266,6 +266,7 @@ Partial Public Class Drive
                 End If
 
             Loop
+            DriveFile.Close()
 
             ' Drops any text after ";" on the parameter line, so "0x01020164;x" becomes
             ' "0x01020164".

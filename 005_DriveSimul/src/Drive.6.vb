@@ -568,7 +568,7 @@ Partial Public Class Drive
 
                 ObjectList(ListIndex).DefaultValue = ("0x" & Hex(Tmp64))
             Catch
-                ReturnValue = False
+                Return False
             End Try
             ReturnValue = True
 
@@ -690,7 +690,7 @@ Partial Public Class Drive
 
 
             Catch
-                ReturnValue = False
+                Return False
             End Try
 
             ReturnValue = True

@@ -59,6 +59,7 @@ Partial Public Class Drive
                     ' hex digits after it. A decimal number is turned into hex, so "24672" gives
                     ' "6060".
                     strExtract = Mid(strLine, 1, intPos2 - 1)       'Index que l'on extrait
+                    strIndex = "" : strSubIndex = ""
                     If InStr(1, strExtract, "0x") <> 0 Then
                         strIndex = Mid(strExtract, InStr(1, strExtract, "0x") + 2, 4)
                     ElseIf InStr(1, strExtract, "0X") <> 0 Then
@@ -81,8 +82,9 @@ Partial Public Class Drive
                     strIndex = UCase(strIndex)
                     strSubIndex = UCase(strSubIndex)
                     ' Index must fit 16 bits and sub-index 8 bits. A conversion error jumps to the
-                    ' empty Catch and ends the whole update, leaving DRIVEPAR.TXT as it was.
-                    PosInObjectList = FindObjectInList(CUShort("&H" & strIndex), CByte("&H" & strSubIndex))
+                    ' Catch and ends the whole update, leaving DRIVEPAR.TXT as it was. A key that is
+                    ' neither hex nor numeric leaves the line as it is.
+                    PosInObjectList = If(strIndex = "" Or strSubIndex = "", -1, FindObjectInList(CUShort("&H" & strIndex), CByte("&H" & strSubIndex)))
                     If PosInObjectList <> -1 Then
                         'Si la ligne lue est enregistrée dans la liste des paramètres par défaut
                         strValue = ObjectList(PosInObjectList).DefaultValue        'On update la valeur par celle trouvée dans la mémoire DS
@@ -119,6 +121,8 @@ Partial Public Class Drive
             My.Computer.FileSystem.CopyFile(SimulPath & "DriveSimul\" & NodeID.ToString & "\" & "DRIVEPAR.TXT", SimulPath & "DriveSimul\Save\" & NodeID.ToString & "\" & "DRIVEPAR.TXT")       'On fait une copie pour garder intouchées les valeurs par défaut
 
         Catch
+            If SrcFiles IsNot Nothing Then SrcFiles.Close()
+            If Datas IsNot Nothing Then Datas.Close()
         End Try
     End Sub
 

@@ -17,6 +17,32 @@ Public Class DictionaryTests
     End Sub
 
     <Fact>
+    Public Sub LoadAgainRewritesDrivePar()
+        LoadDrive(17)
+        LoadDrive(17)
+    End Sub
+
+    <Fact>
+    Public Sub CommaInAStringValueLeavesTheNextLinesRead()
+        Assert.Equal(0UI, Write(18, &H5F40, 0, Text("DRIVEPAR.TXT")))
+        Assert.Equal(0UI, Write(18, &H5F49, 0, Text(IO.File.ReadAllText(IO.Path.Combine(SimulatorFixture.Installed, "DRIVEPAR.TXT")).Replace("DriveSimul axis", "DriveSimul, axis 1"))))
+        Assert.Equal(0UI, Write(18, &H1011, 1, Text("load")))
+        Assert.Equal("DriveSimul, axis 1", Encoding.ASCII.GetString(Read(18, &H1008, 0)))
+        Assert.Equal(57600L, ReadNumber(18, &H2300, 1))
+    End Sub
+
+    <Fact>
+    Public Sub LineWithoutNumericKeysTouchesNoObject()
+        Dim DrivePar As String = IO.File.ReadAllText(IO.Path.Combine(SimulatorFixture.Installed, "DRIVEPAR.TXT")).Replace("0x340F,0x00=50", "0x340F,0x00=50" & vbCrLf & "Motor,Name=BLM 40")
+        Assert.Equal(0UI, Write(19, &H5F40, 0, Text("DRIVEPAR.TXT")))
+        Assert.Equal(0UI, Write(19, &H5F49, 0, Text(DrivePar)))
+        Assert.Equal(0UI, Write(19, &H1011, 1, Text("load")))
+        Assert.Equal(50L, ReadNumber(19, &H340F, 0))
+        Assert.Equal(0UI, Write(19, &H1010, 1, Text("save")))
+        Assert.Contains("Motor,Name=BLM 40", Encoding.ASCII.GetString(Read(19, &H5F48, 0)))
+    End Sub
+
+    <Fact>
     Public Sub Calc3411GivesTheCurrentLoopGains()
         LoadDrive(11)
         Dim KP_Q, KI_Q, KP_D, KI_D, Filter As UShort
@@ -75,6 +101,13 @@ Public Class DictionaryTests
         Assert.Equal(&H6040043UI, Write(15, &H3426, 0, Text("zzzz")))
         Assert.Equal(&H6040043UI, Write(15, &H1011, 1, Text("xxxx")))
         Assert.Equal(&H6040043UI, Write(15, &H1010, 1, Text("evas")))
+    End Sub
+
+    <Fact>
+    Public Sub ShortWriteToPolePairsOrPhaseMultiplierAborts()
+        LoadDrive(20)
+        Assert.Equal(&H6040043UI, Write(20, &H6410, 6, {3}))
+        Assert.Equal(&H6040043UI, Write(20, &H6410, 7, {1, 0}))
     End Sub
 
     <Fact>
