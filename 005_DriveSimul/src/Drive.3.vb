@@ -85,11 +85,10 @@ Partial Public Class Drive
                     ' flags from this object stay False.
                     ManufacturerDeviceName = CUShort("&h" & Mid(ObjectList(ObjIndex).DefaultValue, 3))
                 Else
-                    ' A value that is neither 0x-prefixed nor numeric leaves
-                    ' ManufacturerDeviceName at 0. Because bits &H1 to &H100 are active-low, that
-                    ' marks all nine of those features as supported.
+                    ' A value that is neither 0x-prefixed nor numeric skips every bit test as well.
                     If IsNumeric(ObjectList(ObjIndex).DefaultValue) Then
                         ManufacturerDeviceName = CUShort(ObjectList(ObjIndex).DefaultValue)
+                    Else : Exit Try
                     End If
                 End If
 
@@ -172,9 +171,8 @@ Partial Public Class Drive
             End Try
         End If
 
-        ' All bits of sub-index 8 are active-high. This reuses ManufacturerDeviceName, so if
-        ' sub-index 8 is neither hex nor numeric, the sub-index 9 value is tested here with these
-        ' meanings.
+        ' All bits of sub-index 8 are active-high. This reuses ManufacturerDeviceName; if
+        ' sub-index 8 is neither hex nor numeric, its flags stay False.
         ObjIndex = FindObjectInList(&H51E0, 8)     'Manufacturer product options
         If ObjIndex <> (-1) Then
             Try
@@ -183,6 +181,7 @@ Partial Public Class Drive
                 Else
                     If IsNumeric(ObjectList(ObjIndex).DefaultValue) Then
                         ManufacturerDeviceName = CUShort(ObjectList(ObjIndex).DefaultValue)
+                    Else : Exit Try
                     End If
                 End If
 
@@ -501,6 +500,7 @@ Partial Public Class Drive
                 PathFile = ""
             End If
         Catch
+            If DrivePar IsNot Nothing Then DrivePar.Close()
             PathFile = ""
         End Try
 
@@ -659,6 +659,7 @@ ShowResult:
                 PathPluginFile = ""
             End If
         Catch
+            If DrivePar IsNot Nothing Then DrivePar.Close()
             PathPluginFile = ""
         End Try
 

@@ -26,8 +26,8 @@ Public Class Exemple
 
         MaListe(1).Index = "Index2"
         MaListe(1).SousIndex = "Sous-index2"
-        MaListe(0).MaProcedure1 = AddressOf FonctionLectureSansParametre
-        MaListe(0).MaProcedure2 = AddressOf FonctionDeLectureAvecParametres
+        MaListe(1).MaProcedure1 = AddressOf FonctionLectureSansParametre
+        MaListe(1).MaProcedure2 = AddressOf FonctionDeLectureAvecParametres
 
         Dim Donnee() As Byte = Nothing
         ' Donnee starts as Nothing, so the callee must allocate it before use.

@@ -12,7 +12,7 @@ Module GlobalProc
 
     ''' <summary>
     ''' Builds the working folder path, recreates the folder empty, resets the device list and fills
-    ''' AbortCode. Any exception skips the remaining steps and removes the folder.
+    ''' AbortCode. Any exception skips the remaining steps, removes the folder and is passed on.
     ''' </summary>
     Public Sub InitSimulateur()
 
@@ -22,6 +22,7 @@ Module GlobalProc
             ' Catch.
             Dim RegistryKey As RegistryKey = Registry.LocalMachine.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Explorer\Shell Folders")
             Dim Value As String = RegistryKey.GetValue("Common AppData")
+            RegistryKey.Close()
             ' A missing value comes back as Nothing, which VB compares equal to "", so it also
             ' takes the ProgramData branch.
             If Value <> "" Then
@@ -73,6 +74,7 @@ Module GlobalProc
 
         Catch
             ResetSimulateur()
+            Throw
         End Try
     End Sub
 
