@@ -31,6 +31,7 @@ Module ComPortManagement
         Try
 
             ' enumeration des ports com physiques disponibles
+            AvailableComPortList = Nothing
             AvailableUSBComPortList = USBComPortAvailable()
             TempoComPortList = ComPortAvailable()
             ' construction de la liste finale des com disponibles
@@ -277,7 +278,8 @@ Module ComPortManagement
                     ComSpeed = CType(FenetreComConfig.CboSelectComSpeed.Text, Integer)
                     ' The new rate is written at the old speed, and only after that is the local
                     ' port switched. In the other order, the two ends would be at different speeds
-                    ' when the write goes out.
+                    ' when the write goes out. If the drive refuses the write, the port keeps the
+                    ' speed the drive answered at.
                     If ComSpeed <> BaudIndex Then
                         ' set new baud speed
                         ReturnedValues(0) = ComSpeed And &HFF
@@ -285,7 +287,7 @@ Module ComPortManagement
                         ReturnedValues(2) = (ComSpeed >> 16) And &HFF
                         ReturnedValues(3) = (ComSpeed >> 24) And &HFF
                         ' on change la vitesse courante du serveur
-                        Send_RS_SDO(0, 0, &H2300, &H1, 4, ReturnedValues)
+                        If Not Send_RS_SDO(0, 0, &H2300, &H1, 4, ReturnedValues) Then ComSpeed = BaudList(i)
                     End If
 
                     ' set baud speed in serial com
@@ -713,7 +715,7 @@ Module ComPortManagement
                         If NbOctetsRestants >= 50 Then
                             ' The remaining count is the announced total minus the bytes stored so
                             ' far.
-                            NbOctetsSDO = NbOctetsRestants - IndexBufferLecture + 1
+                            NbOctetsSDO = NbOctetsRestants - (IndexBufferLecture + 1)
                             ' test if data read
                             If IdentClient(ClientNumber).WithNotification AndAlso Math.Abs(LastTime - DateAndTime.Timer) > 1.0 Then
                                 IdentClient(ClientNumber).Callback.Sub_ServerCommandProgress(NbOctetsRestants, NbOctetsSDO)
@@ -769,17 +771,16 @@ ExitRS:
     End Sub
 
     ''' <summary>
-    ''' Sends only 3 bytes: the start mark, the error type and the node id. It overwrites bytes 1
-    ''' and 3 of the shared request buffer RSSDOClient.
+    ''' Sends 4 bytes: the start mark, the error type, the node id and their Xor. The request
+    ''' buffer RSSDOClient is left as it is, for a later retransmit.
     ''' </summary>
     Private Sub TranstmitErrFrame()
 
         Try
             ComPort.DiscardInBuffer()
-            RSSDOClient(1) = &HE ' c_RS_ERRMSGTYPE
-            RSSDOClient(3) = RSSDOClient(1) Xor RSSDOClient(2)
+            Dim ErrFrame() As Byte = {RSSDOClient(0), &HE, RSSDOClient(2), &HE Xor RSSDOClient(2)} ' c_RS_ERRMSGTYPE
 
-            ComPort.Write(RSSDOClient, 0, 3)
+            ComPort.Write(ErrFrame, 0, 4)
 
         Catch
             LogFileManagement.MessageToLogFile("Send_RS_SDO: Writing error!")
@@ -792,7 +793,7 @@ ExitRS:
         ' Retourne faux en cas de suspicion sur la fiabilité de la connexion
         Dim RetourFonction, QueueEmpty, MsgingData As Boolean
         Dim RSData(1) As Byte
-        Dim AckTimeOut As Single
+        Dim AckTimeOut As Date
         Dim MsgReceived As Boolean
         Dim QualityLevel As Short
 
@@ -802,9 +803,9 @@ ExitRS:
         RSRTXIndex = 0      ' Ces conditions initiales peuvent être modifiées après tests
         MsgReceived = False
         CommError = False
-        ' Var_COM_TIMEOUT is compared in seconds against DateAndTime.Timer. Every retry gets a new
-        ' full timeout.
-        AckTimeOut = CSng(DateAndTime.Timer + Var_COM_TIMEOUT)
+        ' Var_COM_TIMEOUT is in seconds; the deadline is a date, so it passes across midnight too.
+        ' Every retry gets a new full timeout.
+        AckTimeOut = Date.UtcNow.AddSeconds(Var_COM_TIMEOUT)
         ' The counters persist across calls and are reset only by RS232_Connect. This keeps them
         ' from wrapping past 65535.
         If RspErrCpt = &HFFFFUS Then RspErrCpt = 0
@@ -841,7 +842,7 @@ ExitRS:
                                     Else
                                         TranstmitErrFrame()
                                         RSRTXIndex = 0
-                                        AckTimeOut = CSng(DateAndTime.Timer + Var_COM_TIMEOUT)
+                                        AckTimeOut = Date.UtcNow.AddSeconds(Var_COM_TIMEOUT)
                                     End If
                                 End If
 
@@ -855,7 +856,7 @@ ExitRS:
                                     Else
                                         RetranstmitMsg()
                                         RSRTXIndex = 0
-                                        AckTimeOut = CSng(DateAndTime.Timer + Var_COM_TIMEOUT)
+                                        AckTimeOut = Date.UtcNow.AddSeconds(Var_COM_TIMEOUT)
                                     End If
                                 End If
 
@@ -885,14 +886,14 @@ ExitRS:
                     Else
                         TranstmitErrFrame()
                         RSRTXIndex = 0
-                        AckTimeOut = CSng(DateAndTime.Timer + Var_COM_TIMEOUT)
+                        AckTimeOut = Date.UtcNow.AddSeconds(Var_COM_TIMEOUT)
                     End If
                 End If
             Else
                 ' A timeout weighs 35 against a limit of 200. With no good frame in between, the
                 ' sixth timeout in a row ends the exchange (6 x 35 = 210), and the first five each
                 ' resend the request.
-                If DateAndTime.Timer > AckTimeOut Then
+                If Date.UtcNow > AckTimeOut Then
                     RspErrCpt += 35
                     ErrCpt += 10
                     If RspErrCpt >= 200 Then
@@ -900,7 +901,7 @@ ExitRS:
                     Else
                         RetranstmitMsg()
                         RSRTXIndex = 0
-                        AckTimeOut = CSng(DateAndTime.Timer + Var_COM_TIMEOUT)
+                        AckTimeOut = Date.UtcNow.AddSeconds(Var_COM_TIMEOUT)
                     End If
                 End If
             End If
@@ -951,6 +952,7 @@ GestionErreur:
             ' LectureRSMessageQueue check the same flag.
             If RSmonitoring Then
                 ' add notify icon
+                If notifyIcon1 IsNot Nothing Then notifyIcon1.Dispose()
                 notifyIcon1 = New NotifyIcon
                 notifyIcon1.Icon = SystemIcons.Warning
                 notifyIcon1.BalloonTipIcon = ToolTipIcon.Warning

@@ -182,13 +182,13 @@ Module USBManagement
     End Sub
 
     ''' <summary>
-    ''' The watch is stopped before closing, or its next tick would reopen the port. If the port is
-    ''' already closed, the timer is left as it is.
+    ''' The watch is stopped before closing, or its next tick would reopen the port, also when the
+    ''' watch had already closed it.
     ''' </summary>
     Public Sub USB_Disconnect()
         Try
+            TimerSurveillanceUSB.Enabled = False
             If ComPort.IsOpen Then
-                TimerSurveillanceUSB.Enabled = False
                 ComPort.Close()
             End If
         Catch ex As Exception
@@ -517,7 +517,7 @@ Module USBManagement
                         If LongueurTotale >= 50 Then
                             ' Bytes still to come are LongueurTotale minus the IndexBufferLecture
                             ' + 1 bytes already stored.
-                            LastNumOctets = LongueurTotale - IndexBufferLecture + 1
+                            LastNumOctets = LongueurTotale - (IndexBufferLecture + 1)
                             If IdentClient(ClientNumber).WithNotification Then
                                 If System.Math.Abs(TimeSend - Microsoft.VisualBasic.DateAndTime.Timer) > 1 Then
                                     IdentClient(ClientNumber).Callback.Sub_ServerCommandProgress(LongueurTotale, LastNumOctets)
@@ -603,9 +603,8 @@ ERR_SEND:
         ' read as the start of the next one.
         Try
             ComPort.DiscardInBuffer()
-            RSSDOClient(1) = &HES
-            RSSDOClient(3) = RSSDOClient(1) Xor RSSDOClient(2)
-            ComPort.Write(RSSDOClient, 0S, 3S)
+            Dim ErrFrame() As Byte = {RSSDOClient(0), &HE, RSSDOClient(2), &HE Xor RSSDOClient(2)}
+            ComPort.Write(ErrFrame, 0S, 4S)
         Catch
             MessageToLogFile("RetransmitMsg: Error!")
         End Try
@@ -625,7 +624,7 @@ ERR_SEND:
         ' carries over from one exchange to the next.
         Dim blnError, blnExit, GetNewMsg As Boolean             'Boolean pour le traitement du buffer de réception
         Dim bytesTemp() As Byte                                 'Variable temporaire de lecture du port COM
-        Dim LastCheckTime As Single                             '
+        Dim LastCheckTime As Date                               '
         ReDim bytesTemp(1S)
         blnError = False
         On Error GoTo lineError
@@ -633,7 +632,7 @@ ERR_SEND:
         GetNewMsg = False
         CommError = False                                       'Initialisation du flag d'erreur de com
         'Make sure that the trame is received in a specific time
-        LastCheckTime = Microsoft.VisualBasic.DateAndTime.Timer + Var_COM_TIMEOUT
+        LastCheckTime = Date.UtcNow.AddSeconds(Var_COM_TIMEOUT)
         ' A counter at 65535 is reset, because adding to it would overflow UInt16 and land in
         ' lineError.
         If RspErrCpt = 65535US Then RspErrCpt = 0US
@@ -667,7 +666,7 @@ ERR_SEND:
                                     ' Ten header errors in a row (10 each, limit 100) end the
                                     ' read. Before that, the drive is sent an error frame and the
                                     ' header search restarts with a fresh timeout.
-                                    If RspErrCpt >= 0100US Then CommError = True Else TranstmitErrFrame() : RSRTXIndex = 0S : LastCheckTime = Microsoft.VisualBasic.DateAndTime.Timer + Var_COM_TIMEOUT
+                                    If RspErrCpt >= 0100US Then CommError = True Else TranstmitErrFrame() : RSRTXIndex = 0S : LastCheckTime = Date.UtcNow.AddSeconds(Var_COM_TIMEOUT)
                                 End If
                                 ' A well-formed 0x0E frame means the drive rejected the last
                                 ' request. It is counted in ReqErrCpt and the request is sent
@@ -676,7 +675,7 @@ ERR_SEND:
                                     RSSDOServeur(2S) = RSSDOClient(2S) And _
                                     RSSDOServeur(3S) = (RSSDOServeur(1S) Xor RSSDOServeur(2S)) Then
                                     ReqErrCpt = ReqErrCpt + 10US
-                                    If ReqErrCpt >= 0100US Then CommError = True Else RetranstmitMsg() : RSRTXIndex = 0S : LastCheckTime = Microsoft.VisualBasic.DateAndTime.Timer + Var_COM_TIMEOUT
+                                    If ReqErrCpt >= 0100US Then CommError = True Else RetranstmitMsg() : RSRTXIndex = 0S : LastCheckTime = Date.UtcNow.AddSeconds(Var_COM_TIMEOUT)
                                 End If
 
                             End If
@@ -708,15 +707,15 @@ ERR_SEND:
                     GetNewMsg = True
                 Else
                     RspErrCpt = RspErrCpt + 10US
-                    If RspErrCpt >= 0100US Then CommError = True Else TranstmitErrFrame() : RSRTXIndex = 0S : LastCheckTime = Microsoft.VisualBasic.DateAndTime.Timer + Var_COM_TIMEOUT
+                    If RspErrCpt >= 0100US Then CommError = True Else TranstmitErrFrame() : RSRTXIndex = 0S : LastCheckTime = Date.UtcNow.AddSeconds(Var_COM_TIMEOUT)
                 End If
-            ElseIf Microsoft.VisualBasic.DateAndTime.Timer > LastCheckTime Then 'Lecture 
+            ElseIf Date.UtcNow > LastCheckTime Then 'Lecture 
                 ' A timeout adds 35 against a limit of 200. From zero, the counts 35, 70, 105, 140
                 ' and 175 each cause a retransmit, and the sixth timeout (210) ends the read with
                 ' CommError. The header and parity checks use the same counter with a limit of
                 ' 100, so one bad frame after three timeouts already ends the read.
                 RspErrCpt = RspErrCpt + 35US
-                If RspErrCpt >= 0200US Then CommError = True Else RetranstmitMsg() : RSRTXIndex = 0S : LastCheckTime = Microsoft.VisualBasic.DateAndTime.Timer + Var_COM_TIMEOUT
+                If RspErrCpt >= 0200US Then CommError = True Else RetranstmitMsg() : RSRTXIndex = 0S : LastCheckTime = Date.UtcNow.AddSeconds(Var_COM_TIMEOUT)
             End If
         Loop While (Not GetNewMsg) And (Not CommError)
 
