@@ -213,12 +213,12 @@ Module CANopenIxxatManagement
             While deviceEnum.MoveNext()
                 ' for the current device, store the description in the
                 ' drop down list box and its object id in the tag array
-                Vci3Device = deviceEnum.Current
-                ' Vci3Device is left pointing at the last enumerated device; SelectDevice replaces
-                ' it before connecting.
-                Index = FenetreComConfig.CboSelectIXXATInterface.Items.Add(Vci3Device.Description)
+                ' Vci3Device, the open adapter, is left as it is; SelectDevice sets it before
+                ' connecting.
+                Dim Device As IVciDevice = deviceEnum.Current
+                Index = FenetreComConfig.CboSelectIXXATInterface.Items.Add(Device.Description)
                 ReDim Preserve FenetreComConfig.CboSelectIXXATInterface.Tag(Index)
-                FenetreComConfig.CboSelectIXXATInterface.Tag(Index) = Vci3Device.VciObjectId
+                FenetreComConfig.CboSelectIXXATInterface.Tag(Index) = Device.VciObjectId
             End While
         Catch excep As Exception
             LogFileManagement.MessageToLogFile("CANopenIxxatManagement.FillComboBoxWithInterfaces procedure failed" & " (" & excep.Message & ")")
@@ -371,7 +371,7 @@ Module CANopenIxxatManagement
             Vci3CanControl.StartLine()
             Return
         Catch
-            Return
+            Throw
         End Try
     End Sub
 
@@ -686,7 +686,7 @@ Module CANopenIxxatManagement
             ' ------------------------------------------- 
             ' on purge la file de messages avant tout
             ' Unload the received message queue
-            Dim rxValue As UShort = Vci3MessageReader.FillCount
+            Dim rxValue As UShort = If(Vci3MessageReader Is Nothing, 0, Vci3MessageReader.FillCount)
             Dim jjj As UShort
             ' Discards frames already queued, so a reply left over from an earlier request is not
             ' taken as the answer to this upload.
@@ -829,7 +829,7 @@ Module CANopenIxxatManagement
                                 ' 0 and never report progress.
                                 If (TotalOctetsAtransferer >= 50) Then
 
-                                    SendedOctets = TotalOctetsAtransferer - IndexBufferLecture + 1
+                                    SendedOctets = TotalOctetsAtransferer - (IndexBufferLecture + 1)
                                     If IdentClient(ClientNumber).WithNotification Then
                                         If Math.Abs(Response - DateAndTime.Timer) > 1 Then
                                             IdentClient(ClientNumber).Callback.Sub_ServerCommandProgress(TotalOctetsAtransferer, SendedOctets)
@@ -886,9 +886,9 @@ FinEnErreur:
                 canMessage.Data(7) = SDOClient(7)
                 If Vci3MessageWriter.Capacity > 0 Then
                     CanMessageReceived = False
-                    Vci3MessageWriter.SendMessage(canMessage)
+                    Return Vci3MessageWriter.SendMessage(canMessage)
                 End If
-                Return True
+                Return False
 
             Catch excep As Exception
                 SendMessage = False
@@ -905,13 +905,13 @@ FinEnErreur:
         ' -------------------------------------------------
         ' Lecture de la reponse : Attente avec time out   | 
         ' -------------------------------------------------
-        Dim TimerSecond As Single
+        Dim TimerSecond As Date
         ' regle le time out de reception ici, vaut mieux le laisser =500ms
         If mRxEvent.WaitOne(CInt(Var_COM_TIMEOUT * 1000), False) Then      ' Si trame recue 
 
             ' Once the event fires, frames are read for up to another Var_COM_TIMEOUT seconds.
             ' Frames with other identifiers or frame types are read and dropped.
-            TimerSecond = DateAndTime.Timer + Var_COM_TIMEOUT
+            TimerSecond = Date.UtcNow.AddSeconds(Var_COM_TIMEOUT)
             CanMessageReceived = False
             Do
                 '............................
@@ -926,13 +926,13 @@ FinEnErreur:
                     End If
                 End If
                 ' -----------------------------
-            Loop Until CanMessageReceived Or (DateAndTime.Timer >= TimerSecond)
+            Loop Until CanMessageReceived Or (Date.UtcNow >= TimerSecond)
         End If
 
         ' -----------------------------
-        If DateAndTime.Timer > TimerSecond Then
-            ' If the event never fired, TimerSecond is still 0, so any later DateAndTime.Timer
-            ' value reports a timeout.
+        If Date.UtcNow > TimerSecond Then
+            ' If the event never fired, TimerSecond is still its first, earliest date, so the
+            ' check reports a timeout.
             LectureMessageQueue = False
         Else
             LectureMessageQueue = True

@@ -54,6 +54,13 @@ Public Class BusTests
     End Sub
 
     <Fact>
+    Public Sub Ixxat_LectureSansAdaptateur_False()
+        CAN_IXXAT_Disconnect()
+        Dim Lu() As Byte = Nothing
+        Assert.False(Send_IXXAT_SDO(0, 1, &H5F40, 0, 0, Lu))
+    End Sub
+
+    <Fact>
     Public Sub Ethercat_TransfertsEtAbandon()
         SurUI(Sub()
                   EthercatManagement.InitComConfigInterface()
