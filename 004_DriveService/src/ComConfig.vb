@@ -847,6 +847,7 @@ Public NotInheritable Class ComConfig
                     ' handler.
                     If Tipsize.Width > CboSelectEthercatInterface.Width Then
                         If MouseButtons = System.Windows.Forms.MouseButtons.None Then
+                            ttEcNic.Tag = strTitle
                             ttEcNic.Show(strTitle, CboSelectEthercatInterface, New Point(0, e.Bounds.Y + CboSelectEthercatInterface.Height))
                         End If
                     Else
@@ -884,6 +885,7 @@ Public NotInheritable Class ComConfig
             e.Graphics.FillRectangle(br, New Rectangle(e.Bounds.Location, e.Bounds.Size))
             e.Graphics.DrawString(e.ToolTipText, e.AssociatedControl.Font, _
                    System.Drawing.Brushes.White, e.Bounds.Location)
+            br.Dispose()
 
         Catch ex As Exception
             MessageToLogFile("ttEcNic_Draw procedure failed (" & ex.Message & ")")
@@ -891,9 +893,9 @@ Public NotInheritable Class ComConfig
     End Sub
     Private Sub ttEcNic_Popup(ByVal sender As Object, ByVal e As System.Windows.Forms.PopupEventArgs) Handles ttEcNic.Popup
         Try
-            ' The size comes from SelectedItem, not the hovered row. With nothing selected,
-            ' MeasureDisplayStr fails and returns an empty size.
-            e.ToolTipSize = MeasureDisplayStr(CboSelectEthercatInterface.SelectedItem, e.AssociatedControl.Font)
+            ' The size is that of the hovered row's text, which DrawItem keeps in Tag as it shows
+            ' the tooltip.
+            e.ToolTipSize = MeasureDisplayStr(ttEcNic.Tag, e.AssociatedControl.Font)
         Catch ex As Exception
             MessageToLogFile("ttEcNic_Popup procedure failed (" & ex.Message & ")")
         End Try

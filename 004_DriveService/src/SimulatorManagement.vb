@@ -375,7 +375,7 @@ Module SimulatorManagement
 
                         ' The remaining count is the total minus the bytes stored so far, which is
                         ' the last index plus 1.
-                        QtteTransExec = TimerProgress - IndexBufferLecture + 1
+                        QtteTransExec = TimerProgress - (IndexBufferLecture + 1)
 
                         If IdentClient(ClientNumber).WithNotification Then
 
@@ -430,9 +430,12 @@ End_Function:
 
     Private Function LectureMessageQueue() As Boolean
 
-        ' Exceptions from ReadMessage are not caught here, unlike in SendMessage.
-        Simulateur.ReadMessage(SDO_TX_COB_ID, SDOServeur)
-        LectureMessageQueue = True
+        Try
+            Simulateur.ReadMessage(SDO_TX_COB_ID, SDOServeur)
+            LectureMessageQueue = True
+        Catch
+            LectureMessageQueue = False
+        End Try
 
     End Function
 
