@@ -96,7 +96,7 @@ public void Proc_3426_0( ushort TypeAutotuning, bool HESonly, bool Sensorless,
              // >>8.
              Gain_Kpv = (ushort)((uint)(Temp16b)*(uint) (COEF_POS_AT_2[4*FilterRank])>>12);
              Gain_Kiv = (ushort)((uint)(Temp16b)*(uint) (COEF_POS_AT_2[4*FilterRank+1]) >>8);
-             Gain_Kpp= COEF_POS_AT[4*FilterRank+3];  Gain_Kdp=0;
+             Gain_Kpp= COEF_POS_AT_2[4*FilterRank+3];  Gain_Kdp=0;
          }
          else 
          {

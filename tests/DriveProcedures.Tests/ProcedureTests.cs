@@ -61,6 +61,9 @@ namespace DriveProcedures.Tests
             // Calculation (type 0), low speed mode 1, no position loop: COEF_POS_AT rank 4, speed select 2 (filter 1, REDUC_2 63624):
             // Kpv 873*2338>>12 = 498 -> 483; Kiv 873*36>>8 = 122 -> 118 -> 114; Kpp 373 -> 362; Kav 873; Kdp 0xFFFF.
             Assert.Equal(new ushort[] { 1, 1, 2, 362, 65535, 873, 0, 483, 114, 0, 100, 100, 200, 1, 16, 0 }, Proc3426(0, false, 1, 1, 1, 2, 0));
+            // HES only in low speed mode 1 needs the position loop: rank 4 of COEF_POS_AT_2 for every gain, speed filter 2 (61166):
+            // Kpv 498 -> 464; Kiv 122 -> 113 -> 105; Kpp 746 -> 696; error filter 50.
+            Assert.Equal(new ushort[] { 1, 1, 3, 696, 0, 0, 0, 464, 105, 0, 100, 100, 200, 2, 16, 50 }, Proc3426(1, true, 1, 0, 0, 3, 0));
         }
     }
 }
