@@ -8,6 +8,7 @@ Public NotInheritable Class SplashScreen
     Private Sub SplashScreen_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         If My.Settings.NoSplashScreen = True Then ' ----------Show splash screen or not
             Me.Dispose()
+            Exit Sub
         End If
 
         Dim PictureNumber As New Random

@@ -64,6 +64,16 @@ Public Class OscilloscopeTests
         Assert.False(MyFrmOscillo.Chart1.ChartAreas(0).AxisY.MajorGrid.Enabled)
     End Sub
 
+    'Ecran d'accueil refusé par le réglage : il se ferme au chargement sans rien afficher
+    <Fact>
+    Public Sub LEcranDAccueilRefuseSeFermeSansImage()
+        Global.Oscilloscope.My.MySettings.Default.NoSplashScreen = True
+        Dim Accueil As New Global.Oscilloscope.SplashScreen
+        Accueil.Show()
+        Assert.True(Accueil.IsDisposed)
+        Assert.Equal({False, False, False, False}, {Accueil.PictureBox1.Visible, Accueil.PictureBox2.Visible, Accueil.PictureBox3.Visible, Accueil.PictureBox4.Visible})
+    End Sub
+
     <Fact>
     Public Sub LaConfigurationParDefautRemetCouleursEtFichier()
         Ouvrir()
