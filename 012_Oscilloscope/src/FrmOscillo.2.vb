@@ -245,10 +245,11 @@ Partial Public Class FrmOscillo
         Dim SlaveName As String = ""
         Dim Compteur As Integer
         Dim SamplesPerScreen As Integer
+        Dim LaTrace As StreamReader = Nothing
 
         Try
             'ouverture du fichier texte *.osc en lecture
-            Dim LaTrace As StreamReader = My.Computer.FileSystem.OpenTextFileReader(FilePath)
+            LaTrace = My.Computer.FileSystem.OpenTextFileReader(FilePath)
 
             ' Starting at -1 makes the first sample land at index 0.
             Compteur = -1
@@ -397,6 +398,7 @@ Partial Public Class FrmOscillo
             Return True
 
         Catch ex As Exception
+            If LaTrace IsNot Nothing Then LaTrace.Close()
             MessageToLogFile("Erreur dans la procédure ExtractDataFromOldFile du module FrmOscillo")
             ' The channels filled before the error keep their values. The caller only reports a
             ' decoding error.
