@@ -86,8 +86,11 @@ namespace EthercatCom
                 // A missing key or value makes rkey or GetValue return null, and the resulting
                 // exception is caught below and reported as -1.
                 rkey = Registry.Users.OpenSubKey(".Default\\Software\\DriveServer\\Infos");
-                StrCurDir = rkey.GetValue("DriveServerPath").ToString();
-                StrCurFile = rkey.GetValue("DriveServerName").ToString();
+                using (rkey)
+                {
+                    StrCurDir = rkey.GetValue("DriveServerPath").ToString();
+                    StrCurFile = rkey.GetValue("DriveServerName").ToString();
+                }
 
                 // Drops the last four characters, for example "C:\App\Srv.exe" becomes
                 // "C:\App\Srv"; a value shorter than four throws and lands in the catch.
