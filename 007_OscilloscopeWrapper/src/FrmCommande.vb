@@ -18,9 +18,9 @@ Public Class FrmCommande
         'fermeture d'un module resté ouvert
         Try
             Dim myProcess As Process() = Process.GetProcessesByName("OscilloscopeModule")
-            If myProcess.Length <> 0 Then
-                myProcess(0).Kill()
-            End If
+            For Each Proc As Process In myProcess
+                Proc.Kill()
+            Next
         Catch
         End Try
         'langue : même fichier de config que GardeVia, sinon 3 (anglais)

@@ -10,11 +10,11 @@ Public Class FrmCommande
 
         'close module executable:
         Try
-            ' Only the first CALVOBEXModule process found is killed. Failures are ignored.
+            ' Every CALVOBEXModule process found is killed. Failures are ignored.
             Dim myProcess As Process() = Process.GetProcessesByName("CALVOBEXModule")
-            If myProcess.Length <> 0 Then
-                myProcess(0).Kill()
-            End If
+            For Each Proc As Process In myProcess
+                Proc.Kill()
+            Next
         Catch
         End Try
 
@@ -127,8 +127,9 @@ Public Class FrmCommande
             Else
                 ObjVB6Module.WrapperReferencement(objMyClassInstance, DictionariesPathKey)
             End If
-            Tim_SurveillanceProcessus.Enabled = True
-        Catch
+            Me.Invoke(New MethodInvoker(AddressOf Tim_SurveillanceProcessus.Start))
+        Catch ex As Exception
+            MsgBox(ex.Message, 16, GlobalProc.Translate(LangueCourante, "Wrapper", "Messages", 2))
             If ConnectedOnServer Then
                 If myService.Fct_RemoveClientReference(MyClientNumber) = 0 Then 'retrait de cette instance de la liste des clients connectés au service'
                     myChannelFactory.Abort()
@@ -192,8 +193,17 @@ Public Class FrmCommande
                 SplashScreenWindow.Cmd_Refresh()
                 myDualCallBack = New System.ServiceModel.InstanceContext(New GardeVia.CbCallbackClass)
                 myChannelFactory = New ServiceModel.DuplexChannelFactory(Of DriveInterface.IDriveService)(myDualCallBack, "NetTcpBinding_IDriveService")
-                myService = myChannelFactory.CreateChannel
-                MyClientNumber = myService.Fct_AddClientReference(True)
+                ' A server just started listens only once its window has loaded: the connection is tried
+                ' again each second, 30 times at most.
+                For Essai As Integer = 1 To 30
+                    Try
+                        myService = myChannelFactory.CreateChannel
+                        MyClientNumber = myService.Fct_AddClientReference(True)
+                        Exit For
+                    Catch ex As Exception When Essai < 30 And (TypeOf ex Is ServiceModel.EndpointNotFoundException Or TypeOf ex Is Net.Sockets.SocketException)
+                        Threading.Thread.Sleep(1000)
+                    End Try
+                Next
                 ' Only a positive number counts as registered. ConnectedOnServer stays False
                 ' otherwise, so later cleanup does not call Fct_RemoveClientReference.
                 If MyClientNumber > 0 Then

@@ -5,8 +5,8 @@ Module GlobalProc
 
     Sub CleanAllProcess()
         Try
-            TimerStopWrapper = New Timer
-            AddHandler TimerStopWrapper.Tick, AddressOf CbWrapperClass.TacheArretWrapper
+            TimerStopWrapper = New System.Timers.Timer
+            AddHandler TimerStopWrapper.Elapsed, AddressOf CbWrapperClass.TacheArretWrapper
             ' The process ends 10000 ms (10 s) after the failure, through TacheArretWrapper.
             TimerStopWrapper.Interval = 10000
             TimerStopWrapper.Start()

@@ -21,7 +21,7 @@ Module GlobalVars
     ''' </summary>
     Public ObjVB6Module As Object
 
-    Public TimerStopWrapper As System.Windows.Forms.Timer
+    Public TimerStopWrapper As System.Timers.Timer
 
     ''' <summary>
     ''' Data folder: &lt;Common AppData&gt;\DriveStudio.

@@ -4,6 +4,10 @@ Imports Xunit
 
 <Collection("Server")>
 Public Class WrapperTests
+    Private Serveur As ServerFixture
+    Public Sub New(ByVal Serveur As ServerFixture)
+        Me.Serveur = Serveur
+    End Sub
 
     ''' <summary>GardeVia connects as FrmCommande does, then its module reads and writes through CbWrapperClass.</summary>
     <Fact>
@@ -56,6 +60,25 @@ Public Class WrapperTests
         Wrapper.UnReferenceFromServer()
     End Sub
 
+    ''' <summary>A server that the wrapper has to start listens a while later: the wrapper waits for it.</summary>
+    <Fact>
+    Public Sub OscilloscopeWrapperRegistersWithTheServerItStarts()
+        Serveur.Host.Abort()
+        OscilloscopeWrapper.GlobalVars.DriveServerNameKey = "NoDriveServer"
+        OscilloscopeWrapper.GlobalVars.DriveServerPathKey = "/bin/true"
+        Dim Ouverture As Task = Task.Run(Sub()
+                                            Threading.Thread.Sleep(2000)
+                                            Serveur.Host = New ServiceModel.ServiceHost(GetType(DriveService.AllDriveServices))
+                                            Serveur.Host.AddServiceEndpoint(GetType(DriveInterface.IDriveService), New ServiceModel.NetTcpBinding(ServiceModel.SecurityMode.None), "net.tcp://localhost:18614/DriveServer")
+                                            Serveur.Host.Open()
+                                        End Sub)
+        Dim Wrapper As New OscilloscopeWrapper.CbWrapperClass
+        Assert.True(Wrapper.ReferenceToServer() > 0)
+        Ouverture.Wait()
+        OscilloscopeWrapper.GlobalVars.DriveServerNameKey = Process.GetCurrentProcess().ProcessName
+        Wrapper.UnReferenceFromServer()
+    End Sub
+
     ''' <summary>With the server gone, calls give ServerError (3) and start the 10 s stop of the wrapper.</summary>
     <Fact>
     Public Sub CallWithServerGoneReturnsServerErrorAndStartsCleanup()
@@ -75,7 +98,7 @@ Public Class WrapperTests
     End Sub
 
     ' Waits for the cleanup thread's timer and stops it before it ends the test run.
-    Private Function Arrete(ByVal Minuteur As Func(Of Timer)) As Boolean
+    Private Function Arrete(ByVal Minuteur As Func(Of System.Timers.Timer)) As Boolean
         For i As Integer = 1 To 50
             If Minuteur() IsNot Nothing AndAlso Minuteur().Enabled Then
                 Minuteur().Stop()
