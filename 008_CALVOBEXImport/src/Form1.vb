@@ -41,6 +41,7 @@ Public Class Form1
             ' Both errors are swallowed and the window is still shown.
             RegKey = Microsoft.Win32.Registry.Users.OpenSubKey(".default\" & "SOFTWARE\" & SoftwareName & "\")
             CléLue = RegKey.GetValue("FilesImported")
+            RegKey.Close()
             ' End stops the process at once, before the form is ever displayed.
             If CléLue = 1 Then End
         Catch
@@ -69,8 +70,10 @@ Public Class Form1
             End If
 
             ' Recherche du chemin de tous les documents
+            RegKey.Close()
             RegKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE\Microsoft\Windows\CurrentVersion\Explorer\Shell Folders\")
             AllUsersDocPath = RegKey.GetValue("Common Documents") & "\DriveStudio"
+            RegKey.Close()
 
         Catch
             ' Le logiciel ne va pas fonctionner si on ne trouve pas les chemins pour tous les utilisateurs
@@ -153,7 +156,7 @@ Public Class Form1
         ' --------------------------------------------------------------------------------------
         ' Copie des fichiers moteurs qui ont été rajoutés par l'utilisateur
         ' --------------------------------------------------------------------------------------
-        If Chk_UserMotorFiles.Checked Then
+        If Chk_UserMotorFiles.Checked And My.Computer.FileSystem.DirectoryExists(SourcePath & "\motors") Then
             ' Recherche dans le dossier motors de CALVOBEXConfig.dat
             SubDirectories = My.Computer.FileSystem.FindInFiles(SourcePath & "\motors", "<GlobalManufacturer>User</GlobalManufacturer>", True, Microsoft.VisualBasic.FileIO.SearchOption.SearchTopLevelOnly)
 

@@ -59,6 +59,8 @@ Public Class ProgramsTests
         Assert.False(File.Exists(Path.Combine(Root, "data", "DriveStudio", "CALVOBEXConfig.dat")))
 
         File.WriteAllText(Path.Combine(Source, "passwd.dat"), "pw")
+        ' The old install has no motors folder: there are no user motor files to import.
+        CType(Window.Controls.Find("Chk_UserMotorFiles", True)(0), CheckBox).Checked = True
         CType(Window.Controls.Find("Cmd_StartImportation", True)(0), Button).PerformClick()
         Assert.Equal("Importation", Titles.Last())
         Assert.Equal("config", File.ReadAllText(Path.Combine(Root, "data", "DriveStudio", "CALVOBEXConfig.dat")))
