@@ -57,6 +57,7 @@ Public Class Form1
             Cle = Registry.Users.OpenSubKey(".DEFAULT\Software\DriveServer\Infos")
 
             valeurlockdrive = Cle.GetValue("DriveServerVersion").ToString
+            Cle.Close()
             TmpString = AfficheVersion(valeurlockdrive)
 
         Catch
