@@ -63,6 +63,8 @@ Public Class WrapperTests
     ''' <summary>A server that the wrapper has to start listens a while later: the wrapper waits for it.</summary>
     <Fact>
     Public Sub OscilloscopeWrapperRegistersWithTheServerItStarts()
+        ' A client left on the server that goes away would be called back into the aborted host, which stalls Mono.
+        If GardeVia.GlobalVars.ConnectedOnServer Then GardeVia.GlobalVars.myService.Fct_RemoveClientReference(GardeVia.GlobalVars.MyClientNumber)
         Serveur.Host.Abort()
         OscilloscopeWrapper.GlobalVars.DriveServerNameKey = "NoDriveServer"
         OscilloscopeWrapper.GlobalVars.DriveServerPathKey = "/bin/true"
