@@ -63,9 +63,10 @@ Public Class WrapperTests
     ''' <summary>A server that the wrapper has to start listens a while later: the wrapper waits for it.</summary>
     <Fact>
     Public Sub OscilloscopeWrapperRegistersWithTheServerItStarts()
-        ' A client left on the server that goes away would be called back into the aborted host, which stalls Mono.
-        If GardeVia.GlobalVars.ConnectedOnServer Then GardeVia.GlobalVars.myService.Fct_RemoveClientReference(GardeVia.GlobalVars.MyClientNumber)
-        Serveur.Host.Abort()
+        ' GardeVia's session ends and the host is closed, not aborted: under Mono either one left stalls the host
+        ' reopened on the port.
+        If GardeVia.GlobalVars.ConnectedOnServer Then GardeVia.GlobalVars.myService.Fct_RemoveClientReference(GardeVia.GlobalVars.MyClientNumber) : GardeVia.GlobalVars.myChannelFactory.Abort()
+        Serveur.Host.Close()
         OscilloscopeWrapper.GlobalVars.DriveServerNameKey = "NoDriveServer"
         OscilloscopeWrapper.GlobalVars.DriveServerPathKey = "/bin/true"
         Dim Ouverture As Task = Task.Run(Sub()
