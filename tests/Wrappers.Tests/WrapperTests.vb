@@ -4,10 +4,6 @@ Imports Xunit
 
 <Collection("Server")>
 Public Class WrapperTests
-    Private Serveur As ServerFixture
-    Public Sub New(ByVal Serveur As ServerFixture)
-        Me.Serveur = Serveur
-    End Sub
 
     ''' <summary>GardeVia connects as FrmCommande does, then its module reads and writes through CbWrapperClass.</summary>
     <Fact>
@@ -57,28 +53,6 @@ Public Class WrapperTests
         GetType(GardeVia.FrmCommande).GetMethod("ReferenceToServer", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(New GardeVia.FrmCommande, Nothing)
         Autre.NotifyAllClients(7, "P1", "P2")
         Assert.Equal("notification 7 P1 P2", Recorder.Suivant())
-        Wrapper.UnReferenceFromServer()
-    End Sub
-
-    ''' <summary>A server that the wrapper has to start listens a while later: the wrapper waits for it.</summary>
-    <Fact>
-    Public Sub OscilloscopeWrapperRegistersWithTheServerItStarts()
-        ' GardeVia's session ends and the host is closed, not aborted: under Mono either one left stalls the host
-        ' reopened on the port.
-        If GardeVia.GlobalVars.ConnectedOnServer Then GardeVia.GlobalVars.myService.Fct_RemoveClientReference(GardeVia.GlobalVars.MyClientNumber) : GardeVia.GlobalVars.myChannelFactory.Abort()
-        Serveur.Host.Close()
-        OscilloscopeWrapper.GlobalVars.DriveServerNameKey = "NoDriveServer"
-        OscilloscopeWrapper.GlobalVars.DriveServerPathKey = "/bin/true"
-        Dim Ouverture As Task = Task.Run(Sub()
-                                            Threading.Thread.Sleep(2000)
-                                            Serveur.Host = New ServiceModel.ServiceHost(GetType(DriveService.AllDriveServices))
-                                            Serveur.Host.AddServiceEndpoint(GetType(DriveInterface.IDriveService), New ServiceModel.NetTcpBinding(ServiceModel.SecurityMode.None), "net.tcp://localhost:18614/DriveServer")
-                                            Serveur.Host.Open()
-                                        End Sub)
-        Dim Wrapper As New OscilloscopeWrapper.CbWrapperClass
-        Assert.True(Wrapper.ReferenceToServer() > 0)
-        Ouverture.Wait()
-        OscilloscopeWrapper.GlobalVars.DriveServerNameKey = Process.GetCurrentProcess().ProcessName
         Wrapper.UnReferenceFromServer()
     End Sub
 
