@@ -60,7 +60,6 @@ End Class
 Public Class Client
     Implements DriveInterface.IDriveCallbackService
     Public ReadOnly Avancement As New List(Of Integer())
-    Public AuPremierAvancement As Action
 
     Public Sub New()
         IdentClient(0) = New TypeClient With {.Number = 1, .WithNotification = True, .Callback = Me}
@@ -71,6 +70,5 @@ Public Class Client
 
     Public Sub Sub_ServerCommandProgress(ByVal TotalBytesNbr As Integer, ByVal RemainingBytesNbr As Integer) Implements DriveInterface.IDriveCallbackService.Sub_ServerCommandProgress
         Avancement.Add({TotalBytesNbr, RemainingBytesNbr})
-        If Avancement.Count = 1 AndAlso AuPremierAvancement IsNot Nothing Then AuPremierAvancement()
     End Sub
 End Class

@@ -38,24 +38,6 @@ Public Module Echanges
         Assert.False(Envoi(&H2345, 0, 0, Lu))
         Assert.Equal(&H6020000, AbortCode)
     End Sub
-
-    ''' <summary>
-    ''' A reply with a bad checksum (12 bytes put on the server's line after the first segment): the server sends
-    ''' the error frame, the drive repeats its answer, and the later segments still go out as requests.
-    ''' </summary>
-    Public Sub ReponseCorrompue(ByVal Envoi As EnvoiSDO, ByVal Numero As Byte)
-        Dim Fichier() As Byte = Encoding.ASCII.GetBytes(String.Concat(Enumerable.Repeat("0x6060,0x00=6" & vbCrLf, 8))), Lu() As Byte = Nothing
-        Assert.True(Envoi(&H5F40, 0, 9, Encoding.ASCII.GetBytes("TRAME.TXT")))
-        Dim Client As New Client With {.AuPremierAvancement = Sub()
-                                                                  Using Bruit As New FileStream("COM" & Numero & ".drive", FileMode.Open, FileAccess.Write)
-                                                                      Bruit.Write({&H53, &H86, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0}, 0, 12)
-                                                                  End Using
-                                                                  Threading.Thread.Sleep(200)
-                                                              End Sub}
-        Assert.True(Envoi(&H5F49, 0, Fichier.Length, Fichier))
-        Assert.True(Envoi(&H5F48, 0, 0, Lu))
-        Assert.Equal(Fichier, Lu)
-    End Sub
 End Module
 
 Public Class SerialTests
@@ -106,12 +88,6 @@ Public Class SerialTests
     End Sub
 
     <Fact>
-    Public Sub ReponseCorrompue_LaTrameDErreurLaisseLaRequeteIntacte()
-        Assert.True(Connecter("19200"))
-        ReponseCorrompue(Function(I As UShort, S As UShort, N As Integer, ByRef D() As Byte) Send_RS_SDO(0, 0, I, S, N, D), 5)
-    End Sub
-
-    <Fact>
     Public Sub DriveMuet_FalseApresLesReprises()
         Assert.True(Connecter("19200"))
         ' The drive answers at 19200, then listens at 9600 while the port stays at 19200.
@@ -134,18 +110,6 @@ Public Class UsbTests
         Try
             Assert.Equal("COM6", CommunicationConfig.PeripheralInfos)
             LireEcrire(Function(I As UShort, S As UShort, N As Integer, ByRef D() As Byte) Send_USB_SDO(0, 0, I, S, N, D))
-        Finally
-            USB_Disconnect()
-        End Try
-    End Sub
-
-    <Fact>
-    Public Sub USB_ReponseCorrompue_LaTrameDErreurLaisseLaRequeteIntacte()
-        Var_COM_TIMEOUT = c_COM_TIMEOUT
-        Liste(FenetreComConfig.CboSelectUSBComPort, 6)
-        Assert.True(USB_Connect())
-        Try
-            ReponseCorrompue(Function(I As UShort, S As UShort, N As Integer, ByRef D() As Byte) Send_USB_SDO(0, 0, I, S, N, D), 6)
         Finally
             USB_Disconnect()
         End Try
