@@ -69,9 +69,13 @@ Public Class OscilloscopeTests
     Public Sub LEcranDAccueilRefuseSeFermeSansImage()
         Global.Oscilloscope.My.MySettings.Default.NoSplashScreen = True
         Dim Accueil As New Global.Oscilloscope.SplashScreen
-        Accueil.Show()
-        Assert.True(Accueil.IsDisposed)
-        Assert.Equal({False, False, False, False}, {Accueil.PictureBox1.Visible, Accueil.PictureBox2.Visible, Accueil.PictureBox3.Visible, Accueil.PictureBox4.Visible})
+        Try
+            Accueil.Show()
+            Assert.True(Accueil.IsDisposed)
+            Assert.Equal({False, False, False, False}, {Accueil.PictureBox1.Visible, Accueil.PictureBox2.Visible, Accueil.PictureBox3.Visible, Accueil.PictureBox4.Visible})
+        Finally
+            Global.Oscilloscope.My.MySettings.Default.NoSplashScreen = False
+        End Try
     End Sub
 
     <Fact>
