@@ -87,18 +87,7 @@ Public Class CbWrapperClass
                 ' file.
                 GlobalVars.myChannelFactory = New ServiceModel.DuplexChannelFactory(Of DriveInterface.IDriveService)(CallBackClass, "NetTcpBinding_IDriveService")
 
-                ' A server just started listens only once its window has loaded: the connection is tried
-                ' again each second, 30 times at most.
-                For Essai As Integer = 1 To 30
-                    Try
-                        GlobalVars.myService = GlobalVars.myChannelFactory.CreateChannel()
-
-                        GlobalVars.MyClientNumber = GlobalVars.myService.Fct_AddClientReference(True)
-                        Exit For
-                    Catch ex As Exception When Essai < 30 And (TypeOf ex Is ServiceModel.EndpointNotFoundException Or TypeOf ex Is Net.Sockets.SocketException)
-                        Threading.Thread.Sleep(1000)
-                    End Try
-                Next
+                GlobalProc.RegisterOnServer()
                 If GlobalVars.MyClientNumber > 0 Then
                     GlobalVars.ConnectedOnServer = True
                     RetCode = GlobalVars.MyClientNumber

@@ -193,17 +193,7 @@ Public Class FrmCommande
                 SplashScreenWindow.Cmd_Refresh()
                 myDualCallBack = New System.ServiceModel.InstanceContext(New GardeVia.CbCallbackClass)
                 myChannelFactory = New ServiceModel.DuplexChannelFactory(Of DriveInterface.IDriveService)(myDualCallBack, "NetTcpBinding_IDriveService")
-                ' A server just started listens only once its window has loaded: the connection is tried
-                ' again each second, 30 times at most.
-                For Essai As Integer = 1 To 30
-                    Try
-                        myService = myChannelFactory.CreateChannel
-                        MyClientNumber = myService.Fct_AddClientReference(True)
-                        Exit For
-                    Catch ex As Exception When Essai < 30 And (TypeOf ex Is ServiceModel.EndpointNotFoundException Or TypeOf ex Is Net.Sockets.SocketException)
-                        Threading.Thread.Sleep(1000)
-                    End Try
-                Next
+                RegisterOnServer()
                 ' Only a positive number counts as registered. ConnectedOnServer stays False
                 ' otherwise, so later cleanup does not call Fct_RemoveClientReference.
                 If MyClientNumber > 0 Then
