@@ -27,8 +27,8 @@ public void Proc_3426_0( ushort TypeAutotuning, bool HESonly, bool Sensorless,
      // The sum is cast to ushort, so combined inertia above 65535 wraps. DriveMaxCurrent and
      // Motor_kt must be nonzero for the bandwidth step: a zero divisor gives infinity, and C#
      // leaves its conversion to uint unspecified.
-     Select1_load_inertia = (ushort) ( (ushort)(Motor_Inertia+Load_Inertia));
-     if (TypeAutotuning != (ushort)0)
+     Select1_load_inertia = (ushort)(Motor_Inertia+Load_Inertia);
+     if (TypeAutotuning != 0)
      {
          if (HESonly == true || Sensorless == true)
          {
@@ -39,15 +39,15 @@ public void Proc_3426_0( ushort TypeAutotuning, bool HESonly, bool Sensorless,
          }
      }
 //  compute bandwith with motor torque constant   
-     Temp32 = (uint)(0.5+(13434880.0f*(float)(Select1_load_inertia))/(float)(DriveMaxCurrent)/(float)(Motor_kt));
+     Temp32 = (uint)(0.5+(13434880.0f*Select1_load_inertia)/DriveMaxCurrent/Motor_kt);
      // This indexes tables holding nine ranks, so it must end in 0..8. With Bandwidth and
      // FilterType both 1 it is 4.
      FilterRank = (ushort)(Bandwidth+FilterType*3);
 
      if (FilterRank == 3)
-         Temp32 = (uint)((double)(Temp32) * 1.6);   // *1.6
+         Temp32 = (uint)(Temp32 * 1.6);   // *1.6
      if (FilterRank == 4)
-         Temp32 = (uint)((double)(Temp32) * 1.3);   // *1.3
+         Temp32 = (uint)(Temp32 * 1.3);   // *1.3
      // Temp16b is Temp32 divided by 1, 2 or 4, and Gain_Kjv (16, 32 or 64) records which. Above
      // 262143 the quartered value no longer fits a ushort and wraps.
      if (Temp32 <= 8192     )
@@ -69,15 +69,15 @@ public void Proc_3426_0( ushort TypeAutotuning, bool HESonly, bool Sensorless,
      // 0.
      Gain_Kpp=0;     Gain_Kdp = 0;      Gain_Kav = 0;       Gain_Kbv = 0;
 
-     Gain_Kpv = (ushort)(0 );
-     Gain_Kiv = (ushort)(0);
-     Gain_Kcv = (ushort)(0);
-     Gain_Kdv = (ushort)(0);
+     Gain_Kpv = 0;
+     Gain_Kiv = 0;
+     Gain_Kcv = 0;
+     Gain_Kdv = 0;
      Filt_Kivf = 0 ;     Filt_Kdvf = 0;
      Filt_Fci1 = 0;    Filt_Fci2 = 0;     Filt_Fci3   = 0 ; ErrLowPassFilt = 0 ;
      // This is the same test as the preset above, so Bandwidth and FilterType are 1, FilterRank is
      // 4 and the 3..5 filter block always runs.
-     if (TypeAutotuning != (ushort)0 && (HESonly == true || Sensorless == true))
+     if (TypeAutotuning != 0 && (HESonly == true || Sensorless == true))
      {
          Filt_Fci1 =   FILTRE_AT[FilterRank] ;
          if (ModeOfOperation == TYPE_LOW_SPEED ||
@@ -103,22 +103,22 @@ public void Proc_3426_0( ushort TypeAutotuning, bool HESonly, bool Sensorless,
              Gain_Kpv = (ushort)((uint)(Temp16b)*(uint) (COEF_SPEED_AT[3*FilterRank])>>12);
              Gain_Kiv = (ushort)((uint)(Temp16b)*(uint) (COEF_SPEED_AT[3*FilterRank+1])>>8);
          }
-         if (SpeedMeasurementSelect !=(ushort) 0)
+         if (SpeedMeasurementSelect != 0)
          {
              // SpeedFilter is SpeedMeasurementSelect minus 1, capped at 3, and 0 stays 0, which
              // keeps it inside the four-entry REDUC tables. The preset value 3 gives 2.
-             if (SpeedMeasurementSelect >(ushort) (MIN_BW_AT + 1))
+             if (SpeedMeasurementSelect > MIN_BW_AT + 1)
              {
-                 SpeedFilter = (ushort)((ushort)(MIN_BW_AT + 1));
+                 SpeedFilter = (ushort)(MIN_BW_AT + 1);
              }
              else
              {
-                 SpeedFilter = (ushort)((ushort)(SpeedMeasurementSelect) - (ushort)(1));
+                 SpeedFilter = (ushort)(SpeedMeasurementSelect - 1);
              }
          }
          else
          {
-             SpeedFilter = (ushort)(0);
+             SpeedFilter = 0;
          }
 
          REDUC_COEFF= REDUC_2_AT[SpeedFilter];
@@ -134,9 +134,9 @@ public void Proc_3426_0( ushort TypeAutotuning, bool HESonly, bool Sensorless,
        Gain_Kpv =(ushort)((uint)(Gain_Kpv) * (uint)(REDUC_COEFF) >> 16);
        Gain_Kiv =(ushort)((uint)(Gain_Kiv) * (uint)(REDUC_COEFF) >> 16);
         // Kiv is scaled twice, so it shrinks by the square of the coefficient.
-        Gain_Kiv=(ushort)((uint)((uint)(Gain_Kiv) * (uint)(REDUC_COEFF) >> 16));
-        Gain_Kpp=(ushort)((uint)((uint)(Gain_Kpp) * (uint)(REDUC_COEFF) >> 16));
-        Gain_Kbv=(ushort)((uint)((uint)(Gain_Kbv) * (uint)(REDUC_COEFF) >> 16));
+        Gain_Kiv=(ushort)((uint)(Gain_Kiv) * (uint)(REDUC_COEFF) >> 16);
+        Gain_Kpp=(ushort)((uint)(Gain_Kpp) * (uint)(REDUC_COEFF) >> 16);
+        Gain_Kbv=(ushort)((uint)(Gain_Kbv) * (uint)(REDUC_COEFF) >> 16);
      }
      else
      {
@@ -157,14 +157,14 @@ public void Proc_3426_0( ushort TypeAutotuning, bool HESonly, bool Sensorless,
            {
                // With no position loop requirement the gains come from COEF_POS_AT and Kav, Kbv
                // and Kdp are set. Otherwise COEF_POS_AT_2 is used and those three stay 0.
-               if (PositionLoopRequirement == (ushort)0)
+               if (PositionLoopRequirement == 0)
                {
                    Gain_Kpv=(ushort)((uint)(Temp16b)*(uint) (COEF_POS_AT[4*FilterRank])>>12);
                    Gain_Kiv=(ushort)((uint)(Temp16b)*(uint) (COEF_POS_AT[4*FilterRank+1])>>8);
                    Gain_Kcv=(ushort)((uint)(Temp16b)*(uint) (COEF_POS_AT[4*FilterRank+2])>>12);
                    Gain_Kpp= COEF_POS_AT[4*FilterRank+3];
-                   Gain_Kav = (ushort)(Temp16b);
-                   Gain_Kbv = (ushort)(Gain_Kcv);
+                   Gain_Kav = Temp16b;
+                   Gain_Kbv = Gain_Kcv;
                    Gain_Kdp =0xFFFF;
                }
                else
@@ -183,9 +183,9 @@ public void Proc_3426_0( ushort TypeAutotuning, bool HESonly, bool Sensorless,
               Gain_Kcv = (ushort)((uint)(Temp16b)*(uint) (COEF_SPEED_AT[3*FilterRank+2])>>12);
            }
 
-         if (SpeedMeasurementSelect !=(ushort) 0)
+         if (SpeedMeasurementSelect != 0)
          {
-            if (SpeedMeasurementSelect >(ushort) (MIN_BW_AT + 1))
+            if (SpeedMeasurementSelect > MIN_BW_AT + 1)
             {
                 SpeedFilter = (ushort)(MIN_BW_AT + 1);
             }
@@ -207,12 +207,12 @@ public void Proc_3426_0( ushort TypeAutotuning, bool HESonly, bool Sensorless,
              REDUC_COEFF= REDUC_2_AT[SpeedFilter];
          }
 
-        Gain_Kpv =(ushort)((uint)((uint)(Gain_Kpv) * (uint)(REDUC_COEFF) >> 16)) ;
-        Gain_Kiv =(ushort)((uint)((uint)(Gain_Kiv) * (uint)(REDUC_COEFF) >> 16)) ;
-        Gain_Kiv =(ushort)((uint)((uint)(Gain_Kiv) * (uint)(REDUC_COEFF) >> 16)) ;
-        Gain_Kcv=(ushort)((uint)((uint)(Gain_Kcv) * (uint)(REDUC_COEFF) >> 16)) ;
-        Gain_Kpp=(ushort)((uint)((uint)(Gain_Kpp) * (uint)(REDUC_COEFF) >> 16)) ;
-        Gain_Kbv=(ushort)((uint)((uint)(Gain_Kbv) * (uint)(REDUC_COEFF) >> 16)) ;
+        Gain_Kpv =(ushort)((uint)(Gain_Kpv) * (uint)(REDUC_COEFF) >> 16) ;
+        Gain_Kiv =(ushort)((uint)(Gain_Kiv) * (uint)(REDUC_COEFF) >> 16) ;
+        Gain_Kiv =(ushort)((uint)(Gain_Kiv) * (uint)(REDUC_COEFF) >> 16) ;
+        Gain_Kcv=(ushort)((uint)(Gain_Kcv) * (uint)(REDUC_COEFF) >> 16) ;
+        Gain_Kpp=(ushort)((uint)(Gain_Kpp) * (uint)(REDUC_COEFF) >> 16) ;
+        Gain_Kbv=(ushort)((uint)(Gain_Kbv) * (uint)(REDUC_COEFF) >> 16) ;
      }
 
 
@@ -225,7 +225,7 @@ public void Proc_3412_0( uint MotorStallCurrent, uint MotorPeakCurrent,
 {
   uint Temp;
   // If either motor current is 0, both outputs keep the values the caller passed in.
-  if( (MotorStallCurrent != (ushort)0)  && (MotorPeakCurrent != (ushort)0))  
+  if( (MotorStallCurrent != 0)  && (MotorPeakCurrent != 0))  
 {   
     if(MotorStallCurrent > DriveRatedCurrent)
         MotorStallCurrent = DriveRatedCurrent;
@@ -268,7 +268,7 @@ public void Proc_3411_0(bool CurrentFilterSupported,ushort DriveVoltage,ushort I
 
   // Example: Inductance 50 and DriveMaxCurrent 10000 give 5 * 10 = 50. Then KP = 50*878/100 = 439,
   // and KI = 831.5 rounds to even, 832.
-  VA_V = (double)(Inductance/10.0f*(float)DriveMaxCurrent/1000.0f);
+  VA_V = Inductance/10.0f*DriveMaxCurrent/1000.0f;
  Temp_Q = VA_V  *VvqA / 100.0;    Temp_D = VA_V * VvdA / 100.0;
  KP_Q = KP_D = (ushort)(Math.Round( Temp_Q));
  KI_Q = KI_D = (ushort)(Math.Round ( Temp_D));
@@ -278,7 +278,7 @@ public void Proc_3411_0(bool CurrentFilterSupported,ushort DriveVoltage,ushort I
   { if (KP_Q > (10000.0 * 0.8)) Temp_Q = 0.25;
     else Temp_Q = 2500.0*0.8/KP_Q;   
     VvqA *= Temp_Q;  VvdA = VvdA * Temp_Q * Temp_Q;
-    VA_V = (double)(Inductance/10.0f*(float)DriveMaxCurrent/1000.0f);
+    VA_V = Inductance/10.0f*DriveMaxCurrent/1000.0f;
     Temp_Q = VA_V  *VvqA / 100.0;    Temp_D = VA_V * VvdA / 100.0;
     KP_Q = KP_D = (ushort)(Math.Round( Temp_Q));
     KI_Q = KI_D = (ushort)(Math.Round ( Temp_D));
@@ -288,7 +288,7 @@ public void Proc_3411_0(bool CurrentFilterSupported,ushort DriveVoltage,ushort I
         if(CurrentBandwidth != 0)
         {
             VvqA = (float)(VvqA ) / 2.0f;   VvdA = (float)(VvdA ) / 3.0f;
-            VA_V = (double)(Inductance/10.0f*(float)DriveMaxCurrent/1000.0f);
+            VA_V = Inductance/10.0f*DriveMaxCurrent/1000.0f;
             Temp_Q = VA_V  *VvqA / 100.0; Temp_D =  VA_V * VvdA / 100.0;
             KP_Q = KP_D = (ushort)(Math.Round(Temp_Q));
             KI_Q = KI_D = (ushort)(Math.Round(Temp_D));
