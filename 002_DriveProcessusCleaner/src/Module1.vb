@@ -6,15 +6,15 @@ Module Module1
     Sub Main()
 
 
-        Dim objGlobalNamespace As RegistryKey
+        Dim InfosKey As RegistryKey
         ' If this key is missing, OpenSubKey returns Nothing and both names stay Nothing: the modules are
         ' still closed, and only the server's kill fails.
-        objGlobalNamespace = Registry.Users.OpenSubKey(".Default\Software\DriveServer\Infos")
+        InfosKey = Registry.Users.OpenSubKey(".Default\Software\DriveServer\Infos")
 
         Dim DriveServerName As String
         Dim DriveServerPath As String
-        DriveServerName = CType(objGlobalNamespace?.GetValue("DriveServerName"), String)
-        DriveServerPath = CType(objGlobalNamespace?.GetValue("DriveServerPath"), String)
+        DriveServerName = CType(InfosKey?.GetValue("DriveServerName"), String)
+        DriveServerPath = CType(InfosKey?.GetValue("DriveServerPath"), String)
 
         Dim pros() As Process
         ' Each kill has its own Try, so a failure on one process never stops the later ones.
