@@ -217,7 +217,7 @@ namespace EthercatCom
             if (this.mDeviceStatus < Ec_DeviceStatus.OPENED)
                 return -100;
 
-            ushort slave_adr = (ushort)NodeID;
+            ushort slave_adr = NodeID;
             if (Module1.forceConfig != 1 && this.mSlaveConnected[NodeID] != 0
                 && Module1.IsSlaveAdressMatch(mAddressType, slave_adr, this.mSlaveAutoIncAdr[NodeID]) >= 1)
                 return 1;

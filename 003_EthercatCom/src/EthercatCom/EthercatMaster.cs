@@ -313,7 +313,7 @@ namespace EthercatCom
                 return -100;
 
             int result;
-            ushort slave_adr = (ushort)NodeID;
+            ushort slave_adr = NodeID;
 
             // Configuration is skipped only when it is not forced, the node has a nonzero
             // mSlaveConnected flag and its stored auto-increment address still matches.
