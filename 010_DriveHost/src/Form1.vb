@@ -51,14 +51,14 @@ Public Class Form1
 
         Try
             Dim Cle As RegistryKey
-            Dim valeurlockdrive As String
+            Dim ValeurVersion As String
 
             ' A missing key or value throws, and the About box then shows "?".
             Cle = Registry.Users.OpenSubKey(".DEFAULT\Software\DriveServer\Infos")
 
-            valeurlockdrive = Cle.GetValue("DriveServerVersion").ToString
+            ValeurVersion = Cle.GetValue("DriveServerVersion").ToString
             Cle.Close()
-            TmpString = AfficheVersion(valeurlockdrive)
+            TmpString = AfficheVersion(ValeurVersion)
 
         Catch
             TmpString = "?"
