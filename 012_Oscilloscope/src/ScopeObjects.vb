@@ -1,6 +1,6 @@
 ''' <summary>
 ''' Objets du scope dans le drive (plage 0x58xx), en texte hexadécimal comme ReadDriveParameter les attend.
-''' Déjà lus en dur dans FrmOscillo.3.vb : 5804:04 facteur d'échantillonnage (Int16), 5805:00 prétrigger (Int32),
+''' Déjà lus en dur dans FrmOscillo.Devices.vb : 5804:04 facteur d'échantillonnage (Int16), 5805:00 prétrigger (Int32),
 ''' 5822:02 type (Int16), 5822:03 niveau (Int32), 5822:04-07 masques (U16), 5829:00 état du trigger (U16 :
 ''' 0 acquisition finie ou arrêtée, 1 remplissage du prétrigger, 2 attente du trigger, 3 remplissage après trigger).
 ''' </summary>

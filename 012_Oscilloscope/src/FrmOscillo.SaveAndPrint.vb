@@ -20,7 +20,7 @@ Partial Public Class FrmOscillo
         End With
     End Function
 
-    'Sauvegarde de la trace affichée au format *.sco décrit avant ExtractDataFromFile (FrmOscillo.2.vb)
+    'Sauvegarde de la trace affichée au format *.sco décrit avant ExtractDataFromFile (FrmOscillo.Files.vb)
     Private Sub Btn_SaveTrace_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Btn_SaveTrace.Click
         Dim Texte As New System.Text.StringBuilder
 

@@ -1,4 +1,0 @@
-Partial Class FrmOscillo
-    Inherits System.Windows.Forms.Form
-
-End Class
