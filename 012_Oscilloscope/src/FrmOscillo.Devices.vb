@@ -202,7 +202,7 @@ Partial Public Class FrmOscillo
 
         Dim TriggerState As UInt16
         Dim I As Int32
-        Dim ErrorValue As Boolean = True
+        Dim AllStopped As Boolean = True
 
         Try
 
@@ -218,19 +218,19 @@ Partial Public Class FrmOscillo
                         Case 1
                             'Displaying PC channel in yellow
                             TabShpCH(I).BackColor = Color.Yellow
-                            ErrorValue = False
+                            AllStopped = False
                         Case 2
                             'Displaying PC channel in red
                             TabShpCH(I).BackColor = Color.Red
-                            ErrorValue = False
+                            AllStopped = False
                         Case 3
                             'Displaying PC channel in purple
                             TabShpCH(I).BackColor = Color.Purple
-                            ErrorValue = False
+                            AllStopped = False
                         Case Else
                             'Displaying PC channel in grey
                             TabShpCH(I).BackColor = Color.Gray
-                            ErrorValue = False
+                            AllStopped = False
                     End Select
                 Else
                     TabShpCH(I).BackColor = Color.Gray
@@ -240,12 +240,12 @@ Partial Public Class FrmOscillo
 
 
         Catch ex As Exception
-            ErrorValue = True
+            AllStopped = True
         End Try
 
         ' This is True only when every selected channel read 0, when no channel is selected, or
         ' when an exception was caught.
-        Return ErrorValue
+        Return AllStopped
 
     End Function
     'This procedures reads time base configuration on device
@@ -315,16 +315,16 @@ Partial Public Class FrmOscillo
             NoEvent = False
 
             'Looking for trigger position in pre or post-triggering
-            Dim TriggerPos As Int32
+            Dim SamplesPerScreen As Int32
             ' This is the number of samples shown on screen for the selected time base over ten
             ' divisions. For example, an entry of 200 with d = 1 gives 2000. It is converted to
             ' Int32, so it is rounded.
-            TriggerPos = TimeBase(Cbo_TimeBase.SelectedIndex) * 10 / d
+            SamplesPerScreen = TimeBase(Cbo_TimeBase.SelectedIndex) * 10 / d
             ReadDriveParameter(NodeIDAxeTrig, "5805", "0", DataTypes.Integer32, TriggerPretrig, 1)
             ' This is in units of d. It is zero when the pretrigger count equals BufferLen minus
             ' half the displayed samples. For example, pretrigger 1500, BufferLen 2000 and
-            ' TriggerPos 2000 give (1500 - 2000 + 1000) * 1 = 500.
-            TriggerPosition = ((TriggerPretrig - DeviceList(IndexTB).BufferLen) + TriggerPos / 2) * d
+            ' SamplesPerScreen 2000 give (1500 - 2000 + 1000) * 1 = 500.
+            TriggerPosition = ((TriggerPretrig - DeviceList(IndexTB).BufferLen) + SamplesPerScreen / 2) * d
 
             Txt_TriggerPosition.Text = Math.Round(TriggerPosition, 2).ToString
             MAJ_PositionLignesDeclenchement()
@@ -338,7 +338,7 @@ Partial Public Class FrmOscillo
     'This procedure reads signal value at trigger position (given by user via trig level field in intrface or trig level graphic component on screen)
     Private Sub ReadAndDisplaySignalValue()
 
-        Dim SignalValue As Double, Typ As DataTypes, SignalMinimum As Double, TxtSize As Double
+        Dim SignalValue As Double, Typ As DataTypes, SignalScreenPosition As Double, PixelsPerUnit As Double
 
         Try
 
@@ -376,15 +376,15 @@ Partial Public Class FrmOscillo
             MAJ_FacteurEchelle()
 
             'Converting the signal value according to configuration
-            SignalMinimum = SignalValue * Channel(PCChannelTrigNbr - 1).DisplayParameters.Signe * Channel(PCChannelTrigNbr - 1).DisplayParameters.UnitFactor * Channel(PCChannelTrigNbr - 1).DisplayParameters.ScaleFactor + Channel(PCChannelTrigNbr - 1).DisplayParameters.Offset
+            SignalScreenPosition = SignalValue * Channel(PCChannelTrigNbr - 1).DisplayParameters.Signe * Channel(PCChannelTrigNbr - 1).DisplayParameters.UnitFactor * Channel(PCChannelTrigNbr - 1).DisplayParameters.ScaleFactor + Channel(PCChannelTrigNbr - 1).DisplayParameters.Offset
 
             'Converting the position of the value in pixel to avoid the crossing between the graph and the label values
 
-            If SignalMinimum < 0 Then
-                SignalMinimum = 100
+            If SignalScreenPosition < 0 Then
+                SignalScreenPosition = 100
                 Lbl_ChannelTrigValue.BackColor = Color.Red
-            ElseIf SignalMinimum > 5000 Then
-                SignalMinimum = 4900
+            ElseIf SignalScreenPosition > 5000 Then
+                SignalScreenPosition = 4900
                 Lbl_ChannelTrigValue.BackColor = Color.Red
             Else
                 Lbl_ChannelTrigValue.BackColor = Screen.BackColor
@@ -395,10 +395,10 @@ Partial Public Class FrmOscillo
             ' a zoom of 0 to 5000 give 0.1, so a value of 2500 puts the label's centre 250 pixels
             ' from the bottom. If PositionZoomY_Start equals PositionZoomY_Stop, the catch leaves
             ' the label as it was.
-            TxtSize = Chart1.Height / (PositionZoomY_Stop - PositionZoomY_Start)
+            PixelsPerUnit = Chart1.Height / (PositionZoomY_Stop - PositionZoomY_Start)
 
             Lbl_ChannelTrigValue.Left = Lbl_TrigPosY.Width + Lbl_ColoredTrigPosY.Width
-            Lbl_ChannelTrigValue.Top = Chart1.Height - TxtSize * (SignalMinimum - PositionZoomY_Start) - Lbl_ChannelTrigValue.Height / 2
+            Lbl_ChannelTrigValue.Top = Chart1.Height - PixelsPerUnit * (SignalScreenPosition - PositionZoomY_Start) - Lbl_ChannelTrigValue.Height / 2
 
             'The label field is updated
             Lbl_ChannelTrigValue.Text = "-- CH" & PCChannelTrigNbr.ToString & "=" & Math.Round(SignalValue * Channel(PCChannelTrigNbr - 1).DisplayParameters.Signe * Channel(PCChannelTrigNbr - 1).DisplayParameters.UnitFactor, 2) & " " & Channel(PCChannelTrigNbr - 1).SignalUnit
@@ -645,12 +645,12 @@ Partial Public Class FrmOscillo
     End Sub
     Private Sub Btn_FichierLog_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Btn_FichierLog.Click
 
-        Dim PrSample As New System.Diagnostics.Process
+        Dim LogFileProcess As New System.Diagnostics.Process
         ' If the log file is missing, nothing happens. Otherwise the shell opens it with the
         ' program associated with the file type.
         If My.Computer.FileSystem.FileExists(AllUsersDataPath & "\DriveStudio\Oscilloscope\V2\Oscilloscope.log") Then
-            ' Start the sample process using a process start info object.
-            With PrSample
+            ' Start the log file process using a process start info object.
+            With LogFileProcess
                 ' Prepare the process to run.
                 .StartInfo.UseShellExecute = True
                 .StartInfo.FileName = AllUsersDataPath & "\DriveStudio\Oscilloscope\V2\Oscilloscope.log"

@@ -241,7 +241,7 @@ Partial Public Class FrmOscillo
         Dim CH As Integer
         Dim TimeBaseValue As Double
         Dim SignalName As String = ""
-        Dim SignalUnit As String = ""
+        Dim IndexSubIndex As String = ""
         Dim SlaveName As String = ""
         Dim Compteur As Integer
         Dim SamplesPerScreen As Integer
@@ -314,7 +314,7 @@ Partial Public Class FrmOscillo
                                         Compteur = -1
                                         SlaveName = ""
                                         SignalName = ""
-                                        SignalUnit = ""
+                                        IndexSubIndex = ""
                                     ElseIf InStr(1, DataRecord, "Channel 2: ") <> 0 Then
                                         CH = 1
                                         Channel(CH).MinimumSamplingTime = 0.5
@@ -322,7 +322,7 @@ Partial Public Class FrmOscillo
                                         Compteur = -1
                                         SlaveName = ""
                                         SignalName = ""
-                                        SignalUnit = ""
+                                        IndexSubIndex = ""
                                     ElseIf InStr(1, DataRecord, "Channel 3: ") <> 0 Then
                                         CH = 2
                                         Channel(CH).MinimumSamplingTime = 0.5
@@ -330,7 +330,7 @@ Partial Public Class FrmOscillo
                                         Compteur = -1
                                         SlaveName = ""
                                         SignalName = ""
-                                        SignalUnit = ""
+                                        IndexSubIndex = ""
                                     ElseIf InStr(1, DataRecord, "Channel 4: ") <> 0 Then
                                         CH = 3
                                         Channel(CH).MinimumSamplingTime = 0.5
@@ -338,13 +338,13 @@ Partial Public Class FrmOscillo
                                         Compteur = -1
                                         SlaveName = ""
                                         SignalName = ""
-                                        SignalUnit = ""
+                                        IndexSubIndex = ""
                                     ElseIf InStr(1, DataRecord, "AxisNameOrID: ") <> 0 Then
                                         SlaveName = Mid(DataRecord, InStr(1, DataRecord, "AxisNameOrID: ") + 14)
                                     ElseIf InStr(1, DataRecord, "SignalName: ") <> 0 Then
                                         SignalName = Mid(DataRecord, InStr(1, DataRecord, "SignalName: ") + 12)
                                     ElseIf InStr(1, DataRecord, "Index/SubIndex:") <> 0 Then
-                                        SignalUnit = Mid(DataRecord, InStr(1, DataRecord, "Index/SubIndex: ") + 16)
+                                        IndexSubIndex = Mid(DataRecord, InStr(1, DataRecord, "Index/SubIndex: ") + 16)
                                     ElseIf InStr(1, DataRecord, "SignalUnit: ") <> 0 Then
                                         ' The label keeps the "/div" suffix, while the channel
                                         ' unit is stored without it.
@@ -359,9 +359,9 @@ Partial Public Class FrmOscillo
                                         ' AxisNameOrID, SignalName and Index/SubIndex only count
                                         ' if they come earlier in the channel block. The
                                         ' Index/SubIndex text is what appears in brackets.
-                                        If SignalUnit <> "" Then
-                                            Channel(CH).SignalName = SignalName & " (" & SignalUnit & ") on " & SlaveName
-                                            TabTxtSignalOnCH(CH).Text = SignalName & " (" & SignalUnit & ") on " & SlaveName
+                                        If IndexSubIndex <> "" Then
+                                            Channel(CH).SignalName = SignalName & " (" & IndexSubIndex & ") on " & SlaveName
+                                            TabTxtSignalOnCH(CH).Text = SignalName & " (" & IndexSubIndex & ") on " & SlaveName
                                         Else
                                             Channel(CH).SignalName = SignalName & " on " & SlaveName
                                             TabTxtSignalOnCH(CH).Text = SignalName & " on " & SlaveName
