@@ -9,8 +9,7 @@ Partial Public Class FrmOscillo
 #Region "Choix des signaux"
 
     Private Function IndiceVoie(ByVal Controle As Object) As Integer
-        Dim Nom As String = CType(Controle, Control).Name
-        Return CInt(Strings.Right(Nom, 1)) - 1
+        Return CInt(Strings.Right(CType(Controle, Control).Name, 1)) - 1
     End Function
 
     'Clic gauche sur le signal d'une voie, ou sur son étiquette : le sélecteur de signal
