@@ -380,10 +380,10 @@ Partial Public Class FrmOscillo
 
             'Converting the position of the value in pixel to avoid the crossing between the graph and the label values
 
-            If SignalScreenPosition < 0 Then
+            If SignalScreenPosition < AXIS_Y_Min Then
                 SignalScreenPosition = 100
                 Lbl_ChannelTrigValue.BackColor = Color.Red
-            ElseIf SignalScreenPosition > 5000 Then
+            ElseIf SignalScreenPosition > AXIS_Y_Max Then
                 SignalScreenPosition = 4900
                 Lbl_ChannelTrigValue.BackColor = Color.Red
             Else

@@ -223,11 +223,11 @@ Partial Public Class FrmOscillo
                 ReDim Tampons(I)(Octets.Length \ 4 - 1)
                 For K As Integer = 0 To UBound(Tampons(I))
                     Select Case Code
-                        Case 2 : Tampons(I)(K) = CSByte(If(Octets(4 * K) > 127, CInt(Octets(4 * K)) - 256, CInt(Octets(4 * K))))
-                        Case 3 : Tampons(I)(K) = BitConverter.ToInt16(Octets, 4 * K)
-                        Case 5 : Tampons(I)(K) = Octets(4 * K)
-                        Case 6 : Tampons(I)(K) = BitConverter.ToUInt16(Octets, 4 * K)
-                        Case 7 : Tampons(I)(K) = BitConverter.ToUInt32(Octets, 4 * K)
+                        Case DataTypes.Integer8 : Tampons(I)(K) = CSByte(If(Octets(4 * K) > 127, CInt(Octets(4 * K)) - 256, CInt(Octets(4 * K))))
+                        Case DataTypes.Integer16 : Tampons(I)(K) = BitConverter.ToInt16(Octets, 4 * K)
+                        Case DataTypes.Unsigned8 : Tampons(I)(K) = Octets(4 * K)
+                        Case DataTypes.Unsigned16 : Tampons(I)(K) = BitConverter.ToUInt16(Octets, 4 * K)
+                        Case DataTypes.Unsigned32 : Tampons(I)(K) = BitConverter.ToUInt32(Octets, 4 * K)
                         Case Else : Tampons(I)(K) = BitConverter.ToInt32(Octets, 4 * K)
                     End Select
                 Next

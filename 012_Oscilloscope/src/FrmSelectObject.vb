@@ -136,7 +136,7 @@ Public Class FrmSelectObject
             Channel(Voie).SignalUnit = ""
             Channel(Voie).SignalType = .Tag
             'Longueur en bits : 8, 16 ou 32 selon le type
-            Channel(Voie).SignalLength = If(Code = 2 Or Code = 5, 8, If(Code = 3 Or Code = 6, 16, 32))
+            Channel(Voie).SignalLength = If(Code = DataTypes.Integer8 Or Code = DataTypes.Unsigned8, 8, If(Code = DataTypes.Integer16 Or Code = DataTypes.Unsigned16, 16, 32))
             Channel(Voie).MinimumSamplingTime = Appareil.MinimumSamplingTime
             Channel(Voie).BufferLen = Appareil.BufferLen
             Channel(Voie).Points = Nothing
