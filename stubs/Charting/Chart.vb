@@ -1,4 +1,4 @@
-' Stand-in for System.Windows.Forms.DataVisualization.Charting (Chart, ChartArea, Series, Annotations), whose Mono 6.8 implementation throws; the members 012_Oscilloscope and its layout use.
+' Stand-in for System.Windows.Forms.DataVisualization.Charting (Chart, ChartArea, Series, Annotations), whose Mono 6.8 implementation throws; the members src/Oscilloscope and its layout use.
 Imports System.Collections.ObjectModel
 Imports System.ComponentModel
 Imports System.Drawing
