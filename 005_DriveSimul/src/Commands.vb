@@ -20,12 +20,12 @@ Public Class Commands
     ''' </summary>
     Sub SendMessage(ByVal CanIdentifier As UInt32, ByVal CanMessage() As Byte)
 
-    Dim Identifier As Int16 = CanIdentifier - &H600
-    Dim CanMessageIndex As Byte
+    Dim NodeID As Int16 = CanIdentifier - &H600
+    Dim DeviceIndex As Byte
     Dim DriveFound As Boolean = False 'Drive in simulator and not in application
 
-        For CanMessageIndex = 0 To UBound(SimulDeviceList)
-            If Identifier = SimulDeviceList(CanMessageIndex).NodeID And SimulDeviceList(CanMessageIndex).DriveClass IsNot Nothing Then
+        For DeviceIndex = 0 To UBound(SimulDeviceList)
+            If NodeID = SimulDeviceList(DeviceIndex).NodeID And SimulDeviceList(DeviceIndex).DriveClass IsNot Nothing Then
                 DriveFound = True
                 Exit For
             End If
@@ -35,18 +35,18 @@ Public Class Commands
             ' The first node fills slot 0, which already exists; each later new node grows the
             ' list by one.
             If SimulDeviceListIndex > 0 Then ReDim Preserve SimulDeviceList(UBound(SimulDeviceList) + 1)
-            SimulDeviceList(SimulDeviceListIndex).NodeID = Identifier
+            SimulDeviceList(SimulDeviceListIndex).NodeID = NodeID
             'Creation de l'instanciation de la classe entrainement
             SimulDeviceList(SimulDeviceListIndex).DriveClass = New Drive
-            If DriveFound = False Then SimulDeviceList(SimulDeviceListIndex).DriveClass.CreateNewDrive(Identifier)
+            If DriveFound = False Then SimulDeviceList(SimulDeviceListIndex).DriveClass.CreateNewDrive(NodeID)
             SimulDeviceListIndex = SimulDeviceListIndex + 1
         End If
 
         ' Searched again so new and existing drives are handled alike.
-        For CanMessageIndex = 0 To UBound(SimulDeviceList)
-            If Identifier = SimulDeviceList(CanMessageIndex).NodeID Then
+        For DeviceIndex = 0 To UBound(SimulDeviceList)
+            If NodeID = SimulDeviceList(DeviceIndex).NodeID Then
                 'Appel de la fonction du driveclass ou sont instances tous les manageurs
-                SimulDeviceList(CanMessageIndex).DriveClass.ReceiveMessage(CanMessage)
+                SimulDeviceList(DeviceIndex).DriveClass.ReceiveMessage(CanMessage)
                 Exit For
             End If
         Next
@@ -56,12 +56,12 @@ Public Class Commands
     Sub ReadMessage(ByVal CanIdentifier As UInt32, ByRef CanMessage() As Byte)
 
         ' Replies use 0x580 plus the node ID, so 0x585 reads node 5.
-        Dim Identifier As Int16 = CanIdentifier - &H580
-        Dim CanMessageIndex As Byte
+        Dim NodeID As Int16 = CanIdentifier - &H580
+        Dim DeviceIndex As Byte
         Dim DriveFound As Boolean = False 'Drive in simulator and application
 
-        For CanMessageIndex = 0 To UBound(SimulDeviceList)
-            If Identifier = SimulDeviceList(CanMessageIndex).NodeID Then
+        For DeviceIndex = 0 To UBound(SimulDeviceList)
+            If NodeID = SimulDeviceList(DeviceIndex).NodeID Then
                 DriveFound = True
                 Exit For
             End If
@@ -69,7 +69,7 @@ Public Class Commands
 
         ' For an unknown node CanMessage is left unchanged.
         If DriveFound = True Then
-            SimulDeviceList(CanMessageIndex).DriveClass.TransmitMessage(CanMessage)
+            SimulDeviceList(DeviceIndex).DriveClass.TransmitMessage(CanMessage)
         End If
 
     End Sub

@@ -276,10 +276,10 @@ Partial Public Class Drive
     '_____________________________________________________________________________
 
     Private Sub DriveBusyTask_DoWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs) Handles DriveBusyTask.DoWork
-        Dim DriveBusyTaskTrung As System.ComponentModel.BackgroundWorker = CType(sender, System.ComponentModel.BackgroundWorker)
+        Dim Worker As System.ComponentModel.BackgroundWorker = CType(sender, System.ComponentModel.BackgroundWorker)
 
         'Do the background task.
-        e.Result = DriveBusyTaskTraitment(CInt(e.Argument), DriveBusyTaskTrung, e)
+        e.Result = DriveBusyTaskTraitment(CInt(e.Argument), Worker, e)
     End Sub
 
     '==============================================================================
