@@ -13,30 +13,30 @@ Partial Public Class Drive
     Private Function DriveFct_3426_0(ByVal Reading As Boolean) As Boolean
         Dim LoopIndex As UInt32
         Dim ReturnValue As Boolean
-        Dim NoPWMSinusMode, HasWarning As Boolean
+        Dim Sensorless, HESonly As Boolean
         Dim OpMode As UInt16
 
         'Local declaration for calling the Device Procedure 3426 0
-        Dim BusVoltageDividerLong As UInt32
-        Dim StatorNominalCurrentSetInAmperes As UInt16
-        Dim StatorMaximumCurrentSetInAmperes As UInt16
-        Dim BusOvervoltageThreshold As UInt16
-        Dim BusUndervoltageThreshold As UInt16
-        Dim DCCurrentLimit As UInt16
-        Dim CurrentCheckThreshold As UInt16
-        Dim PowerStageOperatingMode As UInt16
-        Dim DirectionLimit As SByte
-        Dim OptionByteOne, OptionByteTwo, OptionByteOneSet, OptionByteTwoSet, _3k3_filter, I2tfilterParameterTime As UInt16
-        Dim ObsDead_Time, LowerAutomaticCommutationThreshold As UInt16
-        Dim UpperAutomaticCommutationThreshold, Observerr_min As UInt16
-        Dim LowerTr_sum_min, UpperTr_sum_min As UInt16
-        Dim Motor_r_min, Motor_r_max, Current_e_min, Amplitude_e_min As UInt16
+        Dim DriveMaxCurrent As UInt32
+        Dim Bandwidth As UInt16
+        Dim FilterType As UInt16
+        Dim SpeedMeasurementSelect As UInt16
+        Dim PositionLoopRequirement As UInt16
+        Dim ErrLowPassFilt As UInt16
+        Dim Gain_Kiv As UInt16
+        Dim Load_Inertia As UInt16
+        Dim ModeOfOperation As SByte
+        Dim Motor_kt, Motor_Inertia, Gain_Kpp, Gain_Kdp, Gain_Kav, Gain_Kbv As UInt16
+        Dim Gain_Kpv, Filt_Fci1 As UInt16
+        Dim Filt_Fci2, Filt_Fci3 As UInt16
+        Dim Gain_Kcv, Gain_Kdv As UInt16
+        Dim SpeedFilter, Gain_Kjv, Filt_Kivf, Filt_Kdvf As UInt16
 
         Dim ListIndex As Integer
 
 
-        NoPWMSinusMode = False
-        HasWarning = False
+        Sensorless = False
+        HESonly = False
 
         '-------------------------------------------------------------------------------------
 
@@ -138,7 +138,7 @@ Partial Public Class Drive
                 ' Only 5 and 1 are acted on. Any other mode value, including an unparsed one that
                 ' leaves Tmp16 at 0, keeps both flags False.
                 If Tmp16 = &H5 Then ' Power Mode PWM_SINUS
-                    NoPWMSinusMode = True
+                    Sensorless = True
                 ElseIf Tmp16 = &H1 Then 'Block
                     ListIndex = FindObjectInList(&H3121, 1) ' 12577, 1 Electrical Motor Status and Config
                     If ListIndex = -1 Then
@@ -160,9 +160,9 @@ Partial Public Class Drive
                     End Try
 
                     ' Mask &HDE ignores bits 0 and 5. For example, &H10, &H11, &H30 and &H31 all
-                    ' set HasWarning.
+                    ' set HESonly.
                     If (ElectricMotorStatusAndConfig And &HDE) = &H10 Then 'SYNCHRONOUS EXTERNAL PERMANENT MAGNET MOTOR
-                        HasWarning = True
+                        HESonly = True
                     End If
 
                 End If
@@ -172,7 +172,7 @@ Partial Public Class Drive
                 If OpMode = 0 Then
                     ' Only OpMode 0 rejects these flags. With OpMode 1 they are passed on to
                     ' Proc_3426_0 unchanged.
-                    If NoPWMSinusMode Or HasWarning Then
+                    If Sensorless Or HESonly Then
                         ReturnValue = False
                         ListIndex = FindObjectInList(&H3426, 0) ' 13350, 0 Error Register
                         If ListIndex = -1 Then Return ReturnValue
@@ -183,24 +183,24 @@ Partial Public Class Drive
                 End If
 
                 'Declaration of the primitives used to call the device control function
-                OptionByteOneSet = 0
+                Gain_Kpp = 0
                 ' These start at 0, so any of them that the call leaves unchanged is written back
                 ' as "0".
-                OptionByteTwoSet = 0
-                _3k3_filter = 0
-                I2tfilterParameterTime = 0
-                ObsDead_Time = 0
-                CurrentCheckThreshold = 0
-                LowerTr_sum_min = 0
-                UpperTr_sum_min = 0
-                Motor_r_max = 0
-                LowerAutomaticCommutationThreshold = 0
-                UpperAutomaticCommutationThreshold = 0
-                Observerr_min = 0
-                Motor_r_min = 0
-                Current_e_min = 0
-                Amplitude_e_min = 0
-                DCCurrentLimit = 0
+                Gain_Kdp = 0
+                Gain_Kav = 0
+                Gain_Kbv = 0
+                Gain_Kpv = 0
+                Gain_Kiv = 0
+                Gain_Kcv = 0
+                Gain_Kdv = 0
+                Gain_Kjv = 0
+                Filt_Fci1 = 0
+                Filt_Fci2 = 0
+                Filt_Fci3 = 0
+                SpeedFilter = 0
+                Filt_Kivf = 0
+                Filt_Kdvf = 0
+                ErrLowPassFilt = 0
                 ListIndex = FindObjectInList(&H3426, 0) ' 13350, 0 Error Register
                 If ListIndex = -1 Then
                     ReturnValue = False
@@ -220,10 +220,10 @@ Partial Public Class Drive
                     End If
                     Try
                         If InStr(ObjectList(ListIndex).DefaultValue, "0x") <> 0 Or InStr(ObjectList(ListIndex).DefaultValue, "0X") <> 0 Then
-                            PowerStageOperatingMode = CUShort("&h" & Mid$(ObjectList(ListIndex).DefaultValue, 3))
+                            Load_Inertia = CUShort("&h" & Mid$(ObjectList(ListIndex).DefaultValue, 3))
                         Else
                             If IsNumeric(ObjectList(ListIndex).DefaultValue) = True Then
-                                PowerStageOperatingMode = CUShort(ObjectList(ListIndex).DefaultValue)
+                                Load_Inertia = CUShort(ObjectList(ListIndex).DefaultValue)
                             End If
                         End If
                     Catch
@@ -233,7 +233,7 @@ Partial Public Class Drive
 
 
                 Else
-                    PowerStageOperatingMode = 0
+                    Load_Inertia = 0
                 End If
 
                 ListIndex = FindObjectInList(&H6061, 0) ' 24673, 0
@@ -246,12 +246,12 @@ Partial Public Class Drive
                         ' Convert.ToSByte with base 16 reads the text as a two's complement byte.
                         ' "FF" gives -1 and "80" gives -128. More than two significant digits
                         ' throws, and the write fails.
-                        DirectionLimit = Convert.ToSByte(Mid$(ObjectList(ListIndex).DefaultValue, 3), 16)
+                        ModeOfOperation = Convert.ToSByte(Mid$(ObjectList(ListIndex).DefaultValue, 3), 16)
                     Else
                         If IsNumeric(ObjectList(ListIndex).DefaultValue) = True Then
                             ' Decimal text goes through Hex first so the same two's complement
                             ' reading applies. For example, 255 becomes "FF" and then -1.
-                            DirectionLimit = Convert.ToSByte(Hex(ObjectList(ListIndex).DefaultValue), 16)
+                            ModeOfOperation = Convert.ToSByte(Hex(ObjectList(ListIndex).DefaultValue), 16)
                         End If
                     End If
                 Catch
@@ -267,10 +267,10 @@ Partial Public Class Drive
                 End If
                 Try
                     If InStr(ObjectList(ListIndex).DefaultValue, "0x") <> 0 Or InStr(ObjectList(ListIndex).DefaultValue, "0X") <> 0 Then
-                        BusVoltageDividerLong = CUInt("&h" & Mid$(ObjectList(ListIndex).DefaultValue, 3))
+                        DriveMaxCurrent = CUInt("&h" & Mid$(ObjectList(ListIndex).DefaultValue, 3))
                     Else
                         If IsNumeric(ObjectList(ListIndex).DefaultValue) = True Then
-                            BusVoltageDividerLong = CUInt(ObjectList(ListIndex).DefaultValue)
+                            DriveMaxCurrent = CUInt(ObjectList(ListIndex).DefaultValue)
                         End If
                     End If
                 Catch
@@ -278,7 +278,7 @@ Partial Public Class Drive
                     Return ReturnValue
                 End Try
 
-                ' The option bytes are passed to Proc_3426_0 as UInt16 values read as text. Hex
+                ' Motor_kt and Motor_Inertia are passed to Proc_3426_0 as UInt16 values read as text. Hex
                 ' text needs the "0x" prefix, otherwise it goes through IsNumeric as decimal.
                 ListIndex = FindObjectInList(&H6410, 11) ' 25616, 11
                 If ListIndex = -1 Then
@@ -287,10 +287,10 @@ Partial Public Class Drive
                 End If
                 Try
                     If InStr(ObjectList(ListIndex).DefaultValue, "0x") <> 0 Or InStr(ObjectList(ListIndex).DefaultValue, "0X") <> 0 Then
-                        OptionByteOne = CUShort("&h" & Mid$(ObjectList(ListIndex).DefaultValue, 3))
+                        Motor_kt = CUShort("&h" & Mid$(ObjectList(ListIndex).DefaultValue, 3))
                     Else
                         If IsNumeric(ObjectList(ListIndex).DefaultValue) = True Then
-                            OptionByteOne = CUShort(ObjectList(ListIndex).DefaultValue)
+                            Motor_kt = CUShort(ObjectList(ListIndex).DefaultValue)
                         End If
                     End If
                 Catch
@@ -305,10 +305,10 @@ Partial Public Class Drive
                 End If
                 Try
                     If InStr(ObjectList(ListIndex).DefaultValue, "0x") <> 0 Or InStr(ObjectList(ListIndex).DefaultValue, "0X") <> 0 Then
-                        OptionByteTwo = CUShort("&h" & Mid$(ObjectList(ListIndex).DefaultValue, 3))
+                        Motor_Inertia = CUShort("&h" & Mid$(ObjectList(ListIndex).DefaultValue, 3))
                     Else
                         If IsNumeric(ObjectList(ListIndex).DefaultValue) = True Then
-                            OptionByteTwo = CUShort(ObjectList(ListIndex).DefaultValue)
+                            Motor_Inertia = CUShort(ObjectList(ListIndex).DefaultValue)
                         End If
                     End If
                 Catch
@@ -325,10 +325,10 @@ Partial Public Class Drive
                 End If
                 Try
                     If InStr(ObjectList(ListIndex).DefaultValue, "0x") <> 0 Or InStr(ObjectList(ListIndex).DefaultValue, "0X") <> 0 Then
-                        StatorNominalCurrentSetInAmperes = CUShort("&h" & Mid$(ObjectList(ListIndex).DefaultValue, 3))
+                        Bandwidth = CUShort("&h" & Mid$(ObjectList(ListIndex).DefaultValue, 3))
                     Else
                         If IsNumeric(ObjectList(ListIndex).DefaultValue) = True Then
-                            StatorNominalCurrentSetInAmperes = CUShort(ObjectList(ListIndex).DefaultValue)
+                            Bandwidth = CUShort(ObjectList(ListIndex).DefaultValue)
                         End If
                     End If
                 Catch
@@ -343,10 +343,10 @@ Partial Public Class Drive
                 End If
                 Try
                     If InStr(ObjectList(ListIndex).DefaultValue, "0x") <> 0 Or InStr(ObjectList(ListIndex).DefaultValue, "0X") <> 0 Then
-                        StatorMaximumCurrentSetInAmperes = CUShort("&h" & Mid$(ObjectList(ListIndex).DefaultValue, 3))
+                        FilterType = CUShort("&h" & Mid$(ObjectList(ListIndex).DefaultValue, 3))
                     Else
                         If IsNumeric(ObjectList(ListIndex).DefaultValue) = True Then
-                            StatorMaximumCurrentSetInAmperes = CUShort(ObjectList(ListIndex).DefaultValue)
+                            FilterType = CUShort(ObjectList(ListIndex).DefaultValue)
                         End If
                     End If
                 Catch
@@ -361,10 +361,10 @@ Partial Public Class Drive
                 End If
                 Try
                     If InStr(ObjectList(ListIndex).DefaultValue, "0x") <> 0 Or InStr(ObjectList(ListIndex).DefaultValue, "0X") <> 0 Then
-                        BusOvervoltageThreshold = CUShort("&h" & Mid$(ObjectList(ListIndex).DefaultValue, 3))
+                        SpeedMeasurementSelect = CUShort("&h" & Mid$(ObjectList(ListIndex).DefaultValue, 3))
                     Else
                         If IsNumeric(ObjectList(ListIndex).DefaultValue) = True Then
-                            BusOvervoltageThreshold = CUShort(ObjectList(ListIndex).DefaultValue)
+                            SpeedMeasurementSelect = CUShort(ObjectList(ListIndex).DefaultValue)
                         End If
                     End If
                 Catch
@@ -379,10 +379,10 @@ Partial Public Class Drive
                 End If
                 Try
                     If InStr(ObjectList(ListIndex).DefaultValue, "0x") <> 0 Or InStr(ObjectList(ListIndex).DefaultValue, "0X") <> 0 Then
-                        BusUndervoltageThreshold = CUShort("&h" & Mid$(ObjectList(ListIndex).DefaultValue, 3))
+                        PositionLoopRequirement = CUShort("&h" & Mid$(ObjectList(ListIndex).DefaultValue, 3))
                     Else
                         If IsNumeric(ObjectList(ListIndex).DefaultValue) = True Then
-                            BusUndervoltageThreshold = CUShort(ObjectList(ListIndex).DefaultValue)
+                            PositionLoopRequirement = CUShort(ObjectList(ListIndex).DefaultValue)
                         End If
                     End If
                 Catch
@@ -394,75 +394,75 @@ Partial Public Class Drive
                 'Set internal divider for the 402 Power Stage & bridge operating mode
                 SetDriveBusy(1)
 
-                Call DriveProcedures.Proc_3426_0(OpMode, HasWarning, NoPWMSinusMode, DirectionLimit, BusVoltageDividerLong, OptionByteOne, OptionByteTwo, PowerStageOperatingMode, StatorNominalCurrentSetInAmperes, StatorMaximumCurrentSetInAmperes, BusOvervoltageThreshold, BusUndervoltageThreshold, OptionByteOneSet, OptionByteTwoSet, _3k3_filter, I2tfilterParameterTime, ObsDead_Time, CurrentCheckThreshold, LowerTr_sum_min, UpperTr_sum_min, LowerAutomaticCommutationThreshold, UpperAutomaticCommutationThreshold, Observerr_min, Motor_r_min, Motor_r_max, Current_e_min, Amplitude_e_min, DCCurrentLimit)
+                Call DriveProcedures.Proc_3426_0(OpMode, HESonly, Sensorless, ModeOfOperation, DriveMaxCurrent, Motor_kt, Motor_Inertia, Load_Inertia, Bandwidth, FilterType, SpeedMeasurementSelect, PositionLoopRequirement, Gain_Kpp, Gain_Kdp, Gain_Kav, Gain_Kbv, Gain_Kpv, Gain_Kiv, Gain_Kcv, Gain_Kdv, Filt_Fci1, Filt_Fci2, Filt_Fci3, SpeedFilter, Gain_Kjv, Filt_Kivf, Filt_Kdvf, ErrLowPassFilt)
 
                 ' Write-back skips missing entries silently, unlike the input lookups, which fail
                 ' the write. The stored value is whatever the variable holds after Proc_3426_0, as
                 ' decimal text.
                 ListIndex = FindObjectInList(&H3425, 1) ' 13349, 1
-                If ListIndex <> -1 Then ObjectList(ListIndex).DefaultValue = CStr(StatorNominalCurrentSetInAmperes)
+                If ListIndex <> -1 Then ObjectList(ListIndex).DefaultValue = CStr(Bandwidth)
 
                 ListIndex = FindObjectInList(&H3425, 2) ' 13349, 2
-                If ListIndex <> -1 Then ObjectList(ListIndex).DefaultValue = CStr(StatorMaximumCurrentSetInAmperes)
+                If ListIndex <> -1 Then ObjectList(ListIndex).DefaultValue = CStr(FilterType)
 
                 ListIndex = FindObjectInList(&H3425, 3) ' 13349, 3
-                If ListIndex <> -1 Then ObjectList(ListIndex).DefaultValue = CStr(BusOvervoltageThreshold)
+                If ListIndex <> -1 Then ObjectList(ListIndex).DefaultValue = CStr(SpeedMeasurementSelect)
 
                 ListIndex = FindObjectInList(&H3425, 4) ' 13349, 4
-                If ListIndex <> -1 Then ObjectList(ListIndex).DefaultValue = CStr(BusUndervoltageThreshold)
+                If ListIndex <> -1 Then ObjectList(ListIndex).DefaultValue = CStr(PositionLoopRequirement)
 
                 ListIndex = FindObjectInList(&H60FB, 2) ' 24827, 2
-                If ListIndex <> -1 Then ObjectList(ListIndex).DefaultValue = CStr(OptionByteOneSet)
+                If ListIndex <> -1 Then ObjectList(ListIndex).DefaultValue = CStr(Gain_Kpp)
 
                 ListIndex = FindObjectInList(&H60FB, 3) ' 24827, 3
-                If ListIndex <> -1 Then ObjectList(ListIndex).DefaultValue = CStr(OptionByteTwoSet)
+                If ListIndex <> -1 Then ObjectList(ListIndex).DefaultValue = CStr(Gain_Kdp)
 
                 ListIndex = FindObjectInList(&H60FB, 4) ' 24827, 4
-                If ListIndex <> -1 Then ObjectList(ListIndex).DefaultValue = CStr(_3k3_filter)
+                If ListIndex <> -1 Then ObjectList(ListIndex).DefaultValue = CStr(Gain_Kav)
 
                 ListIndex = FindObjectInList(&H60FB, 5) ' 24827, 5
-                If ListIndex <> -1 Then ObjectList(ListIndex).DefaultValue = CStr(I2tfilterParameterTime)
+                If ListIndex <> -1 Then ObjectList(ListIndex).DefaultValue = CStr(Gain_Kbv)
 
                 ListIndex = FindObjectInList(&H60F9, 2) ' 24825, 2
-                If ListIndex <> -1 Then ObjectList(ListIndex).DefaultValue = CStr(ObsDead_Time)
+                If ListIndex <> -1 Then ObjectList(ListIndex).DefaultValue = CStr(Gain_Kpv)
 
                 ListIndex = FindObjectInList(&H60F9, 3) ' 24825, 3
-                If ListIndex <> -1 Then ObjectList(ListIndex).DefaultValue = CStr(CurrentCheckThreshold)
+                If ListIndex <> -1 Then ObjectList(ListIndex).DefaultValue = CStr(Gain_Kiv)
 
                 ListIndex = FindObjectInList(&H60F9, 5) ' 24825, 5
-                If ListIndex <> -1 Then ObjectList(ListIndex).DefaultValue = CStr(LowerTr_sum_min)
+                If ListIndex <> -1 Then ObjectList(ListIndex).DefaultValue = CStr(Gain_Kcv)
 
                 ListIndex = FindObjectInList(&H60F9, 6) ' 24825, 6
-                If ListIndex <> -1 Then ObjectList(ListIndex).DefaultValue = CStr(UpperTr_sum_min)
+                If ListIndex <> -1 Then ObjectList(ListIndex).DefaultValue = CStr(Gain_Kdv)
 
                 ListIndex = FindObjectInList(&H30F9, 1) ' 12537, 1
-                If ListIndex <> -1 Then ObjectList(ListIndex).DefaultValue = CStr(LowerAutomaticCommutationThreshold)
+                If ListIndex <> -1 Then ObjectList(ListIndex).DefaultValue = CStr(Filt_Fci1)
 
                 ListIndex = FindObjectInList(&H30F9, 2) ' 12537, 2
-                If ListIndex <> -1 Then ObjectList(ListIndex).DefaultValue = CStr(UpperAutomaticCommutationThreshold)
+                If ListIndex <> -1 Then ObjectList(ListIndex).DefaultValue = CStr(Filt_Fci2)
 
                 ListIndex = FindObjectInList(&H30F9, 3) ' 12537, 3
-                If ListIndex <> -1 Then ObjectList(ListIndex).DefaultValue = CStr(Observerr_min)
+                If ListIndex <> -1 Then ObjectList(ListIndex).DefaultValue = CStr(Filt_Fci3)
 
                 ListIndex = FindObjectInList(&H30FA, 0) ' 12538, 0
-                If ListIndex <> -1 Then ObjectList(ListIndex).DefaultValue = CStr(Motor_r_min)
+                If ListIndex <> -1 Then ObjectList(ListIndex).DefaultValue = CStr(SpeedFilter)
 
                 ListIndex = FindObjectInList(&H60F9, 8) ' 24825, 8
-                If ListIndex <> -1 Then ObjectList(ListIndex).DefaultValue = CStr(Motor_r_max)
+                If ListIndex <> -1 Then ObjectList(ListIndex).DefaultValue = CStr(Gain_Kjv)
 
                 ListIndex = FindObjectInList(&H60F9, 4) ' 24825, 4
-                If ListIndex <> -1 Then ObjectList(ListIndex).DefaultValue = CStr(Current_e_min)
+                If ListIndex <> -1 Then ObjectList(ListIndex).DefaultValue = CStr(Filt_Kivf)
 
                 ListIndex = FindObjectInList(&H60F9, 7) ' 24825, 7
-                If ListIndex <> -1 Then ObjectList(ListIndex).DefaultValue = CStr(Amplitude_e_min)
+                If ListIndex <> -1 Then ObjectList(ListIndex).DefaultValue = CStr(Filt_Kdvf)
 
                 ListIndex = FindObjectInList(&H3426, 0) ' 13350, 0 Error Register
-                ' Success code 5 is stored before the last output, DCCurrentLimit, whose
+                ' Success code 5 is stored before the last output, ErrLowPassFilt, whose
                 ' write-back cannot change it.
                 If ListIndex <> -1 Then ObjectList(ListIndex).DefaultValue = CStr(5)
 
                 ListIndex = FindObjectInList(&H60FB, 9) ' 24827, 9
-                If ListIndex <> -1 Then ObjectList(ListIndex).DefaultValue = CStr(DCCurrentLimit)
+                If ListIndex <> -1 Then ObjectList(ListIndex).DefaultValue = CStr(ErrLowPassFilt)
                 ReturnValue = True
 
             Catch

@@ -4,12 +4,12 @@ Partial Public Class Drive
         Dim i As UInt32
         Dim FieldToReturn As Integer
         Dim NV As UInt32
-        Dim Idx As UInt32
-        Dim SubIdx As UInt32
-        Dim Bits As UInt32
-        Dim AddWi As UInt32
-        Dim EndVal As UInt32
-        Dim Status As UInt16
+        Dim DriveRatedCurrent As UInt32
+        Dim MotorPeakCurrent As UInt32
+        Dim MotorStallCurrent As UInt32
+        Dim DriveMaxCurrent As UInt32
+        Dim DriveRatedCurrentLimited As UInt32
+        Dim DriveMaxCurrentLimited As UInt16
 
         If Reading = True Then
             NbrBytesToRead = 4
@@ -52,8 +52,8 @@ Partial Public Class Drive
                     Exit Function
                 End If
 
-                EndVal = 0
-                Status = 0
+                DriveRatedCurrentLimited = 0
+                DriveMaxCurrentLimited = 0
                 ' Each of the four inputs must exist and parse, or the function returns False
                 ' before the procedure runs, so no object is modified. Numeric-looking text that
                 ' is neither hex nor numeric leaves its variable at 0.
@@ -64,10 +64,10 @@ Partial Public Class Drive
                 End If
                 Try
                     If InStr(ObjectList(FieldToReturn).DefaultValue, "0x") <> 0 Or InStr(ObjectList(FieldToReturn).DefaultValue, "0X") <> 0 Then
-                        SubIdx = CUInt(CStr("&h" & Mid(ObjectList(FieldToReturn).DefaultValue, 3)))
+                        MotorPeakCurrent = CUInt(CStr("&h" & Mid(ObjectList(FieldToReturn).DefaultValue, 3)))
                     Else
                         If IsNumeric(ObjectList(FieldToReturn).DefaultValue) = True Then
-                            SubIdx = CUInt(ObjectList(FieldToReturn).DefaultValue)
+                            MotorPeakCurrent = CUInt(ObjectList(FieldToReturn).DefaultValue)
                         End If
                     End If
                 Catch
@@ -82,10 +82,10 @@ Partial Public Class Drive
                 End If
                 Try
                     If InStr(ObjectList(FieldToReturn).DefaultValue, "0x") <> 0 Or InStr(ObjectList(FieldToReturn).DefaultValue, "0X") <> 0 Then
-                        Bits = CUInt(CStr("&h" & Mid(ObjectList(FieldToReturn).DefaultValue, 3)))
+                        MotorStallCurrent = CUInt(CStr("&h" & Mid(ObjectList(FieldToReturn).DefaultValue, 3)))
                     Else
                         If IsNumeric(ObjectList(FieldToReturn).DefaultValue) = True Then
-                            Bits = CUInt(ObjectList(FieldToReturn).DefaultValue)
+                            MotorStallCurrent = CUInt(ObjectList(FieldToReturn).DefaultValue)
                         End If
                     End If
                 Catch
@@ -100,10 +100,10 @@ Partial Public Class Drive
                 End If
                 Try
                     If InStr(ObjectList(FieldToReturn).DefaultValue, "0x") <> 0 Or InStr(ObjectList(FieldToReturn).DefaultValue, "0X") <> 0 Then
-                        Idx = CUInt(CStr("&h" & Mid(ObjectList(FieldToReturn).DefaultValue, 3)))
+                        DriveRatedCurrent = CUInt(CStr("&h" & Mid(ObjectList(FieldToReturn).DefaultValue, 3)))
                     Else
                         If IsNumeric(ObjectList(FieldToReturn).DefaultValue) = True Then
-                            Idx = CUInt(ObjectList(FieldToReturn).DefaultValue)
+                            DriveRatedCurrent = CUInt(ObjectList(FieldToReturn).DefaultValue)
                         End If
                     End If
                 Catch
@@ -118,10 +118,10 @@ Partial Public Class Drive
                 End If
                 Try
                     If InStr(ObjectList(FieldToReturn).DefaultValue, "0x") <> 0 Or InStr(ObjectList(FieldToReturn).DefaultValue, "0X") <> 0 Then
-                        AddWi = CUInt(CStr("&h" & Mid(ObjectList(FieldToReturn).DefaultValue, 3)))
+                        DriveMaxCurrent = CUInt(CStr("&h" & Mid(ObjectList(FieldToReturn).DefaultValue, 3)))
                     Else
                         If IsNumeric(ObjectList(FieldToReturn).DefaultValue) = True Then
-                            AddWi = CUInt(ObjectList(FieldToReturn).DefaultValue)
+                            DriveMaxCurrent = CUInt(ObjectList(FieldToReturn).DefaultValue)
                         End If
                     End If
                 Catch
@@ -129,25 +129,26 @@ Partial Public Class Drive
                     Exit Function
                 End Try
 
-                ' The inputs come from 0x6410 sub 9 (SubIdx), 0x6410 sub 10 (Bits), 0x6510 sub 1
-                ' (Idx) and 0x6510 sub 2 (AddWi). EndVal and Status were zeroed just above.
-                DriveProcedures.Proc_3412_0(Bits, SubIdx, Idx, AddWi, EndVal, Status)
+                ' The inputs come from 0x6410 sub 9 (MotorPeakCurrent), 0x6410 sub 10 (MotorStallCurrent),
+                ' 0x6510 sub 1 (DriveRatedCurrent) and 0x6510 sub 2 (DriveMaxCurrent). DriveRatedCurrentLimited
+                ' and DriveMaxCurrentLimited were zeroed just above.
+                DriveProcedures.Proc_3412_0(MotorStallCurrent, MotorPeakCurrent, DriveRatedCurrent, DriveMaxCurrent, DriveRatedCurrentLimited, DriveMaxCurrentLimited)
 
                 FieldToReturn = FindObjectInList(&H6058, 0)
                 If FieldToReturn = -1 Then
                     DriveFct_3412_0 = False
                     Exit Function
                 End If
-                ' Status is written into 0x6058 sub 0 before 0x6060 is looked up. If 0x6060 is
+                ' DriveMaxCurrentLimited is written into 0x6058 sub 0 before 0x6060 is looked up. If 0x6060 is
                 ' missing, 0x6058 keeps the new value even though the function returns False.
-                ObjectList(FieldToReturn).DefaultValue = CStr(Status)
+                ObjectList(FieldToReturn).DefaultValue = CStr(DriveMaxCurrentLimited)
 
                 FieldToReturn = FindObjectInList(&H6060, 0)
                 If FieldToReturn = -1 Then
                     DriveFct_3412_0 = False
                     Exit Function
                 End If
-                ObjectList(FieldToReturn).DefaultValue = CStr(EndVal)
+                ObjectList(FieldToReturn).DefaultValue = CStr(DriveRatedCurrentLimited)
 
                 DriveFct_3412_0 = True
             Catch

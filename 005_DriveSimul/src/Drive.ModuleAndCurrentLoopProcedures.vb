@@ -424,16 +424,16 @@ Partial Public Class Drive
         Dim Value As Integer
         Dim Index As Integer
 
-        Dim MotorLoadLevelDrive As UInt16
-        Dim LoadLevelEncoder As UInt16
-        Dim SmoothedVelocity As UInt16
+        Dim KP_Q As UInt16
+        Dim KI_Q As UInt16
+        Dim KP_D As UInt16
 
-        Dim SpeedFilterCoefU16 As UInt16
-        Dim LoadLevelFilterCoefU16 As UInt16
-        Dim LoadLevelSamplingCoefU16 As UInt16
-        Dim LoadLevelSamplingcoef As UInt16
-        Dim state As UInt16
-        Dim TimeOut As UInt32
+        Dim DriveVoltage As UInt16
+        Dim Inductance As UInt16
+        Dim CurrentBandwidth As UInt16
+        Dim CurrentFilter As UInt16
+        Dim KI_D As UInt16
+        Dim DriveMaxCurrent As UInt32
 
 
         If Reading = True Then
@@ -479,13 +479,13 @@ Partial Public Class Drive
 
                     ' The output variables are reset to 0 before the call, so values from an
                     ' earlier run never leak into this one.
-                    LoadLevelEncoder = 0
-                    SmoothedVelocity = 0
-                    MotorLoadLevelDrive = 0
-                    state = 0
-                    LoadLevelSamplingcoef = 0
+                    KI_Q = 0
+                    KP_D = 0
+                    KP_Q = 0
+                    KI_D = 0
+                    CurrentFilter = 0
 
-                    'Read the SpeeedFilterCoef variables
+                    'Read the DriveVoltage variables
                     Index = FindObjectInList(&H6510, &H4)
 
                     If Index = -1 Then
@@ -497,16 +497,16 @@ Partial Public Class Drive
                         If InStr(ObjectList(Index).DefaultValue, "0x") <> 0 Or InStr(ObjectList(Index).DefaultValue, "0X") <> 0 Then
                             ' CUShort throws for values above 65535, and the function then returns
                             ' False before the calculation runs.
-                            SpeedFilterCoefU16 = CUShort("&h" & Mid(ObjectList(Index).DefaultValue, 3))
+                            DriveVoltage = CUShort("&h" & Mid(ObjectList(Index).DefaultValue, 3))
                         ElseIf IsNumeric(ObjectList(Index).DefaultValue) = True Then
-                            SpeedFilterCoefU16 = CUShort(ObjectList(Index).DefaultValue)
+                            DriveVoltage = CUShort(ObjectList(Index).DefaultValue)
                         End If
 
                     Catch
                         Return False
                     End Try
 
-                    'Read the LoadLevelFilterCoef variables
+                    'Read the Inductance variables
                     Index = FindObjectInList(&H340F, &H0)
 
                     If Index = -1 Then
@@ -516,9 +516,9 @@ Partial Public Class Drive
                     Try
 
                         If InStr(ObjectList(Index).DefaultValue, "0x") <> 0 Or InStr(ObjectList(Index).DefaultValue, "0X") <> 0 Then
-                            LoadLevelFilterCoefU16 = CUShort("&h" & Mid(ObjectList(Index).DefaultValue, 3))
+                            Inductance = CUShort("&h" & Mid(ObjectList(Index).DefaultValue, 3))
                         ElseIf IsNumeric(ObjectList(Index).DefaultValue) = True Then
-                            LoadLevelFilterCoefU16 = CUShort(ObjectList(Index).DefaultValue)
+                            Inductance = CUShort(ObjectList(Index).DefaultValue)
                         End If
 
                     Catch
@@ -526,9 +526,9 @@ Partial Public Class Drive
                     End Try
 
                     ' When CurrentLoopFilter is off, 341C:01 is not read, so
-                    ' LoadLevelSamplingCoefU16 is passed as 0.
+                    ' CurrentBandwidth is passed as 0.
                     If SupportedFunctions.CurrentLoopFilter Then
-                        'Read the LoadLevelSamplingcoef variables
+                        'Read the CurrentBandwidth variables
                         Index = FindObjectInList(&H341C, &H1)
 
                         If Index = -1 Then
@@ -538,9 +538,9 @@ Partial Public Class Drive
                         Try
 
                             If InStr(ObjectList(Index).DefaultValue, "0x") <> 0 Or InStr(ObjectList(Index).DefaultValue, "0X") <> 0 Then
-                                LoadLevelSamplingCoefU16 = CUShort("&h" & Mid(ObjectList(Index).DefaultValue, 3))
+                                CurrentBandwidth = CUShort("&h" & Mid(ObjectList(Index).DefaultValue, 3))
                             ElseIf IsNumeric(ObjectList(Index).DefaultValue) = True Then
-                                LoadLevelSamplingCoefU16 = CUShort(ObjectList(Index).DefaultValue)
+                                CurrentBandwidth = CUShort(ObjectList(Index).DefaultValue)
                             End If
 
                         Catch
@@ -558,25 +558,25 @@ Partial Public Class Drive
                     Try
 
                         If InStr(ObjectList(Index).DefaultValue, "0x") <> 0 Or InStr(ObjectList(Index).DefaultValue, "0X") <> 0 Then
-                            TimeOut = CUInt("&h" & Mid(ObjectList(Index).DefaultValue, 3))
+                            DriveMaxCurrent = CUInt("&h" & Mid(ObjectList(Index).DefaultValue, 3))
                         ElseIf IsNumeric(ObjectList(Index).DefaultValue) = True Then
-                            TimeOut = CUInt(ObjectList(Index).DefaultValue)
+                            DriveMaxCurrent = CUInt(ObjectList(Index).DefaultValue)
                         End If
 
                     Catch
                         Return False
                     End Try
 
-                    ' The variables after TimeOut are the ones written back to 60F6:02 to 60F6:05
+                    ' The variables after DriveMaxCurrent are the ones written back to 60F6:02 to 60F6:05
                     ' and 341C:02 below.
-                    DriveProcedures.Proc_3411_0(SupportedFunctions.CurrentLoopFilter, SpeedFilterCoefU16, LoadLevelFilterCoefU16, LoadLevelSamplingCoefU16, TimeOut, _
-                                                MotorLoadLevelDrive, LoadLevelEncoder, SmoothedVelocity, state, LoadLevelSamplingcoef)
+                    DriveProcedures.Proc_3411_0(SupportedFunctions.CurrentLoopFilter, DriveVoltage, Inductance, CurrentBandwidth, DriveMaxCurrent, _
+                                                KP_Q, KI_Q, KP_D, KI_D, CurrentFilter)
 
 
                     'Store the result in the Object dictionary
                     '------------------------------------------------    
 
-                    'Load the MotorLoadLevelDrive in the 60F6:02h
+                    'Load the KP_Q in the 60F6:02h
                     Index = FindObjectInList(&H60F6, &H2)
 
                     ' If an output object is missing, the function returns False. Any outputs
@@ -585,7 +585,7 @@ Partial Public Class Drive
                         Return False
                     End If
 
-                    ObjectList(Index).DefaultValue = MotorLoadLevelDrive
+                    ObjectList(Index).DefaultValue = KP_Q
 
                     Index = FindObjectInList(&H60F6, &H3)
 
@@ -593,16 +593,16 @@ Partial Public Class Drive
                         Return False
                     End If
 
-                    ObjectList(Index).DefaultValue = LoadLevelEncoder
+                    ObjectList(Index).DefaultValue = KI_Q
 
-                    ' Load the SmoothedVelocity in the 60F6:04h
+                    ' Load the KP_D in the 60F6:04h
                     Index = FindObjectInList(&H60F6, &H4)
 
                     If Index = -1 Then
                         Return False
                     End If
 
-                    ObjectList(Index).DefaultValue = SmoothedVelocity
+                    ObjectList(Index).DefaultValue = KP_D
 
                     Index = FindObjectInList(&H60F6, &H5)
 
@@ -610,19 +610,19 @@ Partial Public Class Drive
                         Return False
                     End If
 
-                    ObjectList(Index).DefaultValue = state
+                    ObjectList(Index).DefaultValue = KI_D
 
                     ' 341C:02 is written only when CurrentLoopFilter is on, matching the
                     ' conditional read of 341C:01.
                     If SupportedFunctions.CurrentLoopFilter Then
-                        'Load the LoadLevelSamplingcoef in the 341C:02h
+                        'Load the CurrentFilter in the 341C:02h
                         Index = FindObjectInList(&H341C, &H2)
 
                         If Index = -1 Then
                             Return False
                         End If
 
-                        ObjectList(Index).DefaultValue = LoadLevelSamplingcoef
+                        ObjectList(Index).DefaultValue = CurrentFilter
                     End If
                     Return True
 
