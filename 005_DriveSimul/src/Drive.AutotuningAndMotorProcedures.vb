@@ -96,10 +96,10 @@ Partial Public Class Drive
                 Dim ModelNumber As UInt32
                 ' The model number is built from the four written bytes, little-endian. For
                 ' example, bytes 01 02 03 04 give &H04030201.
-                ModelNumber = CType(BufferToWrite(3), UInt32)
-                ModelNumber = (ModelNumber << 8) + CType(BufferToWrite(2), UInt32)
-                ModelNumber = (ModelNumber << 8) + CType(BufferToWrite(1), UInt32)
-                ModelNumber = (ModelNumber << 8) + CType(BufferToWrite(0), UInt32)
+                ModelNumber = BufferToWrite(3)
+                ModelNumber = (ModelNumber << 8) + BufferToWrite(2)
+                ModelNumber = (ModelNumber << 8) + BufferToWrite(1)
+                ModelNumber = (ModelNumber << 8) + BufferToWrite(0)
                 ' The model number picks OpMode, 0 or 1. Any other value writes 0 to the error
                 ' register and fails before any other entry is read.
                 If ModelNumber = &H6E757461 Then
@@ -548,8 +548,8 @@ Partial Public Class Drive
                     Return ReturnValue
                 End If
                 ' For example, bytes 03 00 give 3, stored as "0x3".
-                Tmp64 = CLng(BufferToWrite(1))
-                Tmp64 = (Tmp64 << 8) + CLng(BufferToWrite(0))
+                Tmp64 = BufferToWrite(1)
+                Tmp64 = (Tmp64 << 8) + BufferToWrite(0)
                 ObjectList(ListIndex).DefaultValue = ("0x" & Hex(Tmp64))
 
                 ListIndex = FindObjectInList(&H6402, 0) ' 25602, 0
@@ -557,8 +557,8 @@ Partial Public Class Drive
                     ReturnValue = False
                     Return ReturnValue
                 End If
-                Tmp64 = CLng(BufferToWrite(1))
-                Tmp64 = (Tmp64 << 8) + CLng(BufferToWrite(0))
+                Tmp64 = BufferToWrite(1)
+                Tmp64 = (Tmp64 << 8) + BufferToWrite(0)
                 ' Only 0 and 4 are remapped. Every other value is copied to 0x6402,0 unchanged.
                 If Tmp64 = 0 Then
                     Tmp64 = &HA
@@ -637,10 +637,10 @@ Partial Public Class Drive
                 If InStr(ObjectList(IndexInObjectList).DefaultValue, "0x") <> 0 Or InStr(ObjectList(IndexInObjectList).DefaultValue, "0X") <> 0 Then
                     ' Convert.ToInt32 with base 16 accepts up to eight digits as two's complement.
                     ' "0xFFFFFFFF" gives -1, and the loop still sends FF FF FF FF.
-                    Tmp32 = CInt(Convert.ToInt32(Mid$(ObjectList(IndexInObjectList).DefaultValue, 3), 16))
+                    Tmp32 = Convert.ToInt32(Mid$(ObjectList(IndexInObjectList).DefaultValue, 3), 16)
                 Else
                     If IsNumeric(ObjectList(IndexInObjectList).DefaultValue) = True Then
-                        Tmp32 = CInt(Convert.ToInt32(Hex(ObjectList(IndexInObjectList).DefaultValue), 16))
+                        Tmp32 = Convert.ToInt32(Hex(ObjectList(IndexInObjectList).DefaultValue), 16)
                     End If
                 End If
                 For LoopIndex = 0 To NbrBytesToRead - 1
@@ -671,10 +671,10 @@ Partial Public Class Drive
                 End If
                 ' Tmp64 is Int64, so a high byte of &H80 or more stays positive. For example,
                 ' bytes 00 00 00 80 give "0x80000000", which reads back as the same four bytes.
-                Tmp64 = CLng(BufferToWrite(3))
-                Tmp64 = (Tmp64 << 8) + CLng(BufferToWrite(2))
-                Tmp64 = (Tmp64 << 8) + CLng(BufferToWrite(1))
-                Tmp64 = (Tmp64 << 8) + CLng(BufferToWrite(0))
+                Tmp64 = BufferToWrite(3)
+                Tmp64 = (Tmp64 << 8) + BufferToWrite(2)
+                Tmp64 = (Tmp64 << 8) + BufferToWrite(1)
+                Tmp64 = (Tmp64 << 8) + BufferToWrite(0)
                 ObjectList(ListIndex).DefaultValue = ("0x" & Hex(Tmp64))
 
                 ListIndex = FindObjectInList(&H6080, 0) ' 24704, 0
@@ -682,10 +682,10 @@ Partial Public Class Drive
                     ReturnValue = False
                     Return ReturnValue
                 End If
-                Tmp64 = CLng(BufferToWrite(3))
-                Tmp64 = (Tmp64 << 8) + CLng(BufferToWrite(2))
-                Tmp64 = (Tmp64 << 8) + CLng(BufferToWrite(1))
-                Tmp64 = (Tmp64 << 8) + CLng(BufferToWrite(0))
+                Tmp64 = BufferToWrite(3)
+                Tmp64 = (Tmp64 << 8) + BufferToWrite(2)
+                Tmp64 = (Tmp64 << 8) + BufferToWrite(1)
+                Tmp64 = (Tmp64 << 8) + BufferToWrite(0)
                 ObjectList(ListIndex).DefaultValue = ("0x" & Hex(Tmp64))
 
 

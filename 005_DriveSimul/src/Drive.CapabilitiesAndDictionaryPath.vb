@@ -635,7 +635,7 @@ ShowResult:
                 ' any other type for none. Example "0x1003" -> Profibus. Bits above 15 are not
                 ' tested.
                 If (bus And &HFFF) <> 0 Then
-                    bustype = (CInt(bus) And &HF000)
+                    bustype = (bus And &HF000)
                     If bustype = 0 Then
                         If My.Computer.FileSystem.FileExists(AllUsersDataPath & "\DriveStudio\DriveServer\Dictionaries\Extension\EtherCAT.xml") Then
                             PathPluginFile = AllUsersDataPath & "\DriveStudio\DriveServer\Dictionaries\Extension\EtherCAT.xml"

@@ -20,7 +20,7 @@ Partial Public Class Drive
                 ' position 3 drops the first two characters. For example, "0x1F" becomes &h1F =
                 ' 31, which is sent as bytes 1F 00 00 00.
                 If InStr(ObjectList(IndexInObjectList).DefaultValue, "0x") <> 0 Or InStr(ObjectList(IndexInObjectList).DefaultValue, "0X") <> 0 Then
-                    FieldToReturn = CInt(CUInt(CStr("&h" & Mid(ObjectList(IndexInObjectList).DefaultValue, 3))))
+                    FieldToReturn = CUInt("&h" & Mid(ObjectList(IndexInObjectList).DefaultValue, 3))
                 Else
                     If IsNumeric(ObjectList(IndexInObjectList).DefaultValue) = True Then
                         FieldToReturn = CUInt(ObjectList(IndexInObjectList).DefaultValue)
@@ -64,7 +64,7 @@ Partial Public Class Drive
                 End If
                 Try
                     If InStr(ObjectList(FieldToReturn).DefaultValue, "0x") <> 0 Or InStr(ObjectList(FieldToReturn).DefaultValue, "0X") <> 0 Then
-                        MotorPeakCurrent = CUInt(CStr("&h" & Mid(ObjectList(FieldToReturn).DefaultValue, 3)))
+                        MotorPeakCurrent = CUInt("&h" & Mid(ObjectList(FieldToReturn).DefaultValue, 3))
                     Else
                         If IsNumeric(ObjectList(FieldToReturn).DefaultValue) = True Then
                             MotorPeakCurrent = CUInt(ObjectList(FieldToReturn).DefaultValue)
@@ -82,7 +82,7 @@ Partial Public Class Drive
                 End If
                 Try
                     If InStr(ObjectList(FieldToReturn).DefaultValue, "0x") <> 0 Or InStr(ObjectList(FieldToReturn).DefaultValue, "0X") <> 0 Then
-                        MotorStallCurrent = CUInt(CStr("&h" & Mid(ObjectList(FieldToReturn).DefaultValue, 3)))
+                        MotorStallCurrent = CUInt("&h" & Mid(ObjectList(FieldToReturn).DefaultValue, 3))
                     Else
                         If IsNumeric(ObjectList(FieldToReturn).DefaultValue) = True Then
                             MotorStallCurrent = CUInt(ObjectList(FieldToReturn).DefaultValue)
@@ -100,7 +100,7 @@ Partial Public Class Drive
                 End If
                 Try
                     If InStr(ObjectList(FieldToReturn).DefaultValue, "0x") <> 0 Or InStr(ObjectList(FieldToReturn).DefaultValue, "0X") <> 0 Then
-                        DriveRatedCurrent = CUInt(CStr("&h" & Mid(ObjectList(FieldToReturn).DefaultValue, 3)))
+                        DriveRatedCurrent = CUInt("&h" & Mid(ObjectList(FieldToReturn).DefaultValue, 3))
                     Else
                         If IsNumeric(ObjectList(FieldToReturn).DefaultValue) = True Then
                             DriveRatedCurrent = CUInt(ObjectList(FieldToReturn).DefaultValue)
@@ -118,7 +118,7 @@ Partial Public Class Drive
                 End If
                 Try
                     If InStr(ObjectList(FieldToReturn).DefaultValue, "0x") <> 0 Or InStr(ObjectList(FieldToReturn).DefaultValue, "0X") <> 0 Then
-                        DriveMaxCurrent = CUInt(CStr("&h" & Mid(ObjectList(FieldToReturn).DefaultValue, 3)))
+                        DriveMaxCurrent = CUInt("&h" & Mid(ObjectList(FieldToReturn).DefaultValue, 3))
                     Else
                         If IsNumeric(ObjectList(FieldToReturn).DefaultValue) = True Then
                             DriveMaxCurrent = CUInt(ObjectList(FieldToReturn).DefaultValue)
