@@ -682,8 +682,6 @@ ShowResult:
         Dim Serie As String = ""
         Dim Ver As String
         Dim SecRev As String
-        Dim DictYear As Integer
-        Dim Temp As String
 
         Serie = Mid(DictionnaryVersion, 1, 4)
 
@@ -706,11 +704,7 @@ ShowResult:
                 SearchCompatibleDictionary = ""
                 SecRev = Mid(DictionnaryVersion, 5, 2)
 
-                Temp = Mid(DictionnaryVersion, 7, 2)
-
-                DictYear = Convert.ToInt32(Temp, 16)
-
-                Version_Fin = DictYear
+                Version_Fin = Convert.ToInt32(Mid(DictionnaryVersion, 7, 2), 16)
                 For Version_Int = Version_Fin To 0 Step -1
                     If Version_Int < 0 Then
                         SearchCompatibleDictionary = ""
@@ -730,10 +724,7 @@ ShowResult:
                 ' Otherwise digits 5-8 count down to 0000, padded to four digits. Example
                 ' "12341A05" tries 0x12341A05.xml down to 0x12340000.xml. That can mean up to
                 ' 65536 file checks when nothing matches.
-                Temp = Mid(DictionnaryVersion, 5, 4)
-
-                DictYear = Convert.ToInt32(Temp, 16)
-                Version_Fin = DictYear
+                Version_Fin = Convert.ToInt32(Mid(DictionnaryVersion, 5, 4), 16)
                 For Version_Int = Version_Fin To 0 Step -1
                     If Version_Int < 0 Then
                         SearchCompatibleDictionary = ""

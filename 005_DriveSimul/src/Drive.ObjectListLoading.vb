@@ -426,7 +426,6 @@ Partial Public Class Drive
 
         Dim Count As UInt16
         Dim NbrOfbyte As UInt16
-        Dim TempDataType As String
         Dim LenOfString As UInt16
         Dim MaxBytes As UInt16
         Dim DefaultValueAsLong As Int64
@@ -434,10 +433,8 @@ Partial Public Class Drive
         If ObjectList(PtrObjet).AccessType = "ro" Then
         Else
 
-            TempDataType = ObjectList(PtrObjet).DataType
-
             ' DataType codes match case-sensitively, so '0x000a' falls to Case Else.
-            Select Case TempDataType
+            Select Case ObjectList(PtrObjet).DataType
                 Case "0x0002"
                     NbrOfbyte = 1
                     ReDim BufferToWrite(0)

@@ -374,7 +374,6 @@ Failed:
     Private Function ReadObjectValue() As Boolean
         Dim i As UInt16
         Dim resultLong As Long
-        Dim size As String
 
         NbrBytesToRead = 0
         IndexInObjectList = 0
@@ -403,10 +402,9 @@ Failed:
             'gestion of no procedure in list
 
             'test du type de données et recup du nbr d'octets totales
-            size = ObjectList(IndexInObjectList).DataType
             ' Data type codes 0x0002-0x0007 map to fixed widths of 1, 2 or 4 bytes. The two string
             ' types take the length of DefaultValue, or 4 when it is empty.
-            Select Case size
+            Select Case ObjectList(IndexInObjectList).DataType
                 Case "0x0002"
                     NbrBytesToRead = 1
                     ReDim BufferToRead(NbrBytesToRead - 1)
@@ -512,7 +510,6 @@ universalEnd:
         Dim i As Integer
         Dim resultInt As Long
         Dim resultstr As String
-        Dim size As String
 
         'Recherche et combinaison de l'Index et SubIndex renvoyé par le master à l'index dans la table de dico
         IndexInObjectList = FindObjectInList(SDOIndex, SDOSubIndex)
@@ -536,9 +533,8 @@ universalEnd:
 
             'recup du nombre d'octets à lire
             'sélection de la lecture d'un octet ou de 2 octets ou de 4 octets
-            size = ObjectList(IndexInObjectList).DataType
 
-            Select Case size
+            Select Case ObjectList(IndexInObjectList).DataType
                 Case "0x0002", "0x0005"
                     ' Written values are stored back as "0x" hex text, so later reads take the hex
                     ' path. Example: bytes 34 12 become "0x1234".
