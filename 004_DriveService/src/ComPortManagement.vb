@@ -778,7 +778,7 @@ ExitRS:
 
         Try
             ComPort.DiscardInBuffer()
-            Dim ErrFrame() As Byte = {RSSDOClient(0), &HE, RSSDOClient(2), &HE Xor RSSDOClient(2)} ' c_RS_ERRMSGTYPE
+            Dim ErrFrame() As Byte = {RSSDOClient(0), c_RS_ERRMSGTYPE, RSSDOClient(2), c_RS_ERRMSGTYPE Xor RSSDOClient(2)}
 
             ComPort.Write(ErrFrame, 0, 4)
 

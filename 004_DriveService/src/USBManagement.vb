@@ -225,8 +225,8 @@ Module USBManagement
         '-------------------
         ' Envoi de la trame
         '-------------------
-        RSSDOClient(0) = &H4DS                          '(0x4D) représente l'envoie d'une requete par le ComPort vers le Drive
-        RSSDOClient(1) = &H86S
+        RSSDOClient(0) = c_RS_M_START_MARK              '(0x4D) représente l'envoie d'une requete par le ComPort vers le Drive
+        RSSDOClient(1) = c_RS_M2SMSGTYPE
         RSSDOClient(2) = NodeId                         'Adressage du RS dans le réseau 
         Try
             ' A failed open is only logged; the first Write then throws and the exchange returns
@@ -603,7 +603,7 @@ ERR_SEND:
         ' read as the start of the next one.
         Try
             ComPort.DiscardInBuffer()
-            Dim ErrFrame() As Byte = {RSSDOClient(0), &HE, RSSDOClient(2), &HE Xor RSSDOClient(2)}
+            Dim ErrFrame() As Byte = {RSSDOClient(0), c_RS_ERRMSGTYPE, RSSDOClient(2), c_RS_ERRMSGTYPE Xor RSSDOClient(2)}
             ComPort.Write(ErrFrame, 0S, 4S)
         Catch
             MessageToLogFile("RetransmitMsg: Error!")
