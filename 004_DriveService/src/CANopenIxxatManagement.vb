@@ -364,7 +364,7 @@ Module CANopenIxxatManagement
             accCode <<= 1
             accMask <<= 1
             accMask += 1
-            Vci3CanControl.SetAccFilter(CanFilter.Std, CType(accCode, UInt32), CType(accMask, UInt32))
+            Vci3CanControl.SetAccFilter(CanFilter.Std, accCode, accMask)
 
             ' activating the line   
             ' --- START ---

@@ -616,7 +616,7 @@ Public NotInheritable Class ComConfig
                             CboSelectComPort.SelectedIndex = -1
                             For I = 0 To CboSelectComPort.Items.Count - 1
                                 If CboSelectComPort.Tag(I) = tempByte Then
-                                    CboSelectComPort.SelectedIndex = CInt(I)
+                                    CboSelectComPort.SelectedIndex = I
                                     Exit For
                                 End If
                             Next
@@ -638,7 +638,7 @@ Public NotInheritable Class ComConfig
                             CboSelectIXXATInterface.SelectedIndex = -1
                             For I = 0 To CboSelectIXXATInterface.Items.Count - 1
                                 If CboSelectIXXATInterface.Tag(I) = tempLong Then
-                                    CboSelectIXXATInterface.SelectedIndex = CInt(I)
+                                    CboSelectIXXATInterface.SelectedIndex = I
                                     Exit For
                                 End If
                             Next
@@ -673,7 +673,7 @@ Public NotInheritable Class ComConfig
                             CboSelectEthercatInterface.SelectedIndex = -1
                             For I = 0 To CboSelectEthercatInterface.Items.Count - 1
                                 If CboSelectEthercatInterface.Items(I) = LastPeripheralParam(0) Then
-                                    CboSelectEthercatInterface.SelectedIndex = CInt(I)
+                                    CboSelectEthercatInterface.SelectedIndex = I
                                     Exit For
                                 End If
                             Next
@@ -683,7 +683,7 @@ Public NotInheritable Class ComConfig
                             CboSelectEthercatConnType.SelectedIndex = 0
                             For I = 0 To CboSelectEthercatConnType.Items.Count - 1
                                 If CboSelectEthercatConnType.Items(I) = LastPeripheralParam(1) Then
-                                    CboSelectEthercatConnType.SelectedIndex = CInt(I)
+                                    CboSelectEthercatConnType.SelectedIndex = I
                                     Exit For
                                 End If
                             Next
@@ -691,7 +691,7 @@ Public NotInheritable Class ComConfig
                                 cboSelectEthercatFrType.SelectedIndex = 0
                                 For I = 0 To cboSelectEthercatFrType.Items.Count - 1
                                     If cboSelectEthercatFrType.Items(I) = LastPeripheralParam(2) Then
-                                        cboSelectEthercatFrType.SelectedIndex = CInt(I)
+                                        cboSelectEthercatFrType.SelectedIndex = I
                                         Exit For
                                     End If
                                 Next
@@ -703,7 +703,7 @@ Public NotInheritable Class ComConfig
                             CboSelectEthercatAddrType.SelectedIndex = 0
                             For I = 0 To CboSelectEthercatAddrType.Items.Count - 1
                                 If CboSelectEthercatAddrType.Items(I) = LastPeripheralParam(3) Then
-                                    CboSelectEthercatAddrType.SelectedIndex = CInt(I)
+                                    CboSelectEthercatAddrType.SelectedIndex = I
                                     Exit For
                                 End If
                             Next
@@ -725,7 +725,7 @@ Public NotInheritable Class ComConfig
                             CboSelectUSBComPort.SelectedIndex = -1
                             For I = 0 To CboSelectUSBComPort.Items.Count - 1
                                 If CboSelectUSBComPort.Tag(I) = tempUSB Then
-                                    CboSelectUSBComPort.SelectedIndex = CInt(I)
+                                    CboSelectUSBComPort.SelectedIndex = I
                                     Exit For
                                 End If
                             Next

@@ -213,7 +213,7 @@ Module ComPortManagement
         Dim ReturnedValues() As Byte = Nothing
 
         ' divise var_com_timeout par 10 car timer enclanche sur no secondes
-        Var_COM_TIMEOUT = Var_COM_TIMEOUT / CType(10, Single)
+        Var_COM_TIMEOUT = Var_COM_TIMEOUT / 10
 
         If FenetreComConfig.CboSelectComPort.Items.Count >= 1 Then
             Try
@@ -365,7 +365,7 @@ Module ComPortManagement
         End If
 
         ' remultiplie le TIMEOUT par 10 pour les procedures de com
-        Var_COM_TIMEOUT = Var_COM_TIMEOUT * CType(10, Single)
+        Var_COM_TIMEOUT = Var_COM_TIMEOUT * 10
         ' The error counters and the stored quality start fresh on every connection attempt, so
         ' the first reply on a new link is measured from 100%.
         CommError = False
@@ -653,7 +653,7 @@ Module ComPortManagement
                     If (RSSDOServeur(3) And &HF3) = &H41 Then
                         ' The total announced by the server is used only for progress. Without it
                         ' (0x40) no progress is sent.
-                        NbOctetsRestants = (RSSDOServeur(10) * CType(16777216, Double) + RSSDOServeur(9) * CType(65536, Double) + RSSDOServeur(8) * CType(256, Double) + CType(RSSDOServeur(7), Double))
+                        NbOctetsRestants = (RSSDOServeur(10) * CType(16777216, Double) + RSSDOServeur(9) * CType(65536, Double) + RSSDOServeur(8) * CType(256, Double) + RSSDOServeur(7))
                         NbOctetsSDO = 0
                     Else
                         NbOctetsRestants = 0

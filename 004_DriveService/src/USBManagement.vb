@@ -297,7 +297,7 @@ Module USBManagement
                     If RSSDOServeur(3) = &H80S Then
                         ' The abort code is little-endian in bytes 7 to 10: bytes 01 02 03 04 give
                         ' &H04030201.
-                        AbortCode = CInt(RSSDOServeur(7) + RSSDOServeur(8) * 256 + RSSDOServeur(9) * 65536 + RSSDOServeur(10) * 16777216)
+                        AbortCode = RSSDOServeur(7) + RSSDOServeur(8) * 256 + RSSDOServeur(9) * 65536 + RSSDOServeur(10) * 16777216
                         GoTo ERR_SEND
                     End If
 
@@ -318,7 +318,7 @@ Module USBManagement
                         RSSDOClient(9) Xor RSSDOClient(10)             'OU exclusif de contrôle de parité
                     ComPort.Write(RSSDOClient, 0S, 12S)
                     If Not LectureRSMessageQueue() Then GoTo ERR_SEND
-                    If RSSDOServeur(3) = &H80S Then AbortCode = CInt(RSSDOServeur(7) + RSSDOServeur(8) * 256 + RSSDOServeur(9) * 65536 + RSSDOServeur(10) * 16777216) : GoTo ERR_SEND 'erreur 
+                    If RSSDOServeur(3) = &H80S Then AbortCode = RSSDOServeur(7) + RSSDOServeur(8) * 256 + RSSDOServeur(9) * 65536 + RSSDOServeur(10) * 16777216 : GoTo ERR_SEND 'erreur 
                     If RSSDOServeur(3) <> &H60S Then GoTo ERR_SEND
                     'message intermédiaire
                     'THERE IS NO BREAK BETWEEN NOTIFICATION AND EOP
@@ -400,7 +400,7 @@ Module USBManagement
                         ' Only an abort reply ends the transfer early; any other reply lets the
                         ' next segment go.
                         If Not LectureRSMessageQueue() Then GoTo ERR_SEND
-                        If RSSDOServeur(3) = &H80S Then AbortCode = CInt(RSSDOServeur(7) + RSSDOServeur(8) * 256 + RSSDOServeur(9) * 65536 + RSSDOServeur(10) * 16777216) : GoTo ERR_SEND 'erreur 
+                        If RSSDOServeur(3) = &H80S Then AbortCode = RSSDOServeur(7) + RSSDOServeur(8) * 256 + RSSDOServeur(9) * 65536 + RSSDOServeur(10) * 16777216 : GoTo ERR_SEND 'erreur 
                         ' Progress is reported only for transfers of 50 bytes or more, at most
                         ' once a second. LastNumOctets is the count still to send. TimeSend starts
                         ' at 0, so the first segment normally reports at once.
@@ -453,7 +453,7 @@ Module USBManagement
                 RSSDOClient(9) Xor RSSDOClient(10)    'OU exclusif de contrôle de parité
                 ComPort.Write(RSSDOClient, 0S, 12S)
                 If Not LectureRSMessageQueue() Then GoTo ERR_SEND
-                If RSSDOServeur(3) = &H80S Then AbortCode = CInt(RSSDOServeur(7) + RSSDOServeur(8) * 256 + RSSDOServeur(9) * 65536 + RSSDOServeur(10) * 16777216) : GoTo ERR_SEND 'erreur 
+                If RSSDOServeur(3) = &H80S Then AbortCode = RSSDOServeur(7) + RSSDOServeur(8) * 256 + RSSDOServeur(9) * 65536 + RSSDOServeur(10) * 16777216 : GoTo ERR_SEND 'erreur 
                 ' Expedited read reply: bits 2 and 3 of byte 3 hold the unused count. Example:
                 ' byte 3 = 0x4B gives N = 2, so reply bytes 7 and 8 become Donnees(0) and
                 ' Donnees(1), and IndexBufferLecture = 1.
@@ -499,7 +499,7 @@ Module USBManagement
                         RSSDOClient(11) = RSMsgType Xor RSSDOClient(3)             'OU exclusif de contrôle de parité
                         ComPort.Write(RSSDOClient, 0S, 12S)
                         If Not LectureRSMessageQueue() Then GoTo ERR_SEND
-                        If RSSDOServeur(3) = &H80S Then AbortCode = CInt(RSSDOServeur(7) + RSSDOServeur(8) * 256 + RSSDOServeur(9) * 65536 + RSSDOServeur(10) * 16777216) : GoTo ERR_SEND 'erreur
+                        If RSSDOServeur(3) = &H80S Then AbortCode = RSSDOServeur(7) + RSSDOServeur(8) * 256 + RSSDOServeur(9) * 65536 + RSSDOServeur(10) * 16777216 : GoTo ERR_SEND 'erreur
                         ' A segment is kept only if its toggle bit (0x10) matches the request; a
                         ' mismatched reply adds no data.
                         If ((RSSDOServeur(3) And &H10S) = &H10S And nextRSsegment = 1S) Or ((RSSDOServeur(3) And &H10S) = 0S And nextRSsegment = 0S) Then
@@ -532,7 +532,7 @@ Module USBManagement
                 Else
                     ' Any other reply is treated as an abort, and bytes 7 to 10 are taken as the
                     ' code.
-                    AbortCode = CInt(RSSDOServeur(7) + RSSDOServeur(8) * 256 + RSSDOServeur(9) * 65536 + RSSDOServeur(10) * 16777216)
+                    AbortCode = RSSDOServeur(7) + RSSDOServeur(8) * 256 + RSSDOServeur(9) * 65536 + RSSDOServeur(10) * 16777216
                     GoTo ERR_SEND
                 End If
                 Try
