@@ -65,19 +65,19 @@ Module SimulatorManagement
         ' compteur/ nb octets à transférer
         Dim CounterQtteTrans As Integer
         ' nb octets déjà transférés
-        Dim QtteTransExec As Integer
+        Dim QtteRestante As Integer
         ' index du nb octet déjà transféré
         Dim IndexTrans As Integer
         ' toggle bit
-        Dim ReadCommand As Byte
+        Dim ToggleBit As Byte
         ' end of transfert
-        Dim MessageType As Byte
+        Dim FinTransfert As Byte
         ' bits nb réel octets non signifacatif
         Dim NbOctetsDontTrans As Byte
 
-        Dim TimerProgress As Double
+        Dim TailleTotale As Double
         Dim TimerProgressClient As Double
-        Dim Index_AbortCode As Integer
+        Dim IndexOctet As Integer
 
         ' Every failure jumps to End_Function, which returns False; Exit Function skips it on
         ' success.
@@ -155,13 +155,13 @@ Module SimulatorManagement
 
                     ' The server accepted the transfer. Any reply other than 0x60 or 0x80 ends
                     ' with False and AbortCode left at 0.
-                    ReadCommand = 1
+                    ToggleBit = 1
 
-                    MessageType = 0
+                    FinTransfert = 0
 
                     IndexTrans = 0
                     CounterQtteTrans = 0
-                    QtteTransExec = NbOctets
+                    QtteRestante = NbOctets
 
                     Do
 
@@ -171,15 +171,15 @@ Module SimulatorManagement
 
                         If NbOctets <= 7 Then
 
-                            ReadCommand = 0
-                            MessageType = 1
+                            ToggleBit = 0
+                            FinTransfert = 1
                             NbOctetsDontTrans = 7 - NbOctets
 
                         Else
 
-                            ' The toggle alternates on every segment. ReadCommand starts at 1, so
+                            ' The toggle alternates on every segment. ToggleBit starts at 1, so
                             ' the first segment goes out with toggle 0.
-                            If ReadCommand = 0 Then ReadCommand = 1 Else ReadCommand = 0
+                            If ToggleBit = 0 Then ToggleBit = 1 Else ToggleBit = 0
 
                             IndexTrans = CounterQtteTrans
 
@@ -189,7 +189,7 @@ Module SimulatorManagement
 
                             Else
 
-                                MessageType = 1
+                                FinTransfert = 1
                                 NbOctetsDontTrans = 7 - (NbOctets - CounterQtteTrans)
 
                             End If
@@ -205,7 +205,7 @@ Module SimulatorManagement
                         ' Command byte of a download segment: bit 0 marks the last segment, bits
                         ' 1-3 give the unused byte count, bit 4 is the toggle. Example: a last
                         ' segment carrying 3 bytes with toggle 1 gives 1 + 4*2 + 16 = 25.
-                        SDOClient(0) = MessageType + NbOctetsDontTrans * 2 + ReadCommand * 16
+                        SDOClient(0) = FinTransfert + NbOctetsDontTrans * 2 + ToggleBit * 16
 
                         If IndexTrans <= NbOctets - 1 Then SDOClient(1) = Donnees(IndexTrans) Else SDOClient(1) = 0
                         If IndexTrans + 1 <= NbOctets - 1 Then SDOClient(2) = Donnees(IndexTrans + 1) Else SDOClient(2) = 0
@@ -230,18 +230,18 @@ Module SimulatorManagement
                         ' the timer wraps at midnight.
                         If NbOctets >= 50 Then
 
-                            QtteTransExec = NbOctets - CounterQtteTrans
+                            QtteRestante = NbOctets - CounterQtteTrans
 
                             If IdentClient(ClientNumber).WithNotification Then
                                 If Math.Abs(TimerProgressClient - DateAndTime.Timer) > 1 Then
-                                    IdentClient(ClientNumber).Callback.Sub_ServerCommandProgress(NbOctets, QtteTransExec)
+                                    IdentClient(ClientNumber).Callback.Sub_ServerCommandProgress(NbOctets, QtteRestante)
                                     TimerProgressClient = DateAndTime.Timer
                                 End If
                             End If
 
                         End If
 
-                    Loop Until MessageType = 1
+                    Loop Until FinTransfert = 1
 
                     ' A remaining count of 0 tells the client the transfer is complete.
                     If IdentClient(ClientNumber).WithNotification Then
@@ -289,8 +289,8 @@ Module SimulatorManagement
                 ' unused, so Donnees gets 2 bytes from reply bytes 4-5.
                 ReDim Donnees(0 To 4 - NbOctetsDontTrans - 1)
 
-                For Index_AbortCode = 4 To 7 - (NbOctetsDontTrans)
-                    Donnees(Index_AbortCode - 4) = SDOServeur(Index_AbortCode)
+                For IndexOctet = 4 To 7 - (NbOctetsDontTrans)
+                    Donnees(IndexOctet - 4) = SDOServeur(IndexOctet)
                 Next
 
                 ' enregistre l'index dans le buffer
@@ -304,14 +304,14 @@ Module SimulatorManagement
                 ' e reste à 0 si la taille d'un SDO=7
                 If (SDOServeur(0) And &HF3) = &H41 Then
                     ' The 0x41 form carries the total size in bytes 4-7. Without it the total is
-                    ' 0, which turns off progress reports. TimerProgress holds a byte count here,
+                    ' 0, which turns off progress reports. TailleTotale holds a byte count here,
                     ' not a time.
-                    TimerProgress = SDOServeur(7) * 2 ^ 24 + SDOServeur(6) * 2 ^ 16 + SDOServeur(5) * 2 ^ 8 + SDOServeur(4)
+                    TailleTotale = SDOServeur(7) * 2 ^ 24 + SDOServeur(6) * 2 ^ 16 + SDOServeur(5) * 2 ^ 8 + SDOServeur(4)
                 Else
-                    TimerProgress = 0.0#
+                    TailleTotale = 0.0#
                 End If
 
-                ReadCommand = 0
+                ToggleBit = 0
 
                 SDOClient(1) = 0
                 SDOClient(2) = 0
@@ -329,7 +329,7 @@ Module SimulatorManagement
                     Application.DoEvents()
 
                     ' flag toggle bit
-                    SDOClient(0) = &H60 + ReadCommand * &H10
+                    SDOClient(0) = &H60 + ToggleBit * &H10
 
                     ' envoi du message
                     If SendMessage() = False Then GoTo End_Function
@@ -344,7 +344,7 @@ Module SimulatorManagement
                     End If
 
                     ' calcul de la taille du bloc de retour
-                    If (SDOServeur(0) And &H10) = &H10 And ReadCommand = 1 Or (SDOServeur(0) And &H10) = 0 And ReadCommand = 0 Then
+                    If (SDOServeur(0) And &H10) = &H10 And ToggleBit = 1 Or (SDOServeur(0) And &H10) = 0 And ToggleBit = 0 Then
 
                         ' A segment is stored only when its toggle matches the one requested;
                         ' otherwise it is skipped but the toggle still flips. Example: 0x05 means
@@ -353,8 +353,8 @@ Module SimulatorManagement
 
                         ReDim Preserve Donnees(0 To IndexBufferLecture + (7 - NbOctetsDontTrans))
 
-                        For Index_AbortCode = 1 To (7 - NbOctetsDontTrans)
-                            Donnees(IndexBufferLecture + Index_AbortCode) = SDOServeur(Index_AbortCode)
+                        For IndexOctet = 1 To (7 - NbOctetsDontTrans)
+                            Donnees(IndexBufferLecture + IndexOctet) = SDOServeur(IndexOctet)
                         Next
 
                         ' set index
@@ -362,25 +362,25 @@ Module SimulatorManagement
 
                     End If
 
-                    If ReadCommand = 0 Then
-                        ReadCommand = 1
+                    If ToggleBit = 0 Then
+                        ToggleBit = 1
                     Else
-                        ReadCommand = 0
+                        ToggleBit = 0
                     End If
 
                     ' lecture du flag end of transfert
-                    MessageType = SDOServeur(0) And 1
+                    FinTransfert = SDOServeur(0) And 1
 
-                    If TimerProgress >= 50 Then
+                    If TailleTotale >= 50 Then
 
                         ' The remaining count is the total minus the bytes stored so far, which is
                         ' the last index plus 1.
-                        QtteTransExec = TimerProgress - (IndexBufferLecture + 1)
+                        QtteRestante = TailleTotale - (IndexBufferLecture + 1)
 
                         If IdentClient(ClientNumber).WithNotification Then
 
                             If Math.Abs(TimerProgressClient - DateAndTime.Timer) > 1 Then
-                                IdentClient(ClientNumber).Callback.Sub_ServerCommandProgress(TimerProgress, QtteTransExec)
+                                IdentClient(ClientNumber).Callback.Sub_ServerCommandProgress(TailleTotale, QtteRestante)
                                 TimerProgressClient = DateAndTime.Timer
                             End If
 
@@ -388,10 +388,10 @@ Module SimulatorManagement
 
                     End If
 
-                Loop Until MessageType = 1
+                Loop Until FinTransfert = 1
 
                 If IdentClient(ClientNumber).WithNotification Then
-                    IdentClient(ClientNumber).Callback.Sub_ServerCommandProgress(TimerProgress, 0)
+                    IdentClient(ClientNumber).Callback.Sub_ServerCommandProgress(TailleTotale, 0)
                 End If
 
             Else
@@ -410,9 +410,9 @@ End_Function:
 
         Send_SIMULATOR_SDO = False
 
-        ' TimerProgress is set only on the read path, so a failed write gets no final report here.
-        If TimerProgress >= 50 And IdentClient(ClientNumber).WithNotification = True Then
-            IdentClient(ClientNumber).Callback.Sub_ServerCommandProgress(TimerProgress, 0)
+        ' TailleTotale is set only on the read path, so a failed write gets no final report here.
+        If TailleTotale >= 50 And IdentClient(ClientNumber).WithNotification = True Then
+            IdentClient(ClientNumber).Callback.Sub_ServerCommandProgress(TailleTotale, 0)
         End If
 
     End Function
