@@ -23,7 +23,7 @@ Module ComPortManagement
 
         Dim i As Short, NbAvailable As Integer
         Dim J As Short
-        Dim FounInList As Boolean = False
+        Dim NotInUSBList As Boolean = False
         Dim ComName As String
         Dim ComItemIndex As Long
         Dim ComPortNumber As Byte
@@ -41,15 +41,15 @@ Module ComPortManagement
                     NbAvailable = 0
                     ' A port is kept only if its name is not in the USB list.
                     For i = LBound(TempoComPortList) To UBound(TempoComPortList)
-                        FounInList = True
+                        NotInUSBList = True
                         ComName = TempoComPortList(i)
                         For J = LBound(AvailableUSBComPortList) To UBound(AvailableUSBComPortList)
                             If AvailableUSBComPortList(J) = ComName Then
-                                FounInList = False
+                                NotInUSBList = False
                                 Exit For
                             End If
                         Next
-                        If FounInList Then
+                        If NotInUSBList Then
                             ReDim Preserve AvailableComPortList(NbAvailable)
                             AvailableComPortList(NbAvailable) = ComName
                             NbAvailable += 1
@@ -207,7 +207,7 @@ Module ComPortManagement
         Dim ComPortNumber As Short
         Dim i As Byte
         Dim ComSpeed As Long
-        Dim BaudIndex As Long
+        Dim DriveBaudRate As Long
         Dim ConnectionResult As Boolean = False
         Dim BaudList() As Integer
         Dim ReturnedValues() As Byte = Nothing
@@ -270,9 +270,9 @@ Module ComPortManagement
                     ' get serial port current speed 
                     If UBound(ReturnedValues) = 3 Then
                         ' The rate is read little-endian. Example: bytes 00 C2 01 00 give 115200.
-                        BaudIndex = ReturnedValues(0) * 1 + ReturnedValues(1) * CType(256, Long) + ReturnedValues(2) * CType(65536, Long) + ReturnedValues(3) * CType(16777216, Long)
+                        DriveBaudRate = ReturnedValues(0) * 1 + ReturnedValues(1) * CType(256, Long) + ReturnedValues(2) * CType(65536, Long) + ReturnedValues(3) * CType(16777216, Long)
                     Else
-                        BaudIndex = 0
+                        DriveBaudRate = 0
                     End If
                     ' set baud speed in registre
                     ComSpeed = CType(FenetreComConfig.CboSelectComSpeed.Text, Integer)
@@ -280,7 +280,7 @@ Module ComPortManagement
                     ' port switched. In the other order, the two ends would be at different speeds
                     ' when the write goes out. If the drive refuses the write, the port keeps the
                     ' speed the drive answered at.
-                    If ComSpeed <> BaudIndex Then
+                    If ComSpeed <> DriveBaudRate Then
                         ' set new baud speed
                         ReturnedValues(0) = ComSpeed And &HFF
                         ReturnedValues(1) = (ComSpeed >> 8) And &HFF
@@ -416,9 +416,9 @@ Module ComPortManagement
         ' Procedure de transmission d'une SDO
 
         Dim Taille As Double
-        Dim NbOctetsRestants As Double
+        Dim NbOctetsTotal As Double
         Dim NbOctetsEcrits As Integer
-        Dim ServerToClientCmd As Byte
+        Dim PartialChecksum As Byte
         Dim ChaineRei As Byte
         Dim ChaineEmi As Byte
         Dim RetourFonction As Boolean
@@ -653,10 +653,10 @@ Module ComPortManagement
                     If (RSSDOServeur(3) And &HF3) = &H41 Then
                         ' The total announced by the server is used only for progress. Without it
                         ' (0x40) no progress is sent.
-                        NbOctetsRestants = (RSSDOServeur(10) * CType(16777216, Double) + RSSDOServeur(9) * CType(65536, Double) + RSSDOServeur(8) * CType(256, Double) + RSSDOServeur(7))
+                        NbOctetsTotal = (RSSDOServeur(10) * CType(16777216, Double) + RSSDOServeur(9) * CType(65536, Double) + RSSDOServeur(8) * CType(256, Double) + RSSDOServeur(7))
                         NbOctetsSDO = 0
                     Else
-                        NbOctetsRestants = 0
+                        NbOctetsTotal = 0
                         NbOctetsSDO = 0
                     End If
                     compt = 0
@@ -671,7 +671,7 @@ Module ComPortManagement
 
                     ' This is the Xor of every request byte but the command, so each segment
                     ' request only has to Xor in byte 3.
-                    ServerToClientCmd = RSSDOClient(1) Xor RSSDOClient(2) Xor RSSDOClient(4) Xor RSSDOClient(5) Xor RSSDOClient(6) Xor RSSDOClient(7) Xor RSSDOClient(8) Xor RSSDOClient(9) Xor RSSDOClient(10)
+                    PartialChecksum = RSSDOClient(1) Xor RSSDOClient(2) Xor RSSDOClient(4) Xor RSSDOClient(5) Xor RSSDOClient(6) Xor RSSDOClient(7) Xor RSSDOClient(8) Xor RSSDOClient(9) Xor RSSDOClient(10)
                     ' IndexBufferLecture is the last filled index of Donnees; -1 means empty.
                     IndexBufferLecture = -1
                     Do
@@ -680,7 +680,7 @@ Module ComPortManagement
                         ' The upload segment request is 0x60 with the toggle in bit 4, starting at
                         ' 0.
                         RSSDOClient(3) = &H60 + compt * &H10
-                        RSSDOClient(11) = ServerToClientCmd Xor RSSDOClient(3)
+                        RSSDOClient(11) = PartialChecksum Xor RSSDOClient(3)
 
                         ComPort.Write(RSSDOClient, 0, 12)
 
@@ -712,13 +712,13 @@ Module ComPortManagement
                         ' Bit 0 of the server's command marks the last segment and ends the loop.
                         ChaineEmi = RSSDOServeur(3) And 1
 
-                        If NbOctetsRestants >= 50 Then
+                        If NbOctetsTotal >= 50 Then
                             ' The remaining count is the announced total minus the bytes stored so
                             ' far.
-                            NbOctetsSDO = NbOctetsRestants - (IndexBufferLecture + 1)
+                            NbOctetsSDO = NbOctetsTotal - (IndexBufferLecture + 1)
                             ' test if data read
                             If IdentClient(ClientNumber).WithNotification AndAlso Math.Abs(LastTime - DateAndTime.Timer) > 1.0 Then
-                                IdentClient(ClientNumber).Callback.Sub_ServerCommandProgress(NbOctetsRestants, NbOctetsSDO)
+                                IdentClient(ClientNumber).Callback.Sub_ServerCommandProgress(NbOctetsTotal, NbOctetsSDO)
                                 LastTime = DateAndTime.Timer
                             End If
                         End If
@@ -726,7 +726,7 @@ Module ComPortManagement
 
                     ' test if data read
                     If IdentClient(ClientNumber).WithNotification Then _
-                        IdentClient(ClientNumber).Callback.Sub_ServerCommandProgress(NbOctetsRestants, 0)
+                        IdentClient(ClientNumber).Callback.Sub_ServerCommandProgress(NbOctetsTotal, 0)
 
                 Else
                     ' Any other reply counts as a failure, and its data bytes are taken as the
@@ -746,9 +746,9 @@ Module ComPortManagement
 ExitRS:
         RetourFonction = False
         ' Only a read with a known size of 50 bytes or more gets the closing 0 progress here.
-        ' NbOctetsRestants stays 0 on writes.
-        If NbOctetsRestants >= 50 And IdentClient(ClientNumber).WithNotification Then _
-            IdentClient(ClientNumber).Callback.Sub_ServerCommandProgress(NbOctetsRestants, 0)
+        ' NbOctetsTotal stays 0 on writes.
+        If NbOctetsTotal >= 50 And IdentClient(ClientNumber).WithNotification Then _
+            IdentClient(ClientNumber).Callback.Sub_ServerCommandProgress(NbOctetsTotal, 0)
 
         Send_RS_SDO = RetourFonction
 

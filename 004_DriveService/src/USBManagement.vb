@@ -28,7 +28,7 @@ Module USBManagement
     '.............................................................................................................
     Public Sub InitComConfigInterface()
         Dim i As Short
-        Dim Fb As Long
+        Dim ComItemIndex As Long
         Dim ComNumber As Byte
 
         Try
@@ -41,14 +41,14 @@ Module USBManagement
                 ' Tag holds one COM number per list position, so Tag(k) is the port of item k.
                 ReDim FenetreComConfig.CboSelectUSBComPort.Tag(UBound(AvailableUSBComPortList) + 1)
                 For i = LBound(AvailableUSBComPortList) To UBound(AvailableUSBComPortList)
-                    Fb = FenetreComConfig.CboSelectUSBComPort.Items.Add(UCase(AvailableUSBComPortList(i)))
+                    ComItemIndex = FenetreComConfig.CboSelectUSBComPort.Items.Add(UCase(AvailableUSBComPortList(i)))
                     ' "COM3" becomes 3 by implicit conversion to Byte. A name that does not reduce
                     ' to a number from 0 to 255 throws and ends this block, leaving the list
                     ' partly filled.
                     ComNumber = Replace(UCase(AvailableUSBComPortList(i)), "COM", "")
-                    ' The list is Sorted: the numbers of the items placed after Fb move down one slot with them.
-                    Array.Copy(FenetreComConfig.CboSelectUSBComPort.Tag, Fb, FenetreComConfig.CboSelectUSBComPort.Tag, Fb + 1, i - Fb)
-                    FenetreComConfig.CboSelectUSBComPort.Tag(Fb) = ComNumber
+                    ' The list is Sorted: the numbers of the items placed after ComItemIndex move down one slot with them.
+                    Array.Copy(FenetreComConfig.CboSelectUSBComPort.Tag, ComItemIndex, FenetreComConfig.CboSelectUSBComPort.Tag, ComItemIndex + 1, i - ComItemIndex)
+                    FenetreComConfig.CboSelectUSBComPort.Tag(ComItemIndex) = ComNumber
                 Next
                 If FenetreComConfig.CboSelectUSBComPort.Items.Count >= 1 Then FenetreComConfig.CboSelectUSBComPort.SelectedIndex = 0
                 FenetreComConfig.Lbl_USB_Info.Text = Translate(LangueCourante, "ComConfig", "Interface", 23, "", "", "", "")
@@ -72,10 +72,10 @@ Module USBManagement
             If LastPeripheralType = "4" Then
                 If FenetreComConfig.CboSelectUSBComPort.Items.Count > 0 Then
                     'from the loop of the USB ports available, select the one used for the last cnx
-                    Dim Name As Byte = Replace(UCase(LastPeripheralParam(0)), "COM", "")
+                    Dim LastComNumber As Byte = Replace(UCase(LastPeripheralParam(0)), "COM", "")
                     FenetreComConfig.CboSelectUSBComPort.SelectedIndex = -1
                     For i = 0 To FenetreComConfig.CboSelectUSBComPort.Items.Count - 1
-                        If FenetreComConfig.CboSelectUSBComPort.Tag(i) = Name Then
+                        If FenetreComConfig.CboSelectUSBComPort.Tag(i) = LastComNumber Then
                             FenetreComConfig.CboSelectUSBComPort.SelectedIndex = i
                             Exit For
                         End If
@@ -210,8 +210,8 @@ Module USBManagement
     'Outputs      : Résultat de l'échange
     Public Function Send_USB_SDO(ByVal ClientNumber As Short, ByVal NodeId As Short, ByVal Index As UInt16, ByVal SousIndex As UInt16, ByVal NbOctets As Integer, ByRef Donnees() As Byte) As Boolean
         Dim nextRSsegment As Byte                       'Toggle bit pour la trame trasmise
-        Dim RSMsgType As Byte                           'Msg type
-        Dim RSToggleBit As Byte                         'Signalisation du toggle bit
+        Dim PartialChecksum As Byte                     'Msg type
+        Dim RSEndBit As Byte                            'Signalisation du toggle bit
         Dim i As Integer                                'Indexteur pour Lecture du buffer de message
         Dim LongueurTotale As Double                    'Longueur des messages à envoyer 
         Dim TimeSend As Double                          'Vérification si trame doit être envoyée
@@ -323,7 +323,7 @@ Module USBManagement
                     'message intermédiaire
                     'THERE IS NO BREAK BETWEEN NOTIFICATION AND EOP
                     nextRSsegment = 1S                                  'Segment toggle d'où bit toggle
-                    RSToggleBit = 0S                                    'Défini l'index du buffer à transmettre
+                    RSEndBit = 0S                                       'Défini l'index du buffer à transmettre
                     i = 0S
                     LongueurEnvois = 0S
                     LastNumOctets = NbOctets
@@ -340,7 +340,7 @@ Module USBManagement
                         ' final segment; for 5 bytes, byte 3 is 1 + 2*2 = 0x05.
                         If NbOctets <= 7 Then                               'Défini si c'est le dernier message
                             nextRSsegment = 0S                              'à transmettre
-                            RSToggleBit = 1S
+                            RSEndBit = 1S
                             N = (7S - NbOctets)
                         Else
                             If nextRSsegment = 0S Then
@@ -352,12 +352,12 @@ Module USBManagement
                             If NbOctets - LongueurEnvois > 7 Then
                                 N = 0S
                             Else
-                                RSToggleBit = 1S
+                                RSEndBit = 1S
                                 N = 7S - ((NbOctets) - LongueurEnvois)
                             End If
                         End If
                         LongueurEnvois = LongueurEnvois + 7 - N
-                        RSSDOClient(3) = (RSToggleBit + N * 2S + nextRSsegment * &H10S)
+                        RSSDOClient(3) = (RSEndBit + N * 2S + nextRSsegment * &H10S)
                         If i <= (NbOctets - 1) Then
                             RSSDOClient(4) = Donnees(i)                    'octet 0
                         Else
@@ -413,7 +413,7 @@ Module USBManagement
                                 End If
                             End If
                         End If
-                    Loop While Not (RSToggleBit = 1S)
+                    Loop While Not (RSEndBit = 1S)
                     ' The final report with 0 remaining is sent for any size when notifications
                     ' are on.
                     If IdentClient(ClientNumber).WithNotification Then
@@ -483,9 +483,9 @@ Module USBManagement
                     RSSDOClient(8) = 0S
                     RSSDOClient(9) = 0S
                     RSSDOClient(10) = 0S
-                    ' RSMsgType holds the XOR of every request byte except byte 3, so each segment
-                    ' check byte is RSMsgType Xor byte 3.
-                    RSMsgType = RSSDOClient(1) Xor RSSDOClient(2) Xor RSSDOClient(4) Xor _
+                    ' PartialChecksum holds the XOR of every request byte except byte 3, so each segment
+                    ' check byte is PartialChecksum Xor byte 3.
+                    PartialChecksum = RSSDOClient(1) Xor RSSDOClient(2) Xor RSSDOClient(4) Xor _
                         RSSDOClient(5) Xor RSSDOClient(6) Xor RSSDOClient(7) Xor RSSDOClient(8) Xor _
                         RSSDOClient(9) Xor RSSDOClient(10)
                     ' IndexBufferLecture is the index of the last byte stored, so -1 means none
@@ -496,7 +496,7 @@ Module USBManagement
                         Application.DoEvents()
                         ' Upload segment requests alternate 0x60 and 0x70, starting with 0x60.
                         RSSDOClient(3) = &H60S + nextRSsegment * &H10S 'toggle bit idem + 5 unused + NoEndBit*1 ou EndBit*0
-                        RSSDOClient(11) = RSMsgType Xor RSSDOClient(3)             'OU exclusif de contrôle de parité
+                        RSSDOClient(11) = PartialChecksum Xor RSSDOClient(3)       'OU exclusif de contrôle de parité
                         ComPort.Write(RSSDOClient, 0S, 12S)
                         If Not LectureRSMessageQueue() Then GoTo ERR_SEND
                         If RSSDOServeur(3) = &H80S Then AbortCode = RSSDOServeur(7) + RSSDOServeur(8) * 256 + RSSDOServeur(9) * 65536 + RSSDOServeur(10) * 16777216 : GoTo ERR_SEND 'erreur
@@ -513,7 +513,7 @@ Module USBManagement
                             IndexBufferLecture = IndexBufferLecture + 7S - N
                         End If
                         If nextRSsegment = 0S Then nextRSsegment = 1S Else nextRSsegment = 0S
-                        RSToggleBit = (RSSDOServeur(3) And &H1S)
+                        RSEndBit = (RSSDOServeur(3) And &H1S)
                         If LongueurTotale >= 50 Then
                             ' Bytes still to come are LongueurTotale minus the IndexBufferLecture
                             ' + 1 bytes already stored.
@@ -525,7 +525,7 @@ Module USBManagement
                                 End If
                             End If
                         End If
-                    Loop While RSToggleBit <> 1S
+                    Loop While RSEndBit <> 1S
                     If IdentClient(ClientNumber).WithNotification Then
                         IdentClient(ClientNumber).Callback.Sub_ServerCommandProgress(LongueurTotale, 0)
                     End If
