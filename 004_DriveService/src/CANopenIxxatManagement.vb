@@ -313,13 +313,13 @@ Module CANopenIxxatManagement
     End Function
 
     Private Sub InitSocket(ByVal canNo As Byte)
-        Dim canGuid As Type = GetType(ICanChannel)
-        Dim deviceGuid As Type = GetType(ICanControl)
+        Dim channelSocketType As Type = GetType(ICanChannel)
+        Dim controlSocketType As Type = GetType(ICanControl)
         Dim vci3Bal As IBalObject
         Try
             vci3Bal = Vci3Device.OpenBusAccessLayer()
             ' opening reader/writer and control
-            Vci3CanChannel = CType(vci3Bal.OpenSocket(canNo, canGuid), ICanChannel)
+            Vci3CanChannel = CType(vci3Bal.OpenSocket(canNo, channelSocketType), ICanChannel)
             ' initializing the channel
             Vci3CanChannel.Initialize(1024, 128, False)
             ' opening a message reader
@@ -339,7 +339,7 @@ Module CANopenIxxatManagement
             Dim currentMode As Byte
             Dim canBaudRate As CanBitrate
 
-            Vci3CanControl = CType(vci3Bal.OpenSocket(canNo, deviceGuid), ICanControl)
+            Vci3CanControl = CType(vci3Bal.OpenSocket(canNo, controlSocketType), ICanControl)
             ' bus parameters
             currentMode = CByte(CanOperatingModes.Standard Or CanOperatingModes.Extended Or CanOperatingModes.ErrFrame)
             canBaudRate = GetSelectedBaudRate()
@@ -498,14 +498,14 @@ Module CANopenIxxatManagement
         ' use an expedited write, and 5 or more a segmented write. Returns False on a send
         ' failure, timeout, abort frame or unexpected reply.
         Dim i As Int32 = 0
-        Dim Response As Double
+        Dim LastProgressTime As Double
         Dim rValue As Boolean = True
         Dim TotalOctetsAtransferer As Double
         Dim ToggleBit, End_Seg_Transfer As Byte
         Dim IndexSegDebut As Int32
         Dim NbOctetsInSegment As Byte
         Dim NbOctetsInCurrentRequestSegment As Byte
-        Dim SendedOctets As Int32
+        Dim RemainingOctets As Int32
         Dim OctetsInProgress As Int32
         SDO_RX_COB_ID = SDO_RX + NodeID : SDO_TX_COB_ID = SDO_TX + NodeID
         ' AbortCode is only set from a received frame, so send failures and timeouts leave it at
@@ -598,7 +598,7 @@ Module CANopenIxxatManagement
                         End_Seg_Transfer = 0
                         IndexSegDebut = 0
                         OctetsInProgress = 0
-                        SendedOctets = NbOctets
+                        RemainingOctets = NbOctets
 
                         Do
                             ' Lets pending window messages run between segments, so UI handlers
@@ -658,13 +658,13 @@ Module CANopenIxxatManagement
                                 End If
                                 ' transfer notification to calling client if requested 
                                 If NbOctets >= 50 Then
-                                    ' SendedOctets holds the bytes still to send, so the client
+                                    ' RemainingOctets holds the bytes still to send, so the client
                                     ' sees it fall toward 0.
-                                    SendedOctets = NbOctets - OctetsInProgress
+                                    RemainingOctets = NbOctets - OctetsInProgress
                                     If IdentClient(ClientNumber).WithNotification Then
-                                        If Math.Abs(Response - DateAndTime.Timer) > 1 Then
-                                            IdentClient(ClientNumber).Callback.Sub_ServerCommandProgress(NbOctets, SendedOctets)
-                                            Response = DateAndTime.Timer
+                                        If Math.Abs(LastProgressTime - DateAndTime.Timer) > 1 Then
+                                            IdentClient(ClientNumber).Callback.Sub_ServerCommandProgress(NbOctets, RemainingOctets)
+                                            LastProgressTime = DateAndTime.Timer
                                         End If
                                     End If
                                 End If
@@ -829,11 +829,11 @@ Module CANopenIxxatManagement
                                 ' 0 and never report progress.
                                 If (TotalOctetsAtransferer >= 50) Then
 
-                                    SendedOctets = TotalOctetsAtransferer - (IndexBufferLecture + 1)
+                                    RemainingOctets = TotalOctetsAtransferer - (IndexBufferLecture + 1)
                                     If IdentClient(ClientNumber).WithNotification Then
-                                        If Math.Abs(Response - DateAndTime.Timer) > 1 Then
-                                            IdentClient(ClientNumber).Callback.Sub_ServerCommandProgress(TotalOctetsAtransferer, SendedOctets)
-                                            Response = DateAndTime.Timer
+                                        If Math.Abs(LastProgressTime - DateAndTime.Timer) > 1 Then
+                                            IdentClient(ClientNumber).Callback.Sub_ServerCommandProgress(TotalOctetsAtransferer, RemainingOctets)
+                                            LastProgressTime = DateAndTime.Timer
                                         End If
                                     End If
                                 End If

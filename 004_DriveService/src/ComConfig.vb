@@ -259,7 +259,7 @@ Public NotInheritable Class ComConfig
     Private Sub Btn_RefreshIXXAT_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Btn_RefreshIXXAT.Click
         CANopenIxxatManagement.InitComConfigInterface()
     End Sub
-    Private Sub Btn_RefreshEthercat_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Btn_DetectEthercat.Click
+    Private Sub Btn_DetectEthercat_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Btn_DetectEthercat.Click
         Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
         EthercatManagement.DetectConnectedDrive()
         Cursor.Current = System.Windows.Forms.Cursors.Default

@@ -186,7 +186,7 @@ Module EthercatManagement
 
     Public Sub DetectConnectedDrive()
         'This procedure enables to detect drive(s) connected to the selected interface
-        Dim DriveMasterCharacter As Byte
+        Dim AdapterIndex As Byte
 
         Try
             'set form display
@@ -196,7 +196,7 @@ Module EthercatManagement
             FenetreComConfig.Refresh()
 
             ' operate the detection
-            Dim RetCode As Int32 = EcMaster.DetectConnectedSlave(DriveMasterCharacter, FenetreComConfig.CboSelectEthercatConnType.SelectedIndex.ToString() & ";" & FenetreComConfig.cboSelectEthercatFrType.SelectedIndex.ToString() & ";" & FenetreComConfig.CboSelectEthercatAddrType.SelectedIndex.ToString())
+            Dim RetCode As Int32 = EcMaster.DetectConnectedSlave(AdapterIndex, FenetreComConfig.CboSelectEthercatConnType.SelectedIndex.ToString() & ";" & FenetreComConfig.cboSelectEthercatFrType.SelectedIndex.ToString() & ";" & FenetreComConfig.CboSelectEthercatAddrType.SelectedIndex.ToString())
 
             ' check result
             If RetCode = 1 Then
@@ -204,9 +204,9 @@ Module EthercatManagement
                 ' UInt32 loop bound.
                 If FenetreComConfig.CboSelectEthercatInterface.Items.Count > 0 Then
                     For IdxItem As UInt32 = 0 To FenetreComConfig.CboSelectEthercatInterface.Items.Count - 1
-                        ' DriveMasterCharacter returns the adapter index where the drive was
+                        ' AdapterIndex returns the adapter index where the drive was
                         ' found, and the matching combo entry is selected.
-                        If FenetreComConfig.CboSelectEthercatInterface.Tag(IdxItem) = DriveMasterCharacter Then
+                        If FenetreComConfig.CboSelectEthercatInterface.Tag(IdxItem) = AdapterIndex Then
                             FenetreComConfig.CboSelectEthercatInterface.SelectedIndex = IdxItem
                             Exit For
                         End If
