@@ -98,7 +98,7 @@ Public Class CbWrapperClass
             Catch ex As System.Exception
                 ' Any failure while connecting shows a message, drops the server reference if one
                 ' was registered, then End stops the whole process.
-                MsgBox(GlobalProc.Translate(GlobalVars.LangueCourante, "Wrapper", "Messages", 9), 16, GlobalProc.Translate(GlobalVars.LangueCourante, "Wrapper", "Messages", 10))
+                MsgBox(GlobalProc.Translate(GlobalVars.LangueCourante, "Wrapper", "Messages", 9), MsgBoxStyle.Critical, GlobalProc.Translate(GlobalVars.LangueCourante, "Wrapper", "Messages", 10))
                 If GlobalVars.ConnectedOnServer = True Then
                     If GlobalVars.myService.Fct_RemoveClientReference(GlobalVars.MyClientNumber) = 0 Then
                         GlobalVars.myChannelFactory.Abort()

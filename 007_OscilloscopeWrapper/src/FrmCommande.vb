@@ -43,7 +43,7 @@ Public Class FrmCommande
             DriveServerPathKey = RegKey.GetValue("DriveServerPath")
             DictionariesPathKey = RegKey.GetValue("DictionariesPath")
         Catch
-            MsgBox(GlobalProc.Translate(LangueCourante, "Wrapper", "Messages", 3), 48, GlobalProc.Translate(LangueCourante, "Wrapper", "Messages", 2))
+            MsgBox(GlobalProc.Translate(LangueCourante, "Wrapper", "Messages", 3), MsgBoxStyle.Exclamation, GlobalProc.Translate(LangueCourante, "Wrapper", "Messages", 2))
             End
         End Try
         Try
