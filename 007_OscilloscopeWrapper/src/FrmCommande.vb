@@ -17,8 +17,7 @@ Public Class FrmCommande
     Private Sub FrmCommande_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         'fermeture d'un module resté ouvert
         Try
-            Dim myProcess As Process() = Process.GetProcessesByName("OscilloscopeModule")
-            For Each Proc As Process In myProcess
+            For Each Proc As Process In Process.GetProcessesByName("OscilloscopeModule")
                 Proc.Kill()
             Next
         Catch
