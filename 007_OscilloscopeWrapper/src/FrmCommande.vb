@@ -47,12 +47,12 @@ Public Class FrmCommande
         End Try
         Try
             'le module appelle ReferenceToServer sur ce wrapper pour se connecter au serveur
-            objMyClassInstance = New OscilloscopeWrapper.CbWrapperClass
+            objWrapperInstance = New OscilloscopeWrapper.CbWrapperClass
             ObjVB6Module = CreateObject("OscilloscopeModule.CbClientClass")
             If strCmddata <> "" Then
-                ObjVB6Module.WrapperReferencement(objMyClassInstance, DictionariesPathKey, strCmddata)
+                ObjVB6Module.WrapperReferencement(objWrapperInstance, DictionariesPathKey, strCmddata)
             Else
-                ObjVB6Module.WrapperReferencement(objMyClassInstance, DictionariesPathKey)
+                ObjVB6Module.WrapperReferencement(objWrapperInstance, DictionariesPathKey)
             End If
             Me.Invoke(New MethodInvoker(AddressOf Tim_SurveillanceProcessus.Start))
         Catch

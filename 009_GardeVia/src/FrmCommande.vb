@@ -118,14 +118,14 @@ Public Class FrmCommande
             'fermeture du splashscreen (on ferme le splashscreen ici car on affiche ensuite des messagebox et il n'y aurait plus de taskbar)
             SplashScreenWindow.Cmd_Dispose()
             'creation de l'interface de communication et du lien avec le service
-            objMyClassInstance = New GardeVia.CbWrapperClass
+            objWrapperInstance = New GardeVia.CbWrapperClass
             ' Late-bound COM creation by ProgID. Calls on ObjVB6Module are resolved at run time.
             ObjVB6Module = CreateObject("CALVOBEXModule.CbClientClass")
             ' The arguments are passed only when some were given on the command line.
             If strCmddata <> "" Then
-                ObjVB6Module.WrapperReferencement(objMyClassInstance, DictionariesPathKey, strCmddata)
+                ObjVB6Module.WrapperReferencement(objWrapperInstance, DictionariesPathKey, strCmddata)
             Else
-                ObjVB6Module.WrapperReferencement(objMyClassInstance, DictionariesPathKey)
+                ObjVB6Module.WrapperReferencement(objWrapperInstance, DictionariesPathKey)
             End If
             Me.Invoke(New MethodInvoker(AddressOf Tim_SurveillanceProcessus.Start))
         Catch ex As Exception

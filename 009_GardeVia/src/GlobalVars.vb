@@ -42,6 +42,6 @@ Module GlobalVars
     ''' <summary>
     ''' The wrapper instance handed to the module.
     ''' </summary>
-    Public objMyClassInstance As Object
+    Public objWrapperInstance As Object
 
 End Module
