@@ -96,7 +96,7 @@ Public Class FrmCommande
             DriveServerPathKey = RegKey.GetValue("DriveServerPath")
             DictionariesPathKey = RegKey.GetValue("DictionariesPath")
         Catch
-            MsgBox(GlobalProc.Translate(LangueCourante, "Wrapper", "Messages", 3), 48, GlobalProc.Translate(LangueCourante, "Wrapper", "Messages", 2))
+            MsgBox(GlobalProc.Translate(LangueCourante, "Wrapper", "Messages", 3), MsgBoxStyle.Exclamation, GlobalProc.Translate(LangueCourante, "Wrapper", "Messages", 2))
             End
         End Try
 
@@ -129,7 +129,7 @@ Public Class FrmCommande
             End If
             Me.Invoke(New MethodInvoker(AddressOf Tim_SurveillanceProcessus.Start))
         Catch ex As Exception
-            MsgBox(ex.Message, 16, GlobalProc.Translate(LangueCourante, "Wrapper", "Messages", 2))
+            MsgBox(ex.Message, MsgBoxStyle.Critical, GlobalProc.Translate(LangueCourante, "Wrapper", "Messages", 2))
             If ConnectedOnServer Then
                 If myService.Fct_RemoveClientReference(MyClientNumber) = 0 Then 'retrait de cette instance de la liste des clients connectés au service'
                     myChannelFactory.Abort()
@@ -205,7 +205,7 @@ Public Class FrmCommande
             Catch ex As Exception
                 ' Any failure while creating the channel or registering shows a message and ends
                 ' the application.
-                MsgBox(GlobalProc.Translate(LangueCourante, "Wrapper", "Messages", 9), 16, GlobalProc.Translate(LangueCourante, "Wrapper", "Messages", 10))
+                MsgBox(GlobalProc.Translate(LangueCourante, "Wrapper", "Messages", 9), MsgBoxStyle.Critical, GlobalProc.Translate(LangueCourante, "Wrapper", "Messages", 10))
                 If ConnectedOnServer Then
                     If myService.Fct_RemoveClientReference(MyClientNumber) = 0 Then 'retrait de cette instance de la liste des clients connectés au service'
                         myChannelFactory.Abort()
