@@ -102,14 +102,14 @@ Public Class CbWrapperClass
                 If (UBound(DonneesLues) < 1) Then
                     ReDim Preserve DonneesLues(1)
                     For i = 0 To 1
-                        If DonneesLues(i) = Nothing Then DonneesLues(i) = CByte(0)
+                        If DonneesLues(i) = Nothing Then DonneesLues(i) = 0
                     Next
                 End If
             ElseIf TypeParam = DataTypes.Integer32 OrElse TypeParam = DataTypes.Unsigned32 Then
                 If (UBound(DonneesLues) < 3) Then
                     ReDim Preserve DonneesLues(3)
                     For i = 0 To 3
-                        If DonneesLues(i) = Nothing Then DonneesLues(i) = CByte(0)
+                        If DonneesLues(i) = Nothing Then DonneesLues(i) = 0
                     Next
                 End If
             End If

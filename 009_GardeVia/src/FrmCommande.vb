@@ -11,8 +11,7 @@ Public Class FrmCommande
         'close module executable:
         Try
             ' Every CALVOBEXModule process found is killed. Failures are ignored.
-            Dim myProcess As Process() = Process.GetProcessesByName("CALVOBEXModule")
-            For Each Proc As Process In myProcess
+            For Each Proc As Process In Process.GetProcessesByName("CALVOBEXModule")
                 Proc.Kill()
             Next
         Catch
@@ -225,8 +224,7 @@ Public Class FrmCommande
     ''' </summary>
     Private Sub Tim_SurveillanceProcessus_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Tim_SurveillanceProcessus.Tick
         Try
-            Dim myProcess As Process() = Process.GetProcessesByName("CALVOBEXModule")
-            If myProcess.Length = 0 Then
+            If Process.GetProcessesByName("CALVOBEXModule").Length = 0 Then
                 Try
                     If ConnectedOnServer Then
                         If myService.Fct_RemoveClientReference(MyClientNumber) = 0 Then 'retrait de cette instance de la liste des clients connectés au service'
