@@ -7,14 +7,11 @@ Public Class Form1
 
     Private Sub Form1_Load(sender As System.Object, e As System.EventArgs) Handles Me.Load
 
-        Dim MyCommandLine As String
-
         ' Récupération de la ligne de commande
-        MyCommandLine = String.Join(";", System.Environment.GetCommandLineArgs())
+        SoftwareName = String.Join(";", System.Environment.GetCommandLineArgs())
         ' GetCommandLineArgs puts the exe path first, so the text after the first ";" is the
         ' arguments joined by spaces: "C:\x\CALVOBEXImport.exe;Drive;Studio" gives "Drive Studio". With
         ' no arguments, SoftwareName stays the full exe path.
-        SoftwareName = MyCommandLine
 
         If InStr(SoftwareName, ";") > 0 Then
             SoftwareName = Mid(SoftwareName, InStr(SoftwareName, ";") + 1)
