@@ -84,8 +84,8 @@ Public Class Form1
 
     Private Sub Cmd_StartImportation_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cmd_StartImportation.Click
 
-        Dim SubDirectories As System.Collections.ObjectModel.ReadOnlyCollection(Of String)
-        Dim LineNumber As Integer
+        Dim UserMotorFiles As System.Collections.ObjectModel.ReadOnlyCollection(Of String)
+        Dim FileIndex As Integer
 
         ' *****************************************************************************
         ' Verifications de coherence avant de commencer l'importation
@@ -155,13 +155,13 @@ Public Class Form1
         ' --------------------------------------------------------------------------------------
         If Chk_UserMotorFiles.Checked And My.Computer.FileSystem.DirectoryExists(SourcePath & "\motors") Then
             ' Recherche dans le dossier motors de CALVOBEXConfig.dat
-            SubDirectories = My.Computer.FileSystem.FindInFiles(SourcePath & "\motors", "<GlobalManufacturer>User</GlobalManufacturer>", True, Microsoft.VisualBasic.FileIO.SearchOption.SearchTopLevelOnly)
+            UserMotorFiles = My.Computer.FileSystem.FindInFiles(SourcePath & "\motors", "<GlobalManufacturer>User</GlobalManufacturer>", True, Microsoft.VisualBasic.FileIO.SearchOption.SearchTopLevelOnly)
 
-            If SubDirectories.Count > 0 Then
+            If UserMotorFiles.Count > 0 Then
                 ' Si la recherche a trouvé au moins un dossier moteur, copie du fichier sources CALVOBEXConfig.dat d'un dossier vers destination
-                For LineNumber = 0 To SubDirectories.Count - 1
-                    My.Computer.FileSystem.CopyFile(SubDirectories(LineNumber), AllUsersDocPath & "\Motors\" & My.Computer.FileSystem.GetName(SubDirectories(LineNumber)), True)
-                Next LineNumber
+                For FileIndex = 0 To UserMotorFiles.Count - 1
+                    My.Computer.FileSystem.CopyFile(UserMotorFiles(FileIndex), AllUsersDocPath & "\Motors\" & My.Computer.FileSystem.GetName(UserMotorFiles(FileIndex)), True)
+                Next FileIndex
             End If
         End If
 
