@@ -17,8 +17,7 @@ Public Class FrmCommande
     Private Sub FrmCommande_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         'fermeture d'un module resté ouvert
         Try
-            Dim myProcess As Process() = Process.GetProcessesByName("OscilloscopeModule")
-            For Each Proc As Process In myProcess
+            For Each Proc As Process In Process.GetProcessesByName("OscilloscopeModule")
                 Proc.Kill()
             Next
         Catch
@@ -43,17 +42,17 @@ Public Class FrmCommande
             DriveServerPathKey = RegKey.GetValue("DriveServerPath")
             DictionariesPathKey = RegKey.GetValue("DictionariesPath")
         Catch
-            MsgBox(GlobalProc.Translate(LangueCourante, "Wrapper", "Messages", 3), 48, GlobalProc.Translate(LangueCourante, "Wrapper", "Messages", 2))
+            MsgBox(GlobalProc.Translate(LangueCourante, "Wrapper", "Messages", 3), MsgBoxStyle.Exclamation, GlobalProc.Translate(LangueCourante, "Wrapper", "Messages", 2))
             End
         End Try
         Try
             'le module appelle ReferenceToServer sur ce wrapper pour se connecter au serveur
-            objMyClassInstance = New OscilloscopeWrapper.CbWrapperClass
+            objWrapperInstance = New OscilloscopeWrapper.CbWrapperClass
             ObjVB6Module = CreateObject("OscilloscopeModule.CbClientClass")
             If strCmddata <> "" Then
-                ObjVB6Module.WrapperReferencement(objMyClassInstance, DictionariesPathKey, strCmddata)
+                ObjVB6Module.WrapperReferencement(objWrapperInstance, DictionariesPathKey, strCmddata)
             Else
-                ObjVB6Module.WrapperReferencement(objMyClassInstance, DictionariesPathKey)
+                ObjVB6Module.WrapperReferencement(objWrapperInstance, DictionariesPathKey)
             End If
             Me.Invoke(New MethodInvoker(AddressOf Tim_SurveillanceProcessus.Start))
         Catch

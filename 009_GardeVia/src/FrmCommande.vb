@@ -11,8 +11,7 @@ Public Class FrmCommande
         'close module executable:
         Try
             ' Every CALVOBEXModule process found is killed. Failures are ignored.
-            Dim myProcess As Process() = Process.GetProcessesByName("CALVOBEXModule")
-            For Each Proc As Process In myProcess
+            For Each Proc As Process In Process.GetProcessesByName("CALVOBEXModule")
                 Proc.Kill()
             Next
         Catch
@@ -96,7 +95,7 @@ Public Class FrmCommande
             DriveServerPathKey = RegKey.GetValue("DriveServerPath")
             DictionariesPathKey = RegKey.GetValue("DictionariesPath")
         Catch
-            MsgBox(GlobalProc.Translate(LangueCourante, "Wrapper", "Messages", 3), 48, GlobalProc.Translate(LangueCourante, "Wrapper", "Messages", 2))
+            MsgBox(GlobalProc.Translate(LangueCourante, "Wrapper", "Messages", 3), MsgBoxStyle.Exclamation, GlobalProc.Translate(LangueCourante, "Wrapper", "Messages", 2))
             End
         End Try
 
@@ -118,18 +117,18 @@ Public Class FrmCommande
             'fermeture du splashscreen (on ferme le splashscreen ici car on affiche ensuite des messagebox et il n'y aurait plus de taskbar)
             SplashScreenWindow.Cmd_Dispose()
             'creation de l'interface de communication et du lien avec le service
-            objMyClassInstance = New GardeVia.CbWrapperClass
+            objWrapperInstance = New GardeVia.CbWrapperClass
             ' Late-bound COM creation by ProgID. Calls on ObjVB6Module are resolved at run time.
             ObjVB6Module = CreateObject("CALVOBEXModule.CbClientClass")
             ' The arguments are passed only when some were given on the command line.
             If strCmddata <> "" Then
-                ObjVB6Module.WrapperReferencement(objMyClassInstance, DictionariesPathKey, strCmddata)
+                ObjVB6Module.WrapperReferencement(objWrapperInstance, DictionariesPathKey, strCmddata)
             Else
-                ObjVB6Module.WrapperReferencement(objMyClassInstance, DictionariesPathKey)
+                ObjVB6Module.WrapperReferencement(objWrapperInstance, DictionariesPathKey)
             End If
             Me.Invoke(New MethodInvoker(AddressOf Tim_SurveillanceProcessus.Start))
         Catch ex As Exception
-            MsgBox(ex.Message, 16, GlobalProc.Translate(LangueCourante, "Wrapper", "Messages", 2))
+            MsgBox(ex.Message, MsgBoxStyle.Critical, GlobalProc.Translate(LangueCourante, "Wrapper", "Messages", 2))
             If ConnectedOnServer Then
                 If myService.Fct_RemoveClientReference(MyClientNumber) = 0 Then 'retrait de cette instance de la liste des clients connectés au service'
                     myChannelFactory.Abort()
@@ -205,7 +204,7 @@ Public Class FrmCommande
             Catch ex As Exception
                 ' Any failure while creating the channel or registering shows a message and ends
                 ' the application.
-                MsgBox(GlobalProc.Translate(LangueCourante, "Wrapper", "Messages", 9), 16, GlobalProc.Translate(LangueCourante, "Wrapper", "Messages", 10))
+                MsgBox(GlobalProc.Translate(LangueCourante, "Wrapper", "Messages", 9), MsgBoxStyle.Critical, GlobalProc.Translate(LangueCourante, "Wrapper", "Messages", 10))
                 If ConnectedOnServer Then
                     If myService.Fct_RemoveClientReference(MyClientNumber) = 0 Then 'retrait de cette instance de la liste des clients connectés au service'
                         myChannelFactory.Abort()
@@ -225,8 +224,7 @@ Public Class FrmCommande
     ''' </summary>
     Private Sub Tim_SurveillanceProcessus_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Tim_SurveillanceProcessus.Tick
         Try
-            Dim myProcess As Process() = Process.GetProcessesByName("CALVOBEXModule")
-            If myProcess.Length = 0 Then
+            If Process.GetProcessesByName("CALVOBEXModule").Length = 0 Then
                 Try
                     If ConnectedOnServer Then
                         If myService.Fct_RemoveClientReference(MyClientNumber) = 0 Then 'retrait de cette instance de la liste des clients connectés au service'
