@@ -1,5 +1,5 @@
 ' Stands in for a drive on a serial line (or on its USB virtual serial port): holds one end of a pseudo-terminal
-' pair made by socat, answers the server's 12-byte frames through the simulated drive (005_DriveSimul Commands).
+' pair made by socat, answers the server's 12-byte frames through the simulated drive (src/DriveSimul Commands).
 ' Usage: SerialDrive.exe <drive end> [<server end, the COMn link>]
 ' With the server end the line has a speed: a frame sent at another speed than the drive's 0x2300:01 reaches
 ' the drive as noise and is left unanswered. Without it (USB virtual port) there is no line speed.
